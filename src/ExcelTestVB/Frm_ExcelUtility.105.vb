@@ -1,0 +1,183 @@
+Imports System.Data.OleDb
+Imports System.Data.Odbc
+Imports System.Data.SqlClient
+Imports System.Data
+Imports System.Web
+Imports BrasatiaPostActivity.Utility
+Imports DevExpress.Spreadsheet.Forms
+Imports DevExpress.Spreadsheet.Commands
+Imports DevExpress.XtraSpreadsheet.Model
+Imports unvell.ReoGrid
+Imports unvell.ReoGrid.IO.OpenXML.Schema
+Imports DevExpress.Utils
+Imports DevExpress.Spreadsheet
+Imports DevExpress.XtraSpreadsheet
+Imports DevExpress.XtraPrinting
+Imports DevExpress.XtraPrinting.DrawingSystem
+Imports System.Text
+
+Namespace ExcelTestVB
+
+Partial Public Class Frm_ExcelUtility
+    Inherits System.Windows.Forms.Form
+
+    Private Sub Genereate_Query()
+        NewConnection()
+        Dim Sb As New System.Text.StringBuilder
+        Dim irow As Integer = 0
+
+        Try
+
+            cf477e76849da5c04b322ed6f6794e2cf = 0
+            Ssheet = SpreadsheetControl1.Document
+            WorkSheet = Ssheet.Worksheets("Master")
+            Dim DRange As DevExpress.Spreadsheet.Range = WorkSheet.GetDataRange
+
+            ' This is only an upper bound 100 rows past the used range. The blank-row test below
+            ' normally ends the loop first.
+            Dim lastdatarow As Integer = (WorkSheet.GetDataRange.BottomRowIndex) + 100
+            Ssheet.BeginUpdate()
+
+            Dim JobDone As New System.Threading.ManualResetEvent(False)
+            Dim ManualEvents() As IntPtr = {JobDone.SafeWaitHandle.DangerousGetHandle}
+            cce1b84289db57db281ceea738c3c22ac = 0
+            Call MyErrorHandler("", "", "Results")
+            ' Row index 2 is zero-based, so reading starts at the third sheet row.
+            For irow = 2 To lastdatarow
+
+                ' The read stops at the first row where columns 0, 2 and 4 all show blank text. A
+                ' row with only other columns filled still ends the import.
+                If Trim(DirectCast(WorkSheet.Cells(irow, 0), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" And Trim(DirectCast(WorkSheet.Cells(irow, 4), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" And Trim(DirectCast(WorkSheet.Cells(irow, 2), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" Then
+                    Exit For
+                End If
+
+                Dim CurrRow As DataRow
+                Dim ShtRow As Integer
+
+                ' This counter is reset to 0 on each call and counts the rows added. The row at
+                ' irow 2 gets SNo 1, irow 3 gets SNo 2, and so on.
+                cf477e76849da5c04b322ed6f6794e2cf = cf477e76849da5c04b322ed6f6794e2cf + 1
+                CurrRow = RegularExcel_Table.NewRow()
+                ShtRow = cf477e76849da5c04b322ed6f6794e2cf
+                CurrRow("SNo") = cf477e76849da5c04b322ed6f6794e2cf
+                CurrRow("Segment") = DirectCast(WorkSheet.Cells(irow, 0), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("State") = cf477e76849da5c04b322ed6f6794e2cf
+                ' Val reads leading digits and gives 0 for blank or non-numeric text, e.g. "12abc"
+                ' becomes 12 and "" becomes 0.
+                CurrRow("Category") = Val(DirectCast(WorkSheet.Cells(irow, 1), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("SalesOrg") = DirectCast(WorkSheet.Cells(irow, 2), DevExpress.Spreadsheet.Cell).DisplayText.ToUpper
+                CurrRow("City_Code") = DirectCast(WorkSheet.Cells(irow, 3), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Dealer_Code") = DirectCast(WorkSheet.Cells(irow, 4), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("DealerCode_GIS") = Val(DirectCast(WorkSheet.Cells(irow, 5), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Department") = DirectCast(WorkSheet.Cells(irow, 6), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Login_Status") = DirectCast(WorkSheet.Cells(irow, 7), DevExpress.Spreadsheet.Cell).DisplayText.Trim
+                CurrRow("Sales_Rep") = Val(DirectCast(WorkSheet.Cells(irow, 8), DevExpress.Spreadsheet.Cell).DisplayText)
+
+                CurrRow("JessiID") = DirectCast(WorkSheet.Cells(irow, 9), DevExpress.Spreadsheet.Cell).DisplayText.ToString
+                CurrRow("Dealer_AssetNo") = Val(DirectCast(WorkSheet.Cells(irow, 10), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("FocusDealer") = Val(DirectCast(WorkSheet.Cells(irow, 11), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Category_Class") = Val(DirectCast(WorkSheet.Cells(irow, 12), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Sales_Potential") = Val(DirectCast(WorkSheet.Cells(irow, 13), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Position") = DirectCast(WorkSheet.Cells(irow, 14), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Employe_No") = Val(DirectCast(WorkSheet.Cells(irow, 15), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Head_Quater") = DirectCast(WorkSheet.Cells(irow, 16), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Designation") = DirectCast(WorkSheet.Cells(irow, 17), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Employee_LevelId") = Val(DirectCast(WorkSheet.Cells(irow, 18), DevExpress.Spreadsheet.Cell).DisplayText)
+
+                ' A level is derived only when both the GIS code and the level read as 0 and the
+                ' designation cell has text. A level typed in the sheet is never replaced.
+                If Val(CurrRow("DealerCode_GIS")) = 0 And Val(CurrRow("Employee_LevelId")) = 0 And DirectCast(WorkSheet.Cells(irow, 17), DevExpress.Spreadsheet.Cell).DisplayText <> "" Then
+                    CurrRow("Employee_LevelId") = GetEmployeeLevelId(Val(CurrRow("Designation")))
+                End If
+
+                CurrRow("Status") = DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText
+
+                ' FocusLevel_Str takes the first non-blank Status value met. Once it is set, later
+                ' rows leave it unchanged.
+                If FocusLevel_Str.Trim = "" Then
+                    If DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText.ToString() <> "" Then
+                        FocusLevel_Str = DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText.ToString()
+
+                    End If
+                End If
+
+                CurrRow("Joining_Date") = DirectCast(WorkSheet.Cells(irow, 20), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("DealerCode_Move") = DirectCast(WorkSheet.Cells(irow, 21), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("DealerName_Move") = DirectCast(WorkSheet.Cells(irow, 22), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("MOnth_Move") = DirectCast(WorkSheet.Cells(irow, 23), DevExpress.Spreadsheet.Cell).DisplayText.ToString
+                CurrRow("SalesRep_Move") = DirectCast(WorkSheet.Cells(irow, 24), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Zone_Move") = DirectCast(WorkSheet.Cells(irow, 25), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("State_Move") = DirectCast(WorkSheet.Cells(irow, 26), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Segment_Move") = DirectCast(WorkSheet.Cells(irow, 27), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Category_Move") = DirectCast(WorkSheet.Cells(irow, 28), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("CLass_Move") = DirectCast(WorkSheet.Cells(irow, 29), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("HigherDealer") = DirectCast(WorkSheet.Cells(irow, 30), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Dealer_Potential") = Val(DirectCast(WorkSheet.Cells(irow, 31), DevExpress.Spreadsheet.Cell).DisplayText)
+
+                CurrRow("MOnth_Move") = DirectCast(WorkSheet.Cells(irow, 34), DevExpress.Spreadsheet.Cell).DisplayText
+                ' These two columns use the raw cell value rather than its display text, so sheet
+                ' number formatting is not applied.
+                CurrRow("DSE_Emp_Code") = DirectCast(WorkSheet.Cells(irow, 35), DevExpress.Spreadsheet.Cell).Value.ToString()
+                CurrRow("DSE_Emp_Name") = DirectCast(WorkSheet.Cells(irow, 36), DevExpress.Spreadsheet.Cell).Value.ToString()
+                CurrRow("Mobile_No") = Val(DirectCast(WorkSheet.Cells(irow, 37), DevExpress.Spreadsheet.Cell).DisplayText)
+
+
+                CurrRow("Normal_ProjectworkWeight") = Val(DirectCast(WorkSheet.Cells(irow, 38), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("carry_forward") = Val(DirectCast(WorkSheet.Cells(irow, 39), DevExpress.Spreadsheet.Cell).DisplayText)
+                If DirectCast(WorkSheet.Cells(irow, 40), DevExpress.Spreadsheet.Cell).DisplayText.Trim.ToUpper() = "Dse" Or DirectCast(WorkSheet.Cells(irow, 40), DevExpress.Spreadsheet.Cell).DisplayText.Trim.ToUpper() = "DSE" Then
+                    CurrRow("Designation_Info") = "DSE"
+                Else
+                    CurrRow("Designation_Info") = "ASE"
+                End If
+                RegularExcel_Table.Rows.Add(CurrRow)
+
+            Next
+            ' AcceptChanges marks the added rows as unchanged. If no rows were read, the table is
+            ' not touched.
+            If cf477e76849da5c04b322ed6f6794e2cf > 0 Then
+                RegularExcel_Table.AcceptChanges()
+
+            End If
+            Call MyErrorHandler("", "", "Results")
+
+
+            Ssheet.EndUpdate()
+        Catch ex As Exception
+            ' Rows added before a failure stay in the table without AcceptChanges being called.
+            CloseConnection()
+            Call MyErrorHandler(ex, Me.Name, "Results")
+            Dim result6 As MsgBoxResult = MsgBox(ex.Message.ToString())
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' DBNull and Nothing become an empty string. A type not listed below falls through and the
+    ''' function returns Nothing.
+    ''' </summary>
+    Public Function NullCheckString(ByVal NewVal As Object) As String
+        If TypeOf (NewVal) Is System.DBNull OrElse NewVal Is Nothing Then
+            NullCheckString = ""
+        Else
+            If TypeOf (NewVal) Is System.String Then
+                NullCheckString = NewVal
+
+            ElseIf TypeOf (NewVal) Is System.DateTime Then
+                ' The date is converted to text implicitly, using VB's date-to-string conversion.
+                NullCheckString = NewVal
+
+            ElseIf TypeOf (NewVal) Is System.Boolean Then
+                If NewVal = True Then
+                    NullCheckString = "True"
+                Else
+                    NullCheckString = "False"
+                End If
+            ElseIf TypeOf (NewVal) Is System.Int32 Or TypeOf (NewVal) Is System.Decimal Or TypeOf (NewVal) Is System.Int64 Or TypeOf (NewVal) Is System.Double Or TypeOf (NewVal) Is System.Single Or TypeOf (NewVal) Is Long Or TypeOf (NewVal) Is Integer Or TypeOf (NewVal) Is Int16 Or TypeOf (NewVal) Is SByte Then
+                ' Str always uses a period as the decimal point and puts a leading space before
+                ' non-negative numbers: 5 gives " 5" and -5 gives "-5".
+                NullCheckString = Str(NewVal)
+            End If
+        End If
+    End Function
+End Class
+
+End Namespace
