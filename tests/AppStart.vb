@@ -2,24 +2,66 @@ Imports System.Reflection
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Starts the program's main window the way the program does: My.MyApplication creates it.</summary>
+''' <summary>Starts the program's main window the way the program does, and answers its dialogs.</summary>
 Public Module AppStart
 
-    Public ReadOnly AppAssembly As Assembly = GetType(ExcelTestVB.Frm_ExcelUtility).Assembly
+    Public ReadOnly SampleWorkbook As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "samples", "Return26Q.xlsm"))
+    Public Const FormType26Q As String = "17675"
 
+    ''' <summary>My.MyApplication creates the main window.</summary>
     Public Function CreateMainForm() As ExcelTestVB.Frm_ExcelUtility
-        Dim appType = AppAssembly.GetType("My.MyApplication", True)
+        Dim appType = GetType(ExcelTestVB.Frm_ExcelUtility).Assembly.GetType("My.MyApplication", True)
         Dim application = Activator.CreateInstance(appType, True)
         appType.GetMethod("OnCreateMainForm", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(application, Nothing)
         Return DirectCast(appType.GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(application), ExcelTestVB.Frm_ExcelUtility)
     End Function
 
-    ''' <summary>Lets the form's message loop run for a while.</summary>
-    Public Sub Pump(milliseconds As Integer)
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do While Date.Now < until
+    ''' <summary>The main window with a copy of the sample workbook handed to it as the start does, shown and loaded.</summary>
+    Public Function OpenSample(ByRef workbookCopy As String) As ExcelTestVB.Frm_ExcelUtility
+        workbookCopy = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
+        IO.File.Copy(SampleWorkbook, workbookCopy)
+        Dim form = CreateMainForm()
+        form.SendOption(workbookCopy, FormType26Q)
+        form.Show()
+        Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
+        Return form
+    End Function
+
+    ''' <summary>Lets the message loop run until the condition holds (ten seconds at most).</summary>
+    Public Sub Pump(condition As Func(Of Boolean))
+        Dim until = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > until
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
     End Sub
+
+    Public Sub Pump(milliseconds As Integer)
+        Dim until = Date.Now.AddMilliseconds(milliseconds)
+        Pump(Function() Date.Now > until)
+    End Sub
+
+    ''' <summary>Answers the next modal dialogs in turn, as a user would; returns their texts.</summary>
+    Public Function AnswerDialogs(action As Action, ParamArray answers As DialogResult()) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim queue As New Queue(Of DialogResult)(answers)
+        Dim timer As New Timer() With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If open.Modal AndAlso queue.Count > 0 Then
+                                           texts.Add(open.Text & ": " & String.Join(" ", open.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                           open.DialogResult = queue.Dequeue()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+            Pump(Function() queue.Count = 0)
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
 End Module

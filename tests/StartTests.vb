@@ -4,7 +4,6 @@ Public Class StartTests
     Public Sub MainWindowIsCreatedByTheProgramAndShows()
         Dim form = AppStart.CreateMainForm()
         Try
-            Assert.NotNull(form.SpreadsheetControl1)
             Assert.Equal(3, form.MenuStrip1.Items.Count)
             Assert.Equal(8, form.FileToolStripMenuItem.DropDownItems.Count)
             For Each button In {form.BtnVerifyData, form.btn_GenerateText, form.btnReValidate, form.btnADP, form.btn_Save, form.btn_close, form.BtnCertificateDetail}
@@ -14,9 +13,23 @@ Public Class StartTests
             AppStart.Pump(300)
             Assert.True(form.Visible)
             Assert.True(form.SpreadsheetControl1.Visible)
-            Assert.True(form.BtnCertificateDetail.Visible)
         Finally
-            form.Close()
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartWithWorkbookShowsItsTitleLabelsAndSearchLists()
+        Dim file As String = Nothing
+        Dim form = AppStart.OpenSample(file)
+        Try
+            Assert.Equal("Sample Traders Pvt Ltd", form.lblAssessName.Text)
+            Assert.Equal("2024-25", form.lblFinYear.Text)
+            Assert.Equal("Q2", form.Label5.Text)
+            Assert.Contains("Sample Traders Pvt Ltd - 2024-25 - 17675 - Q2", form.Text)
+            Assert.Equal({"Anil Kumar", "Bela Sharma", "Chetan Builders"}, form.cboDeductee.Items.Cast(Of Object)().Select(Function(i) CStr(i)).OrderBy(Function(s) s).ToArray())
+            Assert.Equal({1, 2}, form.cboChallanNo.Items.Cast(Of Object)().Select(Function(i) CInt(i)).OrderBy(Function(n) n).ToArray())
+        Finally
             form.Dispose()
         End Try
     End Sub

@@ -2,7 +2,6 @@ Imports System.IO
 Imports System
 Imports WebtelPostActivity
 Imports Relational
-Imports System.String
 Imports System.Data.OleDb
 Imports unvell.ReoGrid.DataFormat
 Imports WebtelDownload.Ext

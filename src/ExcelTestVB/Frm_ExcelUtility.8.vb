@@ -216,8 +216,6 @@ Partial Public Class Frm_ExcelUtility
 
             ' Repeated names collapse to one entry.
             Dim dateList = dtExcel.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
-            cboChallan.DisplayMember = "Name"
-            cboChallan.ValueMember = "Name"
             cboChallan.DataSource = dateList
 
         Else
@@ -238,8 +236,6 @@ Partial Public Class Frm_ExcelUtility
             dtexcelg.AcceptChanges()
 
             Dim dateListg = dtexcelg.AsEnumerable().Select(Function(r) r.Field(Of Integer)("No")).Distinct().ToList()
-            cboChallan.DisplayMember = "No"
-            cboChallan.ValueMember = "No"
             cboChallan.DataSource = dateListg
         End If
         Return cboChallan
@@ -283,8 +279,6 @@ Partial Public Class Frm_ExcelUtility
             dtCmbDeductee.AcceptChanges()
 
             Dim dateList = dtCmbDeductee.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
-            cboDeductee.DisplayMember = "Name"
-            cboDeductee.ValueMember = "Name"
             cboDeductee.DataSource = dateList
             ' Set after binding so the box shows "Select" without a matching list entry.
             cboDeductee.Text = "Select"

@@ -19,6 +19,7 @@ Partial Public Class Frm_ExcelUtility
             Colrowindex = dt.Columns.Add(itm_RowIndex, GetType(System.Int32))
 
             Dim workbook As IWorkbook = SpreadsheetControl1.Document
+            Dim sheetname As String = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(29630)
             Dim cboDataSource As List(Of Integer)
 
             ' Cleared first so that, if anything below throws, the combo is left empty rather than
@@ -105,8 +106,6 @@ Partial Public Class Frm_ExcelUtility
 
             ' Distinct keeps first-seen order, so challans appear in sheet order, not sorted.
             cboDataSource = (From row In dt Select row.Field(Of Int32)(itm_RowIndex)).Distinct.ToList()
-            cboChallanNo.DisplayMember() = itm_RowIndex
-            cboChallanNo.ValueMember() = itm_RowIndex
             cboChallanNo.DataSource() = cboDataSource
             ' Binding selects the first item; this leaves the box blank instead.
             cboChallanNo.Text() = ""

@@ -61,7 +61,7 @@ Public Class RecentFileList
         Else
             ' The flag is set before the call, so it already holds True while OpenRecentfile runs.
             VfpSelectFlag = True
-            WEBTELTDSFORMIIINEW.OpenRecentfile(RecentFilespath, RecentReturnType)
+            Frm_ExcelUtility.OpenRecentfile(RecentFilespath, RecentReturnType)
             Me.Close()
         End If
     End Sub

@@ -17,6 +17,31 @@ Namespace DevExpress.Spreadsheet
         VeryHidden
     End Enum
 
+    Public Enum SpreadsheetHorizontalAlignment
+        General
+        Left
+        Center
+        Right
+    End Enum
+
+    Public Class Alignment
+        Private ReadOnly owner As Global.DevExpress.Spreadsheet.Range
+
+        Friend Sub New(owner As Global.DevExpress.Spreadsheet.Range)
+            Me.owner = owner
+        End Sub
+
+        Public Property Horizontal As SpreadsheetHorizontalAlignment
+            Get
+                Return CType([Enum].Parse(GetType(SpreadsheetHorizontalAlignment), owner.Cell.Style.Alignment.Horizontal.ToString()), SpreadsheetHorizontalAlignment)
+            End Get
+            Set(value As SpreadsheetHorizontalAlignment)
+                If owner.XLRange Is Nothing Then Return
+                owner.XLRange.Style.Alignment.Horizontal = CType([Enum].Parse(GetType(XLAlignmentHorizontalValues), value.ToString()), XLAlignmentHorizontalValues)
+            End Set
+        End Property
+    End Class
+
     Public Enum FilterComparisonOperator
         Equal
         NotEqual
@@ -199,10 +224,16 @@ Namespace DevExpress.Spreadsheet
 
         Public ReadOnly Property Cells As CellCollection
 
-        ''' <summary>A range by its A1 reference: "B6", "C:Q", "A1:D9".</summary>
+        ''' <summary>A range by its A1 reference ("B6", "C:Q", "A1:D9") or defined name; a reference that is
+        ''' neither gives a range of no cells.</summary>
         Default Public ReadOnly Property Range(reference As String) As Global.DevExpress.Spreadsheet.Range
             Get
-                Return New Global.DevExpress.Spreadsheet.Range(Me, Sheet.Range(reference))
+                Dim target As IXLRange = Nothing
+                Try
+                    target = Sheet.Range(reference)
+                Catch ex As ArgumentException
+                End Try
+                Return New Global.DevExpress.Spreadsheet.Range(Me, target)
             End Get
         End Property
 
@@ -246,7 +277,7 @@ Namespace DevExpress.Spreadsheet
         End Sub
 
         Public Sub Clear(target As Global.DevExpress.Spreadsheet.Range)
-            target.XLRange.Clear()
+            If target.XLRange IsNot Nothing Then target.XLRange.Clear()
             Workbook.OnChanged()
         End Sub
 
@@ -293,32 +324,46 @@ Namespace DevExpress.Spreadsheet
             End Get
         End Property
 
+        ''' <summary>The first cell; for a range of no cells, a blank cell of no sheet.</summary>
+        Friend ReadOnly Property Cell As IXLCell
+            Get
+                Return FirstCell
+            End Get
+        End Property
+
         Protected ReadOnly Property FirstCell As IXLCell
             Get
+                If XLRange Is Nothing Then Return NoCell
                 Return XLRange.FirstCell()
             End Get
         End Property
 
+        Private Shared ReadOnly NoCell As IXLCell = New XLWorkbook().AddWorksheet("-").Cell(1, 1)
+
         Public ReadOnly Property TopRowIndex As Integer
             Get
+                If XLRange Is Nothing Then Return -1
                 Return XLRange.RangeAddress.FirstAddress.RowNumber - 1
             End Get
         End Property
 
         Public ReadOnly Property BottomRowIndex As Integer
             Get
+                If XLRange Is Nothing Then Return -1
                 Return XLRange.RangeAddress.LastAddress.RowNumber - 1
             End Get
         End Property
 
         Public ReadOnly Property LeftColumnIndex As Integer
             Get
+                If XLRange Is Nothing Then Return -1
                 Return XLRange.RangeAddress.FirstAddress.ColumnNumber - 1
             End Get
         End Property
 
         Public ReadOnly Property RightColumnIndex As Integer
             Get
+                If XLRange Is Nothing Then Return -1
                 Return XLRange.RangeAddress.LastAddress.ColumnNumber - 1
             End Get
         End Property
@@ -336,6 +381,7 @@ Namespace DevExpress.Spreadsheet
         End Property
 
         Public Function GetReferenceA1() As String
+            If XLRange Is Nothing Then Return ""
             Return XLRange.RangeAddress.ToStringRelative()
         End Function
 
@@ -357,6 +403,7 @@ Namespace DevExpress.Spreadsheet
 
         Public Sub SetValue(v As Object)
             If TypeOf v Is CellValue Then v = DirectCast(v, CellValue).Raw
+            If XLRange Is Nothing Then Return
             XLRange.Value = CellValue.ToXL(v)
             Owner.Workbook.OnChanged()
         End Sub
@@ -370,6 +417,7 @@ Namespace DevExpress.Spreadsheet
                 Return Color.Empty
             End Get
             Set(value As Color)
+                If XLRange Is Nothing Then Return
                 If value.IsEmpty OrElse value.A = 0 Then
                     XLRange.Style.Fill.PatternType = XLFillPatternValues.None
                 Else
@@ -379,12 +427,18 @@ Namespace DevExpress.Spreadsheet
             End Set
         End Property
 
+        Public ReadOnly Property Alignment As Alignment
+            Get
+                Return New Alignment(Me)
+            End Get
+        End Property
+
         Public Property NumberFormat As String
             Get
                 Return FirstCell.Style.NumberFormat.Format
             End Get
             Set(value As String)
-                XLRange.Style.NumberFormat.Format = value
+                If XLRange IsNot Nothing Then XLRange.Style.NumberFormat.Format = value
             End Set
         End Property
 
@@ -519,6 +573,7 @@ Namespace DevExpress.Spreadsheet
         ''' <summary>Turns the filter on over the range (whole columns stop at the last used row).</summary>
         Public Sub Apply(target As Global.DevExpress.Spreadsheet.Range)
             Dim r = target.XLRange
+            If r Is Nothing Then Return
             Dim last = owner.Sheet.LastRowUsed()
             If r.RangeAddress.LastAddress.RowNumber >= XLHelper.MaxRowNumber AndAlso last IsNot Nothing Then
                 r = owner.Sheet.Range(r.RangeAddress.FirstAddress.RowNumber, r.RangeAddress.FirstAddress.ColumnNumber,

@@ -122,7 +122,7 @@ Namespace DevExpress.XtraSpreadsheet
             Next
             grid.Invalidate()
             Dim target = If(sheet.ScrollTarget, sheet.SelectedCell)
-            If target.TopRowIndex < rows AndAlso target.LeftColumnIndex < columns AndAlso grid.Rows(target.TopRowIndex).Visible Then
+            If target.TopRowIndex >= 0 AndAlso target.LeftColumnIndex >= 0 AndAlso target.TopRowIndex < rows AndAlso target.LeftColumnIndex < columns AndAlso grid.Rows(target.TopRowIndex).Visible Then
                 grid.CurrentCell = grid(target.LeftColumnIndex, target.TopRowIndex)
             End If
             grid.ResumeLayout()

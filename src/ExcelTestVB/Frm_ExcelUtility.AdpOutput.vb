@@ -1,0 +1,71 @@
+Imports DevExpress.Spreadsheet
+
+Namespace ExcelTestVB
+Partial Public Class Frm_ExcelUtility
+    Inherits System.Windows.Forms.Form
+
+    ' The ADP output: the year it is made for, the file type, and the sheet it reads.
+    Private strMajorYear As String = ""
+    Private strTDSFileType As String = "TDSADP"
+    Private objworksheet As Worksheet
+    Private strTDSADPCompName As String = ""
+    Private blnTDSADPExeFolder As Boolean
+
+    ''' <summary>The settings file of the ADP generator, beside the program.</summary>
+    Private ReadOnly Property TDSSettingPath As String
+        Get
+            Return IO.Path.Combine(Application.StartupPath, "TDSSetting.ini")
+        End Get
+    End Property
+
+    ''' <summary>The folder of the open workbook.</summary>
+    Private Function CHK_Folder_PATH() As String
+        Return IO.Path.GetDirectoryName(IO.Path.GetFullPath(gstrCurrentFileName)) & IO.Path.DirectorySeparatorChar
+    End Function
+
+    Private Function GetCompanyExePath(ByVal folder As String) As String
+        Return folder
+    End Function
+
+    ''' <summary>The sheet the ADP output is made from.</summary>
+    Private ReadOnly Property DestinationWorksheet As Worksheet
+        Get
+            Return objworksheet
+        End Get
+    End Property
+
+    ''' <summary>The company name of the ADV files in the folder; empty when there is none.</summary>
+    Private Function strTDSADVCompName(ByVal folder As String) As String
+        Return ""
+    End Function
+
+    ''' <summary>The value after "name=" in the folder's company settings file.</summary>
+    Private Function Read_CompanyName(ByVal name As String, ByVal folder As String) As String
+        Dim file As String = IO.Path.Combine(folder, "Company.ini")
+        If Not IO.File.Exists(file) Then Return ""
+        For Each line As String In IO.File.ReadAllLines(file)
+            If line.StartsWith(name & "=", StringComparison.OrdinalIgnoreCase) Then Return line.Substring(name.Length + 1).Trim()
+        Next
+        Return ""
+    End Function
+
+    Private Function Read_CompanyExeName(ByVal folder As String) As String
+        Return Read_CompanyName("EXE NAME", folder)
+    End Function
+
+    ''' <summary>Whether the file of that name and extension is in the folder.</summary>
+    Private Function ExistRenameCheck(ByVal name As String, ByVal extension As String, ByVal folder As String) As Boolean
+        Return IO.File.Exists(IO.Path.Combine(folder, name & extension))
+    End Function
+
+    ''' <summary>The quarter of the open return, from its parameters sheet.</summary>
+    Private Function Read_Quarter() As String
+        Return Parameters_Sheet.Cells(31, 1).DisplayText
+    End Function
+
+    Private Sub LogData(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+End Class
+End Namespace

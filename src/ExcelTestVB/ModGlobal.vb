@@ -1,0 +1,56 @@
+Imports DevExpress.Spreadsheet
+
+''' <summary>The program's shared state: the open return workbook, its form type, and the year being worked on.</summary>
+Public Module ModGlobal
+
+    ''' <summary>The workbook file that is open: CommonClass.Filename, as SendOption hands it on.</summary>
+    Public ReadOnly Property gstrCurrentFileName As String
+        Get
+            Return ExcelTestVB.CommonClass.Filename
+        End Get
+    End Property
+
+    ''' <summary>The return's form type key (24Q, 26Q, 27Q, 27EQ): CommonClass.FormName, as SendOption hands it on.</summary>
+    Public ReadOnly Property formType As String
+        Get
+            Return ExcelTestVB.CommonClass.FormName
+        End Get
+    End Property
+
+    Public ReadOnly Property strCertificateFor As String
+        Get
+            Return formType
+        End Get
+    End Property
+
+    ''' <summary>The same form type in the save and validate handlers' terms.</summary>
+    Public ReadOnly Property enumSheettype As String
+        Get
+            Select Case formType
+                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17663) : Return "TDS24Q"
+                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17675) : Return "TDS26Q"
+                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17687) : Return "TDS27Q"
+                Case Else : Return "TDS27EQ"
+            End Select
+        End Get
+    End Property
+
+    Public workbook As IWorkbook
+    Public wsMain As Worksheet
+    Public financialYear As String = ""
+    Public quarter As String = ""
+    Public lastFormType As String
+
+    Public dblAssessmentYear As Double
+    ''' <summary>Set when the workbook is to be made anew from the macro template before it is shown.</summary>
+    Public bln_New As Boolean
+    Public strMacrosFilePath As String = ""
+    Public strTDSYEAR As String
+    Public strPANo As String
+    Public gstrADPFileName As String = ""
+    Public stadpADPFileWithOrWithoutValue As Boolean
+
+    Public Sub WriteErrorLog(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        ExcelTestVB.LogFile.ShowLog(ex, formName, procedure)
+    End Sub
+End Module

@@ -1,0 +1,49 @@
+Imports MySql.Data.MySqlClient
+
+Namespace ExcelTestVB
+
+''' <summary>The recently opened return files, kept in the local database.</summary>
+Public Module RecentFiles
+
+    ''' <summary>Set when a file is opened from the recent-file list.</summary>
+    Public VfpSelectFlag As Boolean
+    ''' <summary>The product type whose recent files are listed with their details.</summary>
+    Public ProType As String = "1"
+
+    Public Function FormatValue(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return CStr(value).Trim()
+    End Function
+End Module
+
+Public Module RegCheck
+    Public Function GetUserID() As String
+        Return Environment.UserName
+    End Function
+End Module
+
+''' <summary>The local database (the connection string is the setting LocalDatabase).</summary>
+Public Module db
+
+    Public ReadOnly Property ConnectionString As String
+        Get
+            Return Configuration.ConfigurationManager.ConnectionStrings("LocalDatabase").ConnectionString
+        End Get
+    End Property
+
+    ''' <summary>Runs the query made of selectText, the value as its parameter, then tailText.</summary>
+    Public Function GetDataSet(ByVal selectText As String, ByVal tailText As String, ByVal value As Object) As DataSet
+        Dim ds As New DataSet
+        Using connection As New MySqlConnection(ConnectionString)
+            Using command As New MySqlCommand(selectText & "@value" & tailText, connection)
+                command.Parameters.AddWithValue("@value", value)
+                Using adapter As New MySqlDataAdapter(command)
+                    adapter.Fill(ds)
+                End Using
+            End Using
+        End Using
+        Return ds
+    End Function
+End Module
+
+End Namespace
