@@ -86,7 +86,7 @@ Partial Public Class Frm_ExcelUtility
         End Try
     End Sub
 
-    Private Sub Timer3_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer3_TickBlockCd(sender As Object, e As EventArgs) Handles Timer3.Tick
         ' RunWorkerAsync throws if the worker is still running, so ticks that arrive during a
         ' check are skipped.
         If Not BkgdworkerBlockCd.IsBusy Then

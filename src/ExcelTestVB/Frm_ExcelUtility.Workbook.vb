@@ -62,6 +62,10 @@ Partial Public Class Frm_ExcelUtility
     Private Sub ShowWaitFormClose()
     End Sub
 
+    Private Sub MsgBoxSP(ByVal message As Object, ByVal title As String)
+        MsgBox(message, MsgBoxStyle.OkOnly, title)
+    End Sub
+
     Private Sub catchmessage(ByVal message As Object, ByVal source As Object, ByVal detail As String)
         LogFile.ShowLog(message, source, detail)
     End Sub

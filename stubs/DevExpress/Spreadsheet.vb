@@ -617,16 +617,17 @@ Namespace DevExpress.Spreadsheet
             If f Is Nothing Then Return
             Dim column = f.Column(index + 1)
             column.Clear()
-            Dim connector As Object = Condition(column, criteria1, operator1)
-            If andOperator Then Condition(connector.And, criteria2, operator2) Else Condition(connector.Or, criteria2, operator2)
+            Dim first = If(operator1 = FilterComparisonOperator.NotEqual, column.NotEqualTo(Criteria(criteria1), False), column.EqualTo(Criteria(criteria1), False))
+            Dim second = If(andOperator, first.And, first.Or)
+            If operator2 = FilterComparisonOperator.NotEqual Then second.NotEqualTo(Criteria(criteria2), False) Else second.EqualTo(Criteria(criteria2), False)
             f.Reapply()
             owner.Changed()
         End Sub
 
-        Private Shared Function Condition(column As Object, criteria As Object, op As FilterComparisonOperator) As Object
-            Dim text As String = If(TypeOf criteria Is FilterValue, "", CStr(criteria).Trim(""""c))
-            If op = FilterComparisonOperator.NotEqual Then Return column.NotEqualTo(text)
-            Return column.EqualTo(text)
+        ''' <summary>A criterion as the filter compares it: text without its quotes; FilterByBlank as empty text.</summary>
+        Private Shared Function Criteria(value As Object) As XLCellValue
+            If TypeOf value Is FilterValue Then Return ""
+            Return CStr(value).Trim(""""c)
         End Function
     End Class
 

@@ -23,6 +23,7 @@ Namespace DevExpress.XtraSpreadsheet
         Private WithEvents book As Workbook
         Private updateLevel As Integer
         Private shownSheet As String
+        Private refreshing As Boolean
 
         Public Event DocumentLoaded As EventHandler
         Public Event DocumentClosing As System.ComponentModel.CancelEventHandler
@@ -99,6 +100,16 @@ Namespace DevExpress.XtraSpreadsheet
 
         ''' <summary>Lays the active sheet into the grid: its used range, hidden rows, selection and scroll target.</summary>
         Private Sub RefreshView()
+            If refreshing Then Return
+            refreshing = True
+            Try
+                ShowSheet()
+            Finally
+                refreshing = False
+            End Try
+        End Sub
+
+        Private Sub ShowSheet()
             Dim sheet = ActiveWorksheet
             Dim used = sheet.GetDataRange()
             Dim rows = used.BottomRowIndex + 1, columns = used.RightColumnIndex + 1
@@ -126,10 +137,13 @@ Namespace DevExpress.XtraSpreadsheet
                 grid.CurrentCell = grid(target.LeftColumnIndex, target.TopRowIndex)
             End If
             grid.ResumeLayout()
-            tabs.TabPages.Clear()
-            For Each s In book.Worksheets
-                If s.VisibilityType = WorksheetVisibilityType.Visible Then tabs.TabPages.Add(s.Name, s.Name)
-            Next
+            Dim names = book.Worksheets.Where(Function(s) s.VisibilityType = WorksheetVisibilityType.Visible).Select(Function(s) s.Name).ToList()
+            If Not names.SequenceEqual(tabs.TabPages.Cast(Of TabPage)().Select(Function(t) t.Name)) Then
+                tabs.TabPages.Clear()
+                For Each sheetName In names
+                    tabs.TabPages.Add(sheetName, sheetName)
+                Next
+            End If
             tabs.SelectedIndex = tabs.TabPages.IndexOfKey(sheet.Name)
         End Sub
 
@@ -171,7 +185,7 @@ Namespace DevExpress.XtraSpreadsheet
         End Sub
 
         Private Sub tabs_Selected(sender As Object, e As TabControlEventArgs) Handles tabs.Selected
-            If e.TabPage IsNot Nothing AndAlso e.TabPage.Name <> ActiveWorksheet.Name Then
+            If Not refreshing AndAlso e.TabPage IsNot Nothing AndAlso e.TabPage.Name <> ActiveWorksheet.Name Then
                 book.Worksheets.ActiveWorksheet = book.Worksheets(e.TabPage.Name)
             End If
         End Sub
