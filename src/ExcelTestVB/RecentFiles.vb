@@ -16,23 +16,23 @@ Public Module RecentFiles
     End Function
 End Module
 
-Public Module RegCheck
-    Public Function GetUserID() As String
+Public NotInheritable Class RegCheck
+    Public Shared Function GetUserID() As String
         Return Environment.UserName
     End Function
-End Module
+End Class
 
 ''' <summary>The local database (the connection string is the setting LocalDatabase).</summary>
-Public Module db
+Public NotInheritable Class db
 
-    Public ReadOnly Property ConnectionString As String
+    Public Shared ReadOnly Property ConnectionString As String
         Get
             Return Configuration.ConfigurationManager.ConnectionStrings("LocalDatabase").ConnectionString
         End Get
     End Property
 
     ''' <summary>Runs the query made of selectText, the value as its parameter, then tailText.</summary>
-    Public Function GetDataSet(ByVal selectText As String, ByVal tailText As String, ByVal value As Object) As DataSet
+    Public Shared Function GetDataSet(ByVal selectText As String, ByVal tailText As String, ByVal value As Object) As DataSet
         Dim ds As New DataSet
         Using connection As New MySqlConnection(ConnectionString)
             Using command As New MySqlCommand(selectText & "@value" & tailText, connection)
@@ -44,6 +44,6 @@ Public Module db
         End Using
         Return ds
     End Function
-End Module
+End Class
 
 End Namespace
