@@ -43,7 +43,7 @@ Partial Public Class Frm_ExcelUtility
     ''' Marks the cell red when its date is later than today. Conversion errors are swallowed by the
     ''' Catch.
     ''' </summary>
-    Private Sub ifValueIsZero(r As Double, c As Double)
+    Private Sub ifValueIsZeroDate(r As Double, c As Double)
         Try
             If Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString()) = "" Or CDate(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString()) > Date.Today Then
                 SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red

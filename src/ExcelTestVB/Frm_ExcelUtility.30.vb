@@ -18,6 +18,7 @@ Partial Public Class Frm_ExcelUtility
     ''' within its bounds, or this throws.
     ''' </summary>
     Public Sub InitiateSalaryType()
+        ReDim Preserve SalaryTypStrucrure(CInt(DesignObjct))
         SalaryTypStrucrure(DesignObjct).CTCTypeId = 0
         SalaryTypStrucrure(DesignObjct).CTCTypeName = 0
         SalaryTypStrucrure(DesignObjct).EmpID = 0
