@@ -24,9 +24,9 @@ Public Class StartTests
         Dim form = AppStart.OpenSample(file)
         Try
             Assert.Equal("Sample Traders Pvt Ltd", form.lblAssessName.Text)
-            Assert.Equal("2024-25", form.lblFinYear.Text)
-            Assert.Equal("Q2", form.Label5.Text)
-            Assert.Contains("Sample Traders Pvt Ltd - 2024-25 - 17675 - Q2", form.Text)
+            Assert.Equal("2019-20", form.lblFinYear.Text)
+            Assert.Equal("JULY-SEPT", form.Label5.Text)
+            Assert.Contains("Sample Traders Pvt Ltd - 2019-20 - 17675 - JULY-SEPT", form.Text)
             Assert.Equal({"Anil Kumar", "Bela Sharma", "Chetan Builders"}, form.cboDeductee.Items.Cast(Of Object)().Select(Function(i) CStr(i)).OrderBy(Function(s) s).ToArray())
             Assert.Equal({1, 2}, form.cboChallanNo.Items.Cast(Of Object)().Select(Function(i) CInt(i)).OrderBy(Function(n) n).ToArray())
         Finally

@@ -116,22 +116,22 @@ Partial Public Class Frm_ExcelUtility
         ' On Error Resume Next means a missing sheet or a failed lookup leaves the cell untouched
         ' and the sub just returns. A blank cell gets the text "0", so the callers below see "0"
         ' and not an empty string.
-        If Len(Frm_ExcelUtility.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value.ToString()) = 0 Then
-            Frm_ExcelUtility.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value = "0"
+        If Len(Me.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value.ToString()) = 0 Then
+            Me.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value = "0"
         End If
     End Sub
 
     Public Sub ifValueIsZeroChallan(ByVal r As Double, ByVal c As Double)
         On Error Resume Next
-        If Len(Frm_ExcelUtility.SpreadsheetControlChallan.Document.Worksheets(ExcelActiveSheetNameChallan).Cells(r, c).Value.ToString()) = 0 Then
-            Frm_ExcelUtility.SpreadsheetControlChallan.Document.Worksheets(ExcelActiveSheetNameChallan).Cells(r, c).Value = "0"
+        If Len(Me.SpreadsheetControlChallan.Document.Worksheets(ExcelActiveSheetNameChallan).Cells(r, c).Value.ToString()) = 0 Then
+            Me.SpreadsheetControlChallan.Document.Worksheets(ExcelActiveSheetNameChallan).Cells(r, c).Value = "0"
         End If
     End Sub
 
     Public Sub ifValueIsZeroSalary(ByVal r As Double, ByVal c As Double)
         On Error Resume Next
-        If Len(Frm_ExcelUtility.SpreadsheetControlSALARY.Document.Worksheets(ExcelActiveSheetNameSalary).Cells(r, c).Value.ToString()) = 0 Then
-            Frm_ExcelUtility.SpreadsheetControlSALARY.Document.Worksheets(ExcelActiveSheetNameSalary).Cells(r, c).Value = "0"
+        If Len(Me.SpreadsheetControlSALARY.Document.Worksheets(ExcelActiveSheetNameSalary).Cells(r, c).Value.ToString()) = 0 Then
+            Me.SpreadsheetControlSALARY.Document.Worksheets(ExcelActiveSheetNameSalary).Cells(r, c).Value = "0"
         End If
     End Sub
 
@@ -260,8 +260,8 @@ Partial Public Class Frm_ExcelUtility
         On Error Resume Next
         ' Red when the cell exceeds column 5 of the same row: 1200 against 1000 is red, 900 is
         ' not. If either side is not numeric, CDbl fails and nothing is marked.
-        If CDbl(Frm_ExcelUtility.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value) > CDbl(Frm_ExcelUtility.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, 5).Value) Then
-            Frm_ExcelUtility.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).FillColor = Color.Red
+        If CDbl(Me.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).Value) > CDbl(Me.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, 5).Value) Then
+            Me.SpreadsheetControl1.Document.Worksheets(ExcelActiveSheetName).Cells(r, c).FillColor = Color.Red
         End If
 
     End Sub

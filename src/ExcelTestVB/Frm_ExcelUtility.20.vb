@@ -28,9 +28,9 @@ Partial Public Class Frm_ExcelUtility
             If IsDate(Row) = False Then
                 SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red
             Else
-                If DateDiff(DateInterval.Day, Date.Today, Row) > 0 Or DateDiff(DateInterval.Day, "" & SpreadSheetContainer.FinancialYear, Row) < 0 Then
+                If DateDiff(DateInterval.Day, Date.Today, CDate(Row)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(Row)) < 0 Then
                 ElseIf bv2007 Then
-                    If DateDiff(DateInterval.Day, "" & CStr(CDbl(SpreadSheetContainer.FinancialYear) + 1), Row) > 0 Or DateDiff(DateInterval.Day, "" & SpreadSheetContainer.FinancialYear, Row) < 0 Then
+                    If DateDiff(DateInterval.Day, CDate("" & CStr(CDbl(SpreadSheetContainer.FinancialYear) + 1)), CDate(Row)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(Row)) < 0 Then
                         SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.White
                     End If
                 End If

@@ -1,7 +1,7 @@
 Imports DevExpress.Spreadsheet
 
 ''' <summary>The program's shared state: the open return workbook, its form type, and the year being worked on.</summary>
-Public Module ModGlobal
+Partial Public Module ModGlobal
 
     ''' <summary>The workbook file that is open: CommonClass.Filename, as SendOption hands it on.</summary>
     Public ReadOnly Property gstrCurrentFileName As String
@@ -39,8 +39,6 @@ Public Module ModGlobal
     Public wsMain As Worksheet
     Public financialYear As String = ""
     Public quarter As String = ""
-    Public lastFormType As String
-
     Public dblAssessmentYear As Double
     ''' <summary>Set when the workbook is to be made anew from the macro template before it is shown.</summary>
     Public bln_New As Boolean
@@ -50,7 +48,31 @@ Public Module ModGlobal
     Public gstrADPFileName As String = ""
     Public stadpADPFileWithOrWithoutValue As Boolean
 
-    Public Sub WriteErrorLog(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+    ''' <summary>The form type the last verification ran for.</summary>
+    Public lastFormType As String
+    ''' <summary>The summary (challan) sheet whose totals the verification keeps.</summary>
+    Public wsSummary As Worksheet
+    ''' <summary>The financial year the program works in, when one is chosen; blank, the workbook's own applies.</summary>
+    Public gblFinancialYear As String = ""
+    ''' <summary>The e-TDS verification subscription and corporate licence: nothing here can confirm them.</summary>
+    Public etdsImsTds As Boolean
+    Public prwCorporateUser As Boolean
+
+    Public Sub WriteErrorLog(ByVal ex As Object, Optional ByVal formName As Object = "", Optional ByVal procedure As Object = "")
         ExcelTestVB.LogFile.ShowLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>Shows a step of a long job: the wait cursor while it runs, and the step in the log.</summary>
+    Public Sub ShowProgress()
+        Cursor.Current = Cursors.WaitCursor
+    End Sub
+
+    Public Sub UpdateStatus(ByVal stage As Object, Optional ByVal message As Object = "", Optional ByVal detail As Object = "")
+        ExcelTestVB.LogFile.ShowLog(message, stage, detail)
+        Application.DoEvents()
+    End Sub
+
+    Public Sub HideProgress()
+        Cursor.Current = Cursors.Default
     End Sub
 End Module

@@ -42,6 +42,10 @@ Namespace DevExpress.Spreadsheet
         End Property
     End Class
 
+    Public Enum WorksheetProtectionPermissions
+        [Default] = 0
+    End Enum
+
     Public Enum FilterComparisonOperator
         Equal
         NotEqual
@@ -272,6 +276,23 @@ Namespace DevExpress.Spreadsheet
             Workbook.OnChanged()
         End Sub
 
+        ''' <summary>Protects the sheet: its cells cannot be edited until it is unprotected.</summary>
+        Public Sub Protect(password As String, permissions As WorksheetProtectionPermissions)
+            If Not Sheet.IsProtected Then Sheet.Protect(password)
+        End Sub
+
+        Public ReadOnly Property IsProtected As Boolean
+            Get
+                Return Sheet.IsProtected
+            End Get
+        End Property
+
+        Public ReadOnly Property Rows As RowCollection
+            Get
+                Return New RowCollection(Me)
+            End Get
+        End Property
+
         Public Sub FreezeRows(rowOffset As Integer)
             If rowOffset < 0 Then Sheet.SheetView.FreezeRows(0) Else Sheet.SheetView.FreezeRows(rowOffset + 1)
         End Sub
@@ -287,6 +308,22 @@ Namespace DevExpress.Spreadsheet
             If last Is Nothing Then Return Cells(0, 0)
             Return New Global.DevExpress.Spreadsheet.Range(Me, Sheet.Range(Sheet.Cell(1, 1), last))
         End Function
+    End Class
+
+    Public Class RowCollection
+        Private ReadOnly owner As Worksheet
+
+        Friend Sub New(owner As Worksheet)
+            Me.owner = owner
+        End Sub
+
+        ''' <summary>The index of the last row that holds anything; -1 on an empty sheet.</summary>
+        Public ReadOnly Property LastUsedIndex As Integer
+            Get
+                Dim last = owner.Sheet.LastRowUsed()
+                Return If(last Is Nothing, -1, last.RowNumber() - 1)
+            End Get
+        End Property
     End Class
 
     Public Class CellCollection
