@@ -80,19 +80,13 @@ Partial Public Class Frm_ExcelUtility
 
         Dim strINIFilePath As String = ""
         Dim strpath As String
-        ' Left(..., 3) of the system drive root gives a drive such as "C:\". The
+        ' The system drive root is a drive such as "C:\". The
         ' MultipleInformationEntryINI file is preferred, with the CCREMAINDER copy as the
         ' fallback.
-        If File.Exists(Microsoft.VisualBasic.Left(
-                           System.IO.Path.GetPathRoot(Environment.SystemDirectory),
-                           3) + "Programfiles\ZENLELIX\MultipleInformationEntryINI\FilePath.ini") = True Then
-            strpath = Microsoft.VisualBasic.Left(
-                          System.IO.Path.GetPathRoot(Environment.SystemDirectory),
-                          3) + "Programfiles\ZENLELIX\MultipleInformationEntryINI\FilePath.ini"
+        If File.Exists(SystemDriveRoot() + "Programfiles\ZENLELIX\MultipleInformationEntryINI\FilePath.ini") = True Then
+            strpath = SystemDriveRoot() + "Programfiles\ZENLELIX\MultipleInformationEntryINI\FilePath.ini"
         Else
-            strpath = Microsoft.VisualBasic.Left(
-                          System.IO.Path.GetPathRoot(Environment.SystemDirectory),
-                          3) + "Programfiles\ZENLELIX\CCREMAINDER\IncomeReg\FilePath.ini"
+            strpath = SystemDriveRoot() + "Programfiles\ZENLELIX\CCREMAINDER\IncomeReg\FilePath.ini"
         End If
 
         ' Checked again because the fallback path may not exist either. Only the first line of the
@@ -141,11 +135,11 @@ Partial Public Class Frm_ExcelUtility
         ' The dialog is shown only when the stored ADP file is missing. In that case the mode
         ' stays "Text Files", whatever stadpADPFileWithOrWithoutValue holds.
         If Not File.Exists(strADPFile) Then
-            If enumSheettype = "TDS24Q" Then
+            If enumSheettype = "TDS27Q" Then
                 dialog.FileName = "TDS 27Q ADP"
-            ElseIf enumSheettype = "TDS26Q" Then
+            ElseIf enumSheettype = "TDS24Q" Then
                 dialog.FileName = "TDS 24Q ADP"
-            ElseIf enumSheettype = "TDS27EQ" Then
+            ElseIf enumSheettype = "TDS26Q" Then
                 dialog.FileName = "TDS 26Q ADP"
             Else
                 dialog.FileName = "Text Files"
@@ -154,6 +148,8 @@ Partial Public Class Frm_ExcelUtility
 
             If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 strADPFile = dialog.FileName
+            Else
+                Exit Sub
             End If
 
         ElseIf (CBool(stadpADPFileWithOrWithoutValue) = False) Then
