@@ -93,6 +93,7 @@ Public Class ValidateAndAdpTests
     ''' </summary>
     Private Shared Function OpenReturn(copy As String, sheet As String, cell As String, year As String) As ExcelTestVB.Frm_ExcelUtility
         Directory.CreateDirectory(Path.GetDirectoryName(copy))
+        ' ClosedXML, the spreadsheet stand-in's library, late-bound: the tests project does not reference it.
         Dim book As Object = Activator.CreateInstance(Type.GetType("ClosedXML.Excel.XLWorkbook, ClosedXML", True), AppStart.SampleWorkbook)
         book.AddWorksheet(sheet).Cell(cell).Value = year
         book.SaveAs(copy)
