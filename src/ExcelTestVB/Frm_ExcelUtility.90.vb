@@ -34,7 +34,7 @@ Partial Public Class Frm_ExcelUtility
 
             ' This takes the drive of the system directory, for example "C:\" from
             ' "C:\Windows\system32", and uses it as the root for the PRWXML lookup below.
-            Dim driverName As String = Strings.Left(System.IO.Path.GetPathRoot(Environment.SystemDirectory), 3)
+            Dim driverName As String = SystemDriveRoot()
 
             PrwReportPreview = True
 
@@ -71,6 +71,7 @@ Partial Public Class Frm_ExcelUtility
             writeErrorLog("Excel file prepared", "Report preview : " & PrwReportPreview, "Success")
 
             If globalConfirmationEmailFlag Then
+                BtnDtls = SpreadsheetControl1.Document.Worksheets("Buttons")
                 Dim vFinYear As Integer
                 If gblFinancialYear = "2017-2018" Then
                     ' BtnDtls is re-bound to the "Buttons" sheet further down. The year row
