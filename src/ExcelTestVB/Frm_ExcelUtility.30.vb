@@ -14,8 +14,7 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "INITIATE SALARY TYPE STRUCTURE"
     ''' <summary>
-    ''' Zeroes only the entry at DesignObjct. The array must already be allocated and the index
-    ''' within its bounds, or this throws.
+    ''' Zeroes only the entry at DesignObjct, after sizing the array to reach it.
     ''' </summary>
     Public Sub InitiateSalaryType()
         ReDim Preserve SalaryTypStrucrure(CInt(DesignObjct))

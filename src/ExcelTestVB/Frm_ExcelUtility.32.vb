@@ -28,7 +28,7 @@ Partial Public Class Frm_ExcelUtility
     Public Sub verifySalaryNew_2018_old()
         Dim i, j As Double
         Dim tdsAmt1, strReason, tdsRate As String
-        Dim tdsaAmt2 As Integer
+        Dim tdsaAmt2, serialNo As Integer
         Dim totalSalaryPaid, totalAnotherSalaryPaid As Double
 
         tdsAmt1 = ""

@@ -18,6 +18,7 @@ Namespace ExcelTestVB
             Dim new_str As Integer = 0
             Dim deductRate As Double = 0
             Dim AggregRate As Double = 0
+            Dim Year As Integer = 0
             totCount = 0
             count_Log = 0
 

@@ -28,3 +28,10 @@ Namespace A.SalaryDefinitions
         Public IncentiveCalc As Double
     End Structure
 End Namespace
+
+Namespace SalaryModule
+
+    ''' <summary>An entry of verifySalaryNew_2018_old's salary type list (typeOfSalaryList), which it only sizes.</summary>
+    Public NotInheritable Class SalaryTypeInfo
+    End Class
+End Namespace
