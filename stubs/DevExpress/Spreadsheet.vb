@@ -382,6 +382,8 @@ Namespace DevExpress.Spreadsheet
 
         Public Function GetReferenceA1() As String
             If XLRange Is Nothing Then Return ""
+            ' A single cell is named alone ("A3"), as the spreadsheet names it.
+            If XLRange.RangeAddress.FirstAddress.Equals(XLRange.RangeAddress.LastAddress) Then Return XLRange.RangeAddress.FirstAddress.ToStringRelative()
             Return XLRange.RangeAddress.ToStringRelative()
         End Function
 
