@@ -74,8 +74,7 @@ Partial Public Class Frm_ExcelUtility
                 BtnDtls = SpreadsheetControl1.Document.Worksheets("Buttons")
                 Dim vFinYear As Integer
                 If gblFinancialYear = "2017-2018" Then
-                    ' BtnDtls is re-bound to the "Buttons" sheet further down. The year row
-                    ' depends on the layout: index 30, 29 or 28. Val of the first four characters
+                    ' The year row depends on the layout: index 30, 29 or 28. Val of the first four characters
                     ' turns "2021-22" into 2021. Text that is not numeric gives 0, which skips
                     ' both of the 2020+ branches.
                     vFinYear = CInt(Val(Strings.Left(BtnDtls.Cells(30, 1).DisplayText.ToString(), 4)))

@@ -194,8 +194,7 @@ Partial Public Class Frm_ExcelUtility
         VerifyDeducteeRows()
     End Sub
 
-    ' The deductee sheet's columns the checks read: section, payment date, amount paid, tax.
-    Private Const colDeducteeSection As Integer = 3
+    ' The deductee sheet's columns the checks read: payment date, amount paid, tax.
     Private Const colDeducteeDate As Integer = 7
     Private Const colDeducteeAmount As Integer = 8
     Private Const colDeducteeTax As Integer = 9
@@ -215,7 +214,6 @@ Partial Public Class Frm_ExcelUtility
 
     Private Sub VerifyDeducteeRows()
         For Each r In DeducteeRows()
-            ValidateSectionCode(r, colDeducteeSection)
             CheckAmount(r, colDeducteeAmount)
             CheckAmount(r, colDeducteeTax)
         Next

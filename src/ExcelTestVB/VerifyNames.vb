@@ -18,14 +18,6 @@ End Class
 
 Public NotInheritable Class TextCleaner
     Public Shared Function Clean(ByVal value As Object) As String
-        Return CleanText(value)
+        Return ExcelTestVB.Frm_ExcelUtility.CleanText(value)
     End Function
 End Class
-
-Public Module TextCleaning
-    ''' <summary>A cell's text without its control characters and surrounding spaces.</summary>
-    Public Function CleanText(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return ""
-        Return New String(CStr(value).Where(Function(ch) Not Char.IsControl(ch)).ToArray()).Trim()
-    End Function
-End Module
