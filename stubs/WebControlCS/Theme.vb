@@ -7,6 +7,13 @@ Namespace WebControlCS
 
     Public Module ThemeSettings
         Public ThemeName As Integer = ThemeType.Default
+
+        ''' <summary>The program's theme: the one ThemeName sets.</summary>
+        Public ReadOnly Property AppTheme As ThemeType
+            Get
+                Return CType(ThemeName, ThemeType)
+            End Get
+        End Property
     End Module
 
     Public Class Theme
