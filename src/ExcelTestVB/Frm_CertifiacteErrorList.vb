@@ -44,8 +44,8 @@ Public Class Frm_CertifiacteErrorList
                 ' Concatenating with "" turns a DBNull into a string before CDbl. Two decimals,
                 ' leading zero, no parentheses, no grouping: 1234.5 shows as 1234.50.
                 itm.SubItems.Add(FormatNumber(CDbl("" & Arylist(CNT)(4)), 2, TriState.True, TriState.False, TriState.False))
-                ' Four decimals with the same flags: 3 shows as 3.0000.
-                itm.SubItems.Add(FormatNumber(CDbl("" & Arylist(CNT)(5)), 4, TriState.True, TriState.False, TriState.False))
+                ' Element 5 is the section (e.g. 194C), shown as it is.
+                itm.SubItems.Add(Arylist(CNT)(5))
                 itm.SubItems.Add(Arylist(CNT)(6))
                 itm.SubItems.Add(Arylist(CNT)(7))
             Next
