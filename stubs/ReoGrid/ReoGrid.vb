@@ -89,8 +89,8 @@ Namespace unvell.ReoGrid
             Worksheets.Add(New Worksheet("Sheet1"))
         End Sub
 
-        Public Function NewWorksheet(Optional name As String = Nothing) As Worksheet
-            Dim sheet As New Worksheet(If(name, "Sheet" & (Worksheets.Count + 1)))
+        Public Function NewWorksheet() As Worksheet
+            Dim sheet As New Worksheet("Sheet" & (Worksheets.Count + 1))
             Worksheets.Add(sheet)
             Return sheet
         End Function
