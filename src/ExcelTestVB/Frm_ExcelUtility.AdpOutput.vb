@@ -64,9 +64,5 @@ Partial Public Class Frm_ExcelUtility
         Return Parameters_Sheet.Cells(31, 1).DisplayText
     End Function
 
-    Private Sub LogData(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
-        LogFile.ShowLog(message, source, detail)
-    End Sub
-
 End Class
 End Namespace

@@ -60,6 +60,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 
     Private Sub ShowWaitFormClose()
+        CloseWaitForm()
     End Sub
 
     Private Sub MsgBoxSP(ByVal message As Object, ByVal title As String)

@@ -27,7 +27,7 @@ Public NotInheritable Class db
 
     Public Shared ReadOnly Property ConnectionString As String
         Get
-            Return Configuration.ConfigurationManager.ConnectionStrings("LocalDatabase").ConnectionString
+            Return My.Settings.LedgerConnectionString
         End Get
     End Property
 
