@@ -125,5 +125,53 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
+#Region "Pieces 91-99: sheet-to-table loaders"
+
+    ''' <summary>The challan collection table the challan sheet is read into (piece 99).</summary>
+    Private ResChalanCltSheet As DataTable
+
+    ''' <summary>A hidden string of the XBRL import, by table and id: it hands on to the one look-up with the id.</summary>
+    Private Function AssignValue_Internal(ByVal table As Integer, ByVal id As Integer) As String
+        Return StringDecoder.GetString(id)
+    End Function
+
+    ''' <summary>A hidden string keyed by text: it hands on to the one look-up.</summary>
+    Private Function AssignValue_Maintained(ByVal key As String) As String
+        Return StringDecoder.GetString(key)
+    End Function
+
+    ''' <summary>Logs a message (or an exception) of the loaders.</summary>
+    Private Sub Error_Msg(ByVal message As Object, ByVal source As Object, ByVal procedure As Object)
+        WriteErrorLog(message, source, procedure)
+    End Sub
+
+    Private Sub WriteLog(ByVal message As Object, Optional ByVal source As Object = "", Optional ByVal procedure As Object = "")
+        LogFile.ShowLog(message, source, procedure)
+    End Sub
+
+    ''' <summary>The form has no progress bar: the wait cursor shows that a load is running.</summary>
+    Private Sub prgbar_Open()
+        Me.Cursor = Cursors.WaitCursor
+    End Sub
+
+    Private Sub prgbar_Close()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>The load's last status line; the form shows no status, so it is only kept.</summary>
+    Private strStatusLine As String = ""
+
+    Private Sub status_mast_update(ByVal text As String)
+        strStatusLine = text
+    End Sub
+
+    ''' <summary>The text with only its letters and spaces.</summary>
+    Private Function cls_ConvertToAlphabateXBRL(ByVal text As String) As String
+        If text Is Nothing Then Return ""
+        Return New String(text.Where(Function(ch) Char.IsLetter(ch) OrElse ch = " "c).ToArray())
+    End Function
+
+#End Region
+
 End Class
 End Namespace

@@ -212,3 +212,240 @@ Partial Public NotInheritable Class GlobalVariables
     End Property
 End Class
 End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The column names of the employee table (piece 96), each named by its own name.</summary>
+Partial Public NotInheritable Class clsExcel
+    Public Const UTILITY_Total1From As String = "UTILITY_Total1From"
+    Public Const UTILITY_Total1In As String = "UTILITY_Total1In"
+    Public Const UTILITY_Total1Out As String = "UTILITY_Total1Out"
+    Public Const UTILITY_Total1To As String = "UTILITY_Total1To"
+    Public Const UTILITY_Total2From As String = "UTILITY_Total2From"
+    Public Const UTILITY_Total2In As String = "UTILITY_Total2In"
+    Public Const UTILITY_Total2Out As String = "UTILITY_Total2Out"
+    Public Const UTILITY_Total2To As String = "UTILITY_Total2To"
+    Public Const UTILITY_Total_On_In1 As String = "UTILITY_Total_On_In1"
+    Public Const UTILITY_Total_On_In2 As String = "UTILITY_Total_On_In2"
+    Public Const Utility_Interest_Related_To_Deabored As String = "Utility_Interest_Related_To_Deabored"
+
+    Partial Public NotInheritable Class clsExcelConstants
+        Public Const ENCRYPTED_EMPLOYEE_REFERENCE_NO As String = "ENCRYPTED_EMPLOYEE_REFERENCE_NO"
+        Public Const ENCRYPTED_IDENTIFICATION_NUMBER As String = "ENCRYPTED_IDENTIFICATION_NUMBER"
+        Public Const UTILITY_Amount_Of_Interest_Given As String = "UTILITY_Amount_Of_Interest_Given"
+        Public Const UTILITY_Amount_Of_Refund_Issued1 As String = "UTILITY_Amount_Of_Refund_Issued1"
+        Public Const UTILITY_Amount_Of_Refund_Issued3 As String = "UTILITY_Amount_Of_Refund_Issued3"
+        Public Const UTILITY_Amount_Of_Tds_Deposited1 As String = "UTILITY_Amount_Of_Tds_Deposited1"
+        Public Const UTILITY_Amount_Of_Tds_Deposited2 As String = "UTILITY_Amount_Of_Tds_Deposited2"
+        Public Const UTILITY_Amount_Of_Tds_Deposited3 As String = "UTILITY_Amount_Of_Tds_Deposited3"
+        Public Const UTILITY_Ceritificate_No As String = "UTILITY_Ceritificate_No"
+        Public Const UTILITY_Ceritificate_No_Series As String = "UTILITY_Ceritificate_No_Series"
+        Public Const UTILITY_Ceritificate_Option As String = "UTILITY_Ceritificate_Option"
+        Public Const UTILITY_Certificate_Issue_Date As String = "UTILITY_Certificate_Issue_Date"
+        Public Const UTILITY_Certificate_No1 As String = "UTILITY_Certificate_No1"
+        Public Const UTILITY_Certificate_No2 As String = "UTILITY_Certificate_No2"
+        Public Const UTILITY_Certificate_No3 As String = "UTILITY_Certificate_No3"
+        Public Const UTILITY_Certificate_Number As String = "UTILITY_Certificate_Number"
+        Public Const UTILITY_Date_Of_Issue_Of_ITR1_Letter As String = "UTILITY_Date_Of_Issue_Of_ITR1_Letter"
+        Public Const UTILITY_Date_Of_Tds_Deposited1 As String = "UTILITY_Date_Of_Tds_Deposited1"
+        Public Const UTILITY_Date_Of_Tds_Deposited2 As String = "UTILITY_Date_Of_Tds_Deposited2"
+        Public Const UTILITY_Date_Of_Tds_Deposited3 As String = "UTILITY_Date_Of_Tds_Deposited3"
+        Public Const UTILITY_Deduction_Of_Tax_Education_Cess As String = "UTILITY_Deduction_Of_Tax_Education_Cess"
+        Public Const UTILITY_Deduction_Of_Tax_Interest As String = "UTILITY_Deduction_Of_Tax_Interest"
+        Public Const UTILITY_Deduction_Of_Tax_Other_Amount As String = "UTILITY_Deduction_Of_Tax_Other_Amount"
+        Public Const UTILITY_Deduction_Of_Tax_Total_Tax_Deposited As String = "UTILITY_Deduction_Of_Tax_Total_Tax_Deposited"
+        Public Const UTILITY_Dividend_Amount As String = "UTILITY_Dividend_Amount"
+        Public Const UTILITY_Edu_Cess1 As String = "UTILITY_Edu_Cess1"
+        Public Const UTILITY_Edu_Cess2 As String = "UTILITY_Edu_Cess2"
+        Public Const UTILITY_Edu_Cess3 As String = "UTILITY_Edu_Cess3"
+        Public Const UTILITY_Email_Address As String = "UTILITY_Email_Address"
+        Public Const UTILITY_Employee_First_Name As String = "UTILITY_Employee_First_Name"
+        Public Const UTILITY_Employee_Last_Name As String = "UTILITY_Employee_Last_Name"
+        Public Const UTILITY_Employee_Middle_Name As String = "UTILITY_Employee_Middle_Name"
+        Public Const UTILITY_Employee_Residential_Status As String = "UTILITY_Employee_Residential_Status"
+        Public Const UTILITY_Employer_Category As String = "UTILITY_Employer_Category"
+        Public Const UTILITY_Father_First_Name As String = "UTILITY_Father_First_Name"
+        Public Const UTILITY_Father_Last_Name As String = "UTILITY_Father_Last_Name"
+        Public Const UTILITY_Father_Middle_Name As String = "UTILITY_Father_Middle_Name"
+        Public Const UTILITY_Form_Type As String = "UTILITY_Form_Type"
+        Public Const UTILITY_ITR1_Letter_Number As String = "UTILITY_ITR1_Letter_Number"
+        Public Const UTILITY_Is_Senior_Citizen As String = "UTILITY_Is_Senior_Citizen"
+        Public Const UTILITY_Key_No As String = "UTILITY_Key_No"
+        Public Const UTILITY_Main_Scheme As String = "UTILITY_Main_Scheme"
+        Public Const UTILITY_Month_Deducted1 As String = "UTILITY_Month_Deducted1"
+        Public Const UTILITY_Month_Deducted2 As String = "UTILITY_Month_Deducted2"
+        Public Const UTILITY_Month_Deducted3 As String = "UTILITY_Month_Deducted3"
+        Public Const UTILITY_Other_Amount As String = "UTILITY_Other_Amount"
+        Public Const UTILITY_POSB_Account_no As String = "UTILITY_POSB_Account_no"
+        Public Const UTILITY_Reference_No As String = "UTILITY_Reference_No"
+        Public Const UTILITY_Section80GRAdjusted1 As String = "UTILITY_Section80GRAdjusted1"
+        Public Const UTILITY_Surcharge1 As String = "UTILITY_Surcharge1"
+        Public Const UTILITY_Surcharge2 As String = "UTILITY_Surcharge2"
+        Public Const UTILITY_Surcharge3 As String = "UTILITY_Surcharge3"
+        Public Const UTILITY_Taxable_Employee As String = "UTILITY_Taxable_Employee"
+        Public Const UTILITY_Total_Interest_Deducted_On_Loan As String = "UTILITY_Total_Interest_Deducted_On_Loan"
+        Public Const UTILITY_Total_Interest_Paid_On_Loan_By_Bank As String = "UTILITY_Total_Interest_Paid_On_Loan_By_Bank"
+        Public Const UTILITY_Total_Interest_Paid_Or_Deducted As String = "UTILITY_Total_Interest_Paid_Or_Deducted"
+        Public Const UTILITY_Total_Other_Deduction As String = "UTILITY_Total_Other_Deduction"
+        Public Const Utility_80GRAdjusted2 As String = "Utility_80GRAdjusted2"
+        Public Const Utility_80GRAdjusted3 As String = "Utility_80GRAdjusted3"
+        Public Const Utility_Balance_Payment_Employer As String = "Utility_Balance_Payment_Employer"
+        Public Const Utility_Book_Entry_Date As String = "Utility_Book_Entry_Date"
+        Public Const Utility_Book_Entry_Date_TDS As String = "Utility_Book_Entry_Date_TDS"
+        Public Const Utility_Book_Serial_No As String = "Utility_Book_Serial_No"
+        Public Const Utility_Book_Serial_No_TDS As String = "Utility_Book_Serial_No_TDS"
+        Public Const Utility_Branch_Name As String = "Utility_Branch_Name"
+        Public Const Utility_Bsr_Code As String = "Utility_Bsr_Code"
+        Public Const Utility_Challan_Date As String = "Utility_Challan_Date"
+        Public Const Utility_Challan_No As String = "Utility_Challan_No"
+        Public Const Utility_Cheque_Dd_Date As String = "Utility_Cheque_Dd_Date"
+        Public Const Utility_Cheque_Dd_No As String = "Utility_Cheque_Dd_No"
+        Public Const Utility_Deductor_Email_Address As String = "Utility_Deductor_Email_Address"
+        Public Const Utility_Employer_City As String = "Utility_Employer_City"
+        Public Const Utility_First_Name As String = "Utility_First_Name"
+        Public Const Utility_Gp_Wp1 As String = "Utility_Gp_Wp1"
+        Public Const Utility_Gp_Wp2 As String = "Utility_Gp_Wp2"
+        Public Const Utility_Gp_Wp3 As String = "Utility_Gp_Wp3"
+        Public Const Utility_Interest1 As String = "Utility_Interest1"
+        Public Const Utility_Last_Name As String = "Utility_Last_Name"
+        Public Const Utility_Middle_Name As String = "Utility_Middle_Name"
+        Public Const Utility_Remarks As String = "Utility_Remarks"
+        Public Const Utility_Total_On_In1 As String = "Utility_Total_On_In1"
+        Public Const Utility_Total_On_In2 As String = "Utility_Total_On_In2"
+        Public Const Utility_Total_Tax_Deposit_Amount_Govt As String = "Utility_Total_Tax_Deposit_Amount_Govt"
+        Public Const Utility_Voucher_No_TDS As String = "Utility_Voucher_No_TDS"
+        Public Const Utility_Voucher_Serial_No As String = "Utility_Voucher_Serial_No"
+    End Class
+End Class
+
+''' <summary>The column names of the asset grid table (piece 97), each named by its own name.</summary>
+Partial Public NotInheritable Class AppSetting
+    Public Const GLCOL_DrorCr As String = "GLCOL_DrorCr"
+    Public Const GL_Col_AcquisitionCost As String = "GL_Col_AcquisitionCost"
+    Public Const GL_Col_AdditionAmt As String = "GL_Col_AdditionAmt"
+    Public Const GL_Col_AdditiondeletionDate As String = "GL_Col_AdditiondeletionDate"
+    Public Const GL_Col_AnnexureEntryType As String = "GL_Col_AnnexureEntryType"
+    Public Const GL_Col_AnnexureItNo As String = "GL_Col_AnnexureItNo"
+    Public Const GL_Col_AnnexureRes2_6 As String = "GL_Col_AnnexureRes2_6"
+    Public Const GL_Col_AnnexureSNo As String = "GL_Col_AnnexureSNo"
+    Public Const GL_Col_AnnexureTaxIndctr As String = "GL_Col_AnnexureTaxIndctr"
+    Public Const GL_Col_AnnexureTypeFlag As String = "GL_Col_AnnexureTypeFlag"
+    Public Const GL_Col_AssetOtherIncome As String = "GL_Col_AssetOtherIncome"
+    Public Const GL_Col_AssetRAddition As String = "GL_Col_AssetRAddition"
+    Public Const GL_Col_AssetRAmortization As String = "GL_Col_AssetRAmortization"
+    Public Const GL_Col_AssetRAsOnPreYr As String = "GL_Col_AssetRAsOnPreYr"
+    Public Const GL_Col_AssetRTotalBalance As String = "GL_Col_AssetRTotalBalance"
+    Public Const GL_Col_CeilingLimit As String = "GL_Col_CeilingLimit"
+    Public Const GL_Col_CmpAddition As String = "GL_Col_CmpAddition"
+    Public Const GL_Col_CmpAmortization As String = "GL_Col_CmpAmortization"
+    Public Const GL_Col_CmpAsopreYr As String = "GL_Col_CmpAsopreYr"
+    Public Const GL_Col_CmpCurrentYrDeprAmt As String = "GL_Col_CmpCurrentYrDeprAmt"
+    Public Const GL_Col_CmpDeletion As String = "GL_Col_CmpDeletion"
+    Public Const GL_Col_CmpDeprRate As String = "GL_Col_CmpDeprRate"
+    Public Const GL_Col_CmpDeprUpto As String = "GL_Col_CmpDeprUpto"
+    Public Const GL_Col_CmpImpairment As String = "GL_Col_CmpImpairment"
+    Public Const GL_Col_CmpTotalBalance As String = "GL_Col_CmpTotalBalance"
+    Public Const GL_Col_CmpntAcquisitionCost As String = "GL_Col_CmpntAcquisitionCost"
+    Public Const GL_Col_CmpntOpeningCarryingAmt As String = "GL_Col_CmpntOpeningCarryingAmt"
+    Public Const GL_Col_DeletionCarryingAmt As String = "GL_Col_DeletionCarryingAmt"
+    Public Const GL_Col_DeprRate As String = "GL_Col_DeprRate"
+    Public Const GL_Col_DepreciationRate As String = "GL_Col_DepreciationRate"
+    Public Const GL_Col_ExpeAmtQ1 As String = "GL_Col_ExpeAmtQ1"
+    Public Const GL_Col_ExpeAmtQ2 As String = "GL_Col_ExpeAmtQ2"
+    Public Const GL_Col_ExpeAmtQ3 As String = "GL_Col_ExpeAmtQ3"
+    Public Const GL_Col_ExpeAmtQ4 As String = "GL_Col_ExpeAmtQ4"
+    Public Const GL_Col_Flexi As String = "GL_Col_Flexi"
+    Public Const GL_Col_FlexiHelp As String = "GL_Col_FlexiHelp"
+    Public Const GL_Col_ImpairivesAmt As String = "GL_Col_ImpairivesAmt"
+    Public Const GL_Col_InitialOpeningMA501 As String = "GL_Col_InitialOpeningMA501"
+    Public Const GL_Col_InitialUnitMA001 As String = "GL_Col_InitialUnitMA001"
+    Public Const GL_Col_InitialUnitMA002 As String = "GL_Col_InitialUnitMA002"
+    Public Const GL_Col_InitialUnitMA105 As String = "GL_Col_InitialUnitMA105"
+    Public Const GL_Col_InitialUnitMA501 As String = "GL_Col_InitialUnitMA501"
+    Public Const GL_Col_LowValueAsset As String = "GL_Col_LowValueAsset"
+    Public Const GL_Col_MA551asset As String = "GL_Col_MA551asset"
+    Public Const GL_Col_ManualMnthToBeConsidered As String = "GL_Col_ManualMnthToBeConsidered"
+    Public Const GL_Col_NetYr1 As String = "GL_Col_NetYr1"
+    Public Const GL_Col_NetYr2 As String = "GL_Col_NetYr2"
+    Public Const GL_Col_OpeningAmt As String = "GL_Col_OpeningAmt"
+    Public Const GL_Col_PAstRDeprRate As String = "GL_Col_PAstRDeprRate"
+    Public Const GL_Col_ReassessPrevDepre As String = "GL_Col_ReassessPrevDepre"
+    Public Const GL_Col_RecAmtQ1 As String = "GL_Col_RecAmtQ1"
+    Public Const GL_Col_RecAmtQ2 As String = "GL_Col_RecAmtQ2"
+    Public Const GL_Col_RecAmtQ3 As String = "GL_Col_RecAmtQ3"
+    Public Const GL_Col_RecAmtQ4 As String = "GL_Col_RecAmtQ4"
+    Public Const GL_Col_ReferenceSubPlanCodeName As String = "GL_Col_ReferenceSubPlanCodeName"
+    Public Const GL_Col_ScrapValuerate As String = "GL_Col_ScrapValuerate"
+    Public Const GL_Col_TAXDepreciationRate As String = "GL_Col_TAXDepreciationRate"
+    Public Const GL_Col_TotQTRAmt As String = "GL_Col_TotQTRAmt"
+    Public Const GL__Col_DHeadSno As String = "GL__Col_DHeadSno"
+    Public Const GL_col_AssetRDeletion As String = "GL_col_AssetRDeletion"
+    Public Const GlCol_RefIdOnly As String = "GlCol_RefIdOnly"
+    Public Const Gl_Col_FlagNo As String = "Gl_Col_FlagNo"
+    Public Const Gl_Col_MA501Asset As String = "Gl_Col_MA501Asset"
+    Public Const Gl_Col_ReferenceOption As String = "Gl_Col_ReferenceOption"
+    Public Const Gl_col_AsOnPreYr As String = "Gl_col_AsOnPreYr"
+    Public Const Gl_col_nature As String = "Gl_col_nature"
+    Public Const GridColIndex As String = "GridColIndex"
+    Public Const GridDetRowIndex As String = "GridDetRowIndex"
+    Public Const glCol_AccumulatedDeprArbitary As String = "glCol_AccumulatedDeprArbitary"
+    Public Const glCol_RefID As String = "glCol_RefID"
+    Public Const glCol_Tag As String = "glCol_Tag"
+End Class
+
+''' <summary>The sheets the director XBRL import reads (piece 91).</summary>
+Partial Public NotInheritable Class objCommon
+    ''' <summary>The parameters sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property Sheet_Name As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return CommonClass.wb16BABACE.Worksheets(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(26429))
+        End Get
+    End Property
+
+    ''' <summary>The director sheet being imported.</summary>
+    Public Shared Sheet_Name_xbrl As DevExpress.Spreadsheet.Worksheet
+    ''' <summary>The year code of the import: the first four characters of the financial year cell.</summary>
+    Public Shared BoneCode_XBRL As String = ""
+End Class
+
+End Namespace
+
+Namespace ExcelTestVB.Common
+''' <summary>The ledger import's workbook, sheet and table (piece 94 imports these by name).</summary>
+Partial Public NotInheritable Class GlobalModule
+    Public Shared CurrentWorkbook As DevExpress.Spreadsheet.IWorkbook
+    Public Shared CurrentWorksheet As DevExpress.Spreadsheet.Worksheet
+    ''' <summary>The ledger rows read from the sheet.</summary>
+    Public Shared LedgerTable As New DataTable
+    Public Shared ImportedRowCount As Integer
+    Public Shared ProgressValue As Integer
+
+    ''' <summary>The parameters sheet of the open workbook (it holds the financial year).</summary>
+    Public Shared ReadOnly Property InfoWorksheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    ''' <summary>Makes LedgerTable anew with the columns the ledger import fills.</summary>
+    Public Shared Sub PrepareImport()
+        LedgerTable = New DataTable
+        For Each key As Integer In {
+            66667, 59920, 59933, 59946, 59961, 59984, 60016, 62424, 62481, 62532, 70714, 70797,
+            60474, 60027, 62611, 62658, 62727, 62776, 62839, 62894, 62935, 60106, 60050, 60077,
+            60159, 62121, 62166, 61954, 60242, 63047, 62331, 63101, 62358, 63160, 62389, 63233,
+            63312, 64382, 64432, 63349, 63381, 63423, 63455, 63497, 63556, 63529, 64467, 64538,
+            64507, 64132, 64249, 64196, 62227, 62003, 60321, 62040, 23944, 60340, 60349, 60370,
+            41958, 60517, 62278, 60428, 60556, 60603, 60670, 60705, 60732, 60761, 60788, 60817,
+            60844, 60873, 60900, 60929, 60990, 61021, 61044, 61069, 61092, 61117, 61140, 61165,
+            61188, 61213, 61290, 61337, 61382, 61423, 61472, 61503, 61564, 61849}
+            Dim name As String = StringDecoder.GetString(key)
+            If Not LedgerTable.Columns.Contains(name) Then LedgerTable.Columns.Add(name, GetType(Object))
+        Next
+    End Sub
+
+    ''' <summary>Puts the import's progress back to its start.</summary>
+    Public Shared Sub ResetStatus()
+        ProgressValue = 0
+    End Sub
+End Class
+End Namespace
