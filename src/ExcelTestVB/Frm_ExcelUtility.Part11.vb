@@ -173,5 +173,488 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
+#Region "Pieces 60-67: challan, deductee and batch lines"
+
+    ''' <summary>The financial year being worked on, as a number.</summary>
+    Private ReadOnly Property FinancialYr As Double
+        Get
+            Return Val(financialYear)
+        End Get
+    End Property
+
+    ' The columns of a challan row (piece 60), each named by its own name.
+    Private Const Fld_ChlnAmt As String = "ChlnAmt"
+    Private Const Fld_ChlnAmt2 As String = "ChlnAmt2"
+    Private Const Fld_ChlnAmt3 As String = "ChlnAmt3"
+    Private Const Fld_ChlnBsrCode1 As String = "ChlnBsrCode1"
+    Private Const Fld_ChlnBsrCode10 As String = "ChlnBsrCode10"
+    Private Const Fld_ChlnBsrCode2 As String = "ChlnBsrCode2"
+    Private Const Fld_ChlnBsrCode3 As String = "ChlnBsrCode3"
+    Private Const Fld_ChlnBsrCode4 As String = "ChlnBsrCode4"
+    Private Const Fld_ChlnBsrCode5 As String = "ChlnBsrCode5"
+    Private Const Fld_ChlnBsrCode6 As String = "ChlnBsrCode6"
+    Private Const Fld_ChlnBsrCode7 As String = "ChlnBsrCode7"
+    Private Const Fld_ChlnBsrCode8 As String = "ChlnBsrCode8"
+    Private Const Fld_ChlnBsrCode9 As String = "ChlnBsrCode9"
+    Private Const Fld_ChlnNo1 As String = "ChlnNo1"
+    Private Const Fld_ChlnNo2 As String = "ChlnNo2"
+    Private Const Fld_ChlnNo3 As String = "ChlnNo3"
+    Private Const Fld_TalnoNo As String = "TalnoNo"
+    Private Const Fld_TaxAmt1 As String = "TaxAmt1"
+    Private Const Fld_TaxAmt10 As String = "TaxAmt10"
+    Private Const Fld_TaxAmt11 As String = "TaxAmt11"
+    Private Const Fld_TaxAmt12 As String = "TaxAmt12"
+    Private Const Fld_TaxAmt13 As String = "TaxAmt13"
+    Private Const Fld_TaxAmt14 As String = "TaxAmt14"
+    Private Const Fld_TaxAmt15 As String = "TaxAmt15"
+    Private Const Fld_TaxAmt2 As String = "TaxAmt2"
+    Private Const Fld_TaxAmt3 As String = "TaxAmt3"
+    Private Const Fld_TaxAmt4 As String = "TaxAmt4"
+    Private Const Fld_TaxAmt5 As String = "TaxAmt5"
+    Private Const Fld_TaxAmt6 As String = "TaxAmt6"
+    Private Const Fld_TaxAmt7 As String = "TaxAmt7"
+    Private Const Fld_TaxAmt8 As String = "TaxAmt8"
+    Private Const Fld_TaxAmt9 As String = "TaxAmt9"
+
+    ''' <summary>The field separator of the deductee lines (piece 62).</summary>
+    Private ReadOnly Property rowDevider As String
+        Get
+            Return FieldSeparator()
+        End Get
+    End Property
+
+    ' The fields of the summary line, and the two values the other-section blocks take.
+    Private strTopField1 As String = ""
+    Private strTopField2 As String = ""
+    Private strTopField3 As String = ""
+    Private strTopField4 As String = ""
+    Private strTopField5 As String = ""
+    Private strOtherParam1 As String = ""
+    Private strOtherParam2 As String = ""
+    ''' <summary>The deductees of a section, one per first-dimension entry.</summary>
+    Private arrDeductee(,) As String = New String(-1, -1) {}
+
+    ''' <summary>The blocks of the other return types; their layout is in no file, so they are empty.</summary>
+    Private Function BuildOtherSectionA(ByVal recordType As Integer, ByVal text As String, ByVal lineNo As Integer, ByVal sectionNo As String, ByVal param1 As String, ByVal param2 As String) As String
+        Return ""
+    End Function
+
+    Private Function BuildOtherSectionB(ByVal recordType As Integer, ByVal text As String, ByVal lineNo As Integer, ByVal sectionNo As String, ByVal param1 As String, ByVal param2 As String) As String
+        Return ""
+    End Function
+
+    Private Function BuildOtherSectionC(ByVal recordType As Integer, ByVal text As String, ByVal lineNo As Integer, ByVal sectionNo As String, ByVal param1 As String, ByVal param2 As String) As String
+        Return ""
+    End Function
+
+    ''' <summary>The date in the text, or the text itself when it is no date.</summary>
+    Private Function getDateValue(ByVal value As Object) As Object
+        If IsDate(value) Then Return CDate(value)
+        Return value
+    End Function
+
+    ''' <summary>The section code of a section (the code table of piece 87).</summary>
+    Private Function getSectionCode(ByVal section As Object) As String
+        Return getSectionCodeFY2013(CStr(section))
+    End Function
+
+    Private Function getSectionNo(ByVal section As Object) As String
+        Return getSectionCodeFY2013(CStr(section))
+    End Function
+
+    ''' <summary>The section as it is named in the sheet, trimmed.</summary>
+    Private Function getSectionName(ByVal section As Object) As String
+        Return Trim(CStr(section))
+    End Function
+
+    ''' <summary>The text padded on the left with zeros to the given length; longer text is left as it is.</summary>
+    Private Function PreAddZero(ByVal text As Object, ByVal length As Integer) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        Return value.PadLeft(length, "0"c)
+    End Function
+
+    ''' <summary>The field separator of the refund lines (piece 64).</summary>
+    Private ReadOnly Property BlankString As String
+        Get
+            Return FieldSeparator()
+        End Get
+    End Property
+
+    ''' <summary>The date pattern of the refund lines.</summary>
+    Private Const FormatPattern As String = "dd/MM/yyyy"
+
+    Private prcAddNextLine22 As String = ""
+    Private prcAddNextLine23 As String = ""
+    Private prcAddNextLine24 As String = ""
+    Private prcAddNextLine25 As String = ""
+    Private prcAddNextLine26 As String = ""
+
+    ''' <summary>The deductee and challan rows of the refund lines.</summary>
+    Private ccdd() As RefundLine = {}
+
+    Private Function getDeptDateRefund(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    ''' <summary>The department's date as a date, or the text as it is when it is no date.</summary>
+    Private Function getSerialNumForDA(ByVal value As Object) As Object
+        Return getDateValue(value)
+    End Function
+
+    ''' <summary>The text without control characters, trimmed.</summary>
+    Private Function cleanString(ByVal text As Object) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        Return Trim(New String(value.Where(Function(ch) Not Char.IsControl(ch)).ToArray()))
+    End Function
+
+    ' The challan the nil-challan batch header is made for (piece 67); nothing sets them yet.
+    Private Challanpurpose As Boolean
+    Private challanYear As Double
+    Private challanPAN As String = ""
+    Private challanEmployerPAN As String = ""
+    Private challanPaymentMode As String = ""
+    Private challanMajorHead As String = ""
+    Private TotalArrrearandCurrentTaxAmount As Double
+    ''' <summary>The serial of the batch files made in this run.</summary>
+    Private sCREATIONofBatchFileSNo As Double
+
+    Private Function CalcTotalArrearandCurrentTaxAmount() As Double
+        Return TotalArrrearandCurrentTaxAmount
+    End Function
+
+    ''' <summary>The challan's deposit: its arrear and current tax.</summary>
+    Private Function TotalChallanDepositAmount() As Double
+        Return TotalArrrearandCurrentTaxAmount
+    End Function
+
+    ''' <summary>The count of gross incomes of the C4 line; no file keeps one, so none.</summary>
+    Private Function CountofGrossIncomeForC4() As Double
+        Return 0
+    End Function
+
+    ''' <summary>The account type as the challan sheet writes it.</summary>
+    Private Function GetAccountType(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    ''' <summary>The amount in the text: grouping commas dropped, Val of the rest.</summary>
+    Private Function ConvertToAmount(ByVal text As Object) As Double
+        Return Val(Replace(If(text Is Nothing OrElse IsDBNull(text), "", CStr(text)), ",", ""))
+    End Function
+
+    Private Function FormatAmount(ByVal amount As Object, ByVal decimals As Integer) As String
+        Return FormatNumber(Val(amount), decimals, TriState.True, TriState.False, TriState.False)
+    End Function
+
+#End Region
+
+#Region "Pieces 52-54, 63: annexure and deductee record writers"
+
+    ''' <summary>The bill rows the annexure records are made from (piece 52).</summary>
+    Private dtb_pbillexcel As New DataTable
+    ''' <summary>The deductee rows of the 26Q records (pieces 54, 75).</summary>
+    Private dtExcelData As New DataTable
+    ''' <summary>The serial the last detail writer reached (pieces 52, 76).</summary>
+    Private LastSrNo As Double
+    ''' <summary>The line number the last 26Q writer reached (piece 54).</summary>
+    Private gCounter As Double
+
+    ''' <summary>The text files the records are written to. Nothing opens them yet, so they write nowhere.</summary>
+    Private FileWriter As IO.TextWriter = IO.TextWriter.Null
+    Private objWriter As IO.TextWriter = IO.TextWriter.Null
+
+    Private Sub CloseFile()
+        FileWriter.Close()
+        FileWriter = IO.TextWriter.Null
+    End Sub
+
+    Private Sub CloseWriter()
+        objWriter.Close()
+        objWriter = IO.TextWriter.Null
+    End Sub
+
+    Private Sub WriteToFile(ByVal text As String)
+        LogFile.ShowLog(text, Me.Name, "")
+    End Sub
+
+    Private Sub PrintLog(ByVal text As String)
+        LogFile.ShowLog(text, Me.Name, "")
+    End Sub
+
+    Private Sub ErrorLog(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    Private Sub writeToErrorLogFile_VB(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>The text cut or padded with spaces on the right to the given length.</summary>
+    Private Function SetLength(ByVal text As Object, ByVal length As Integer) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        If value.Length > length Then Return value.Substring(0, length)
+        Return value.PadRight(length)
+    End Function
+
+    Private Function FixLength(ByVal text As Object, ByVal length As Integer) As String
+        Return SetLength(text, length)
+    End Function
+
+    ''' <summary>The text with each run of white space made one space.</summary>
+    Private Function SpaceReplace(ByVal text As Object) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        Return Text.RegularExpressions.Regex.Replace(value, "\s+", " ")
+    End Function
+
+    ''' <summary>The row's value of the annexure record; the row names no such column, so it is empty.</summary>
+    Private Function GetRowValue(ByVal row As DataRow) As String
+        Return ""
+    End Function
+
+    ''' <summary>The deductee's remark of the 26Q record; the row names no remark column, so it is empty.</summary>
+    Private Function fun_Get_DD_Remark(ByVal row As DataRow) As String
+        Return ""
+    End Function
+
+    ''' <summary>The detail lines after an annexure record. Their layout is in no file: none are written and
+    ''' the serial (LastSrNo) stays where it was.</summary>
+    Private Function GenerateALLEmailBody2(ByVal iSrNo As Double, ByVal FName As String, ByVal recordNo As String, ByVal ToWhom As String, ByVal row As DataRow) As String
+        LastSrNo = iSrNo
+        Return ""
+    End Function
+
+    Private Function GenerateALLEmailBody3(ByVal iSrNo As Double, ByVal FName As String, ByVal recordNo As String, ByVal ToWhom As String, ByVal row As DataRow) As String
+        LastSrNo = iSrNo
+        Return ""
+    End Function
+
+    ''' <summary>The second and third lines of a 26Q deductee. Their layout is in no file: none are written and
+    ''' the line number (gCounter) stays where it was.</summary>
+    Private Function fun_TDS_26Q_Regu_Excel_Data_Line2(ByVal counter As Double, ByVal cnnstring As String, ByVal recordNo As String, ByVal AckNumbers As String, ByVal row As DataRow) As String
+        gCounter = counter
+        Return ""
+    End Function
+
+    Private Function fun_TDS_26Q_Regu_Excel_Data_Line3(ByVal counter As Double, ByVal cnnstring As String, ByVal recordNo As String, ByVal AckNumbers As String, ByVal row As DataRow) As String
+        gCounter = counter
+        Return ""
+    End Function
+
+    ''' <summary>The line number after the second line: the one gCounter holds.</summary>
+    Private Function fun_TDS_26Q_Regu_Excel_NextCounter(ByVal counter As Double, ByVal cnnstring As String, ByVal recordNo As String, ByVal AckNumbers As String, ByVal row As DataRow) As Double
+        Return gCounter
+    End Function
+
+    ''' <summary>The field separator of the 3A lines (piece 63).</summary>
+    Private Function excelTabString() As String
+        Return FieldSeparator()
+    End Function
+
+    ''' <summary>The 26Q form sheet the 3A lines read, and its rows; nothing sets them yet.</summary>
+    Private sheetExcel_26QForm As Worksheet
+    Private dtExcel_26QForm As New DataTable
+    Private flgErrExcelData As Boolean
+    Private annexurecount As Double
+    Private lineCounter As Double
+
+    ' The values the 3A lines write, and the date format with the characters taken out of it.
+    Private Const excelRecordType As String = "DD"
+    Private Const excelModeString As String = "O"
+    Private Const excelRemarkMatch As String = "A"
+    Private Const excelDefaultAmount As String = "0.00"
+    Private Const excelDateFormat As String = "dd/MM/yyyy"
+    Private Const excelDateStrip1 As String = "/"
+    Private Const excelDateStrip2 As String = "-"
+    Private Const excelDateStrip3 As String = "."
+    Private tempexcelcoldednum As String = ""
+
+    ' The columns of the 26Q form rows, each named by its own name.
+    Private Const excelcolremarkcode_3A As String = "remarkcode_3A"
+    Private Const excelcoldeducamt_3A As String = "deducamt_3A"
+    Private Const excelcolchalnum As String = "chalnum"
+    Private Const excelcoldeducamt As String = "deducamt"
+    Private Const excelcolsoe As String = "soe"
+    Private Const excelcolpan As String = "pan"
+    Private Const excelcolpanrefno As String = "panrefno"
+    Private Const excelcolname As String = "name"
+    Private Const excelcolcpnamt As String = "cpnamt"
+    Private Const excelcolderudedcp As String = "derudedcp"
+    Private Const excelcolsurchargecp As String = "surchargecp"
+    Private Const excelcolhecpcp As String = "hecpcp"
+    Private Const excelcoldrgrosscp As String = "drgrosscp"
+    Private Const excelcolcpnrat As String = "cpnrat"
+    Private Const excelcoldtoc As String = "dtoc"
+    Private Const excelcolpayday As String = "payday"
+    Private Const excelcolcertno As String = "certno"
+    Private Const excelcoldednum_3A As String = "dednum_3A"
+
+    ''' <summary>The text with only its letters, digits and spaces.</summary>
+    Private Function RemoveSpecialChars(ByVal text As Object) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        Return New String(value.Where(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = " "c).ToArray())
+    End Function
+
+    ' The fields of the annexure record (piece 52) and of the 26Q deductee record (piece 54).
+    Private Field01 As String = ""
+    Private Field02 As String = ""
+    Private Field03 As String = ""
+    Private Field04 As String = ""
+    Private Field05 As String = ""
+    Private Field06 As String = ""
+    Private Field07 As String = ""
+    Private Field08 As String = ""
+    Private Field09 As String = ""
+    Private Field10 As String = ""
+    Private Field11 As String = ""
+    Private Field12 As String = ""
+    Private Field13 As String = ""
+    Private Field14 As String = ""
+    Private Field15 As String = ""
+    Private Field16 As String = ""
+    Private Field17 As String = ""
+    Private Field18 As String = ""
+    Private Field19 As String = ""
+    Private Field20 As String = ""
+    Private Field21 As String = ""
+    Private Field22 As String = ""
+    Private Field23 As String = ""
+    Private Field24 As String = ""
+    Private Field25 As String = ""
+    Private Field26 As String = ""
+    Private Field27 As String = ""
+    Private Field28 As String = ""
+    Private Field29 As String = ""
+    Private Field30 As String = ""
+    Private Field31 As String = ""
+    Private Field32 As String = ""
+    Private Field33 As String = ""
+    Private Field34 As String = ""
+    Private Field35 As String = ""
+    Private Field36 As String = ""
+    Private Field37 As String = ""
+    Private Field38 As String = ""
+    Private Field39 As String = ""
+    Private Field40 As String = ""
+    Private Field41 As String = ""
+    Private Field42 As String = ""
+    Private Field43 As String = ""
+    Private Field44 As String = ""
+    Private Field45 As String = ""
+    Private Field46 As String = ""
+    Private Field47 As String = ""
+    Private Field48 As String = ""
+    Private Field49 As String = ""
+    Private Field50 As String = ""
+    Private Field51 As String = ""
+    Private Field52 As String = ""
+    Private Field53 As String = ""
+    Private Field54 As String = ""
+    Private Field55 As String = ""
+    Private Field56 As String = ""
+    Private Field57 As String = ""
+    Private Field58 As String = ""
+    Private Field59 As String = ""
+    Private Field60 As String = ""
+    Private Field61 As String = ""
+    Private Field62 As String = ""
+    Private Field63 As String = ""
+    Private Field64 As String = ""
+    Private Field65 As String = ""
+    Private Field66 As String = ""
+    Private Field67 As String = ""
+    Private Field68 As String = ""
+    Private Field69 As String = ""
+    Private Field70 As String = ""
+    Private Field71 As String = ""
+    Private Field72 As String = ""
+    Private Field73 As String = ""
+    Private Field74 As String = ""
+    Private Field75 As String = ""
+    Private Field76 As String = ""
+    Private Field77 As String = ""
+    Private Field78 As String = ""
+    Private Field79 As String = ""
+    Private DD_LineNo As String = ""
+    Private DD_RecordType As String = ""
+    Private DD_BatchNo As String = ""
+    Private DD_RecordNo As String = ""
+    Private DD_Mode As String = ""
+    Private DD_EmpSerialNo As String = ""
+    Private DD_PAN As String = ""
+    Private DD_PANRefNo As String = ""
+    Private DD_Name As String = ""
+    Private DD_Field10 As String = ""
+    Private DD_Field11 As String = ""
+    Private DD_Field12 As String = ""
+    Private DD_Field13 As String = ""
+    Private DD_Field14 As String = ""
+    Private DD_Field15 As String = ""
+    Private DD_Field16 As String = ""
+    Private DD_Field17 As String = ""
+    Private DD_Field18 As String = ""
+    Private DD_Field19 As String = ""
+    Private DD_Field20 As String = ""
+    Private DD_Field21 As String = ""
+    Private DD_Field22 As String = ""
+    Private DD_Field23 As String = ""
+    Private DD_Field24 As String = ""
+    Private DD_Field25 As String = ""
+    Private DD_Field26 As String = ""
+    Private DD_Field27 As String = ""
+    Private DD_Field28 As String = ""
+    Private DD_Field29 As String = ""
+    Private DD_Field30 As String = ""
+    Private DD_Field31 As String = ""
+    Private DD_Field32 As String = ""
+    Private DD_Field33 As String = ""
+    Private DD_Field34 As String = ""
+    Private DD_Field35 As String = ""
+    Private DD_Field36 As String = ""
+    Private DD_Field37 As String = ""
+    Private DD_Field38 As String = ""
+    Private DD_Field39 As String = ""
+    Private DD_Field40 As String = ""
+    Private DD_Field41 As String = ""
+    Private DD_Field42 As String = ""
+    Private DD_Field43 As String = ""
+    Private DD_Field44 As String = ""
+    Private DD_Field45 As String = ""
+    Private DD_Field46 As String = ""
+    Private DD_Field47 As String = ""
+    Private DD_Field48 As String = ""
+    Private DD_Field49 As String = ""
+    Private DD_Field50 As String = ""
+    Private DD_Field51 As String = ""
+    Private DD_Field52 As String = ""
+    Private DD_Field53 As String = ""
+    Private DD_Field54 As String = ""
+    Private DD_Field55 As String = ""
+    Private DD_Field56 As String = ""
+    Private DD_Field57 As String = ""
+    Private DD_Field58 As String = ""
+    Private DD_Field59 As String = ""
+    Private DD_Field60 As String = ""
+    Private DD_Field61 As String = ""
+    Private DD_Field62 As String = ""
+    Private DD_Field63 As String = ""
+    Private DD_Field64 As String = ""
+    Private DD_Field65 As String = ""
+    Private DD_Field66 As String = ""
+    Private DD_Field67 As String = ""
+    Private DD_Field68 As String = ""
+    Private DD_Field69 As String = ""
+    Private DD_Field70 As String = ""
+    Private DD_Field71 As String = ""
+    Private DD_Field72 As String = ""
+    Private DD_Field73 As String = ""
+    Private DD_Field74 As String = ""
+    Private DD_Field75 As String = ""
+    Private DD_Field76 As String = ""
+    Private DD_Field77 As String = ""
+    Private DD_Field78 As String = ""
+    Private DD_Field79 As String = ""
+
+#End Region
+
 End Class
 End Namespace

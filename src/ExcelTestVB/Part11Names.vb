@@ -449,3 +449,238 @@ Partial Public NotInheritable Class GlobalModule
     End Sub
 End Class
 End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The deductee detail record of the other-section lines (piece 62): one field per position.</summary>
+Partial Public NotInheritable Class DeducteeDetail
+    Public Shared Field1 As String = ""
+    Public Shared Field2 As String = ""
+    Public Shared Field3 As String = ""
+    Public Shared Field4 As String = ""
+    Public Shared Field5 As String = ""
+    Public Shared Field6 As String = ""
+    Public Shared Field7 As String = ""
+    Public Shared Field8 As String = ""
+    Public Shared Field9 As String = ""
+    Public Shared Field10 As String = ""
+    Public Shared Field11 As String = ""
+    Public Shared Field12 As String = ""
+    Public Shared Field13 As String = ""
+    Public Shared Field14 As String = ""
+    Public Shared Field15 As String = ""
+    Public Shared Field16 As String = ""
+    Public Shared Field17 As String = ""
+    Public Shared Field18 As String = ""
+    Public Shared Field19 As String = ""
+    Public Shared Field20 As String = ""
+    Public Shared Field21 As String = ""
+    Public Shared Field22 As String = ""
+    Public Shared Field23 As String = ""
+    Public Shared Field24 As String = ""
+    Public Shared Field25 As String = ""
+    Public Shared Field26 As String = ""
+    Public Shared Field27 As String = ""
+    Public Shared Field28 As String = ""
+    Public Shared Field29 As String = ""
+    Public Shared Field30 As String = ""
+    Public Shared Field31 As String = ""
+    Public Shared Field32 As String = ""
+    Public Shared Field33 As String = ""
+    Public Shared Field34 As String = ""
+    Public Shared Field35 As String = ""
+    Public Shared Field36 As String = ""
+    Public Shared Field37 As String = ""
+    Public Shared Field38 As String = ""
+    Public Shared Field39 As String = ""
+    Public Shared Field40 As String = ""
+    Public Shared Field41 As String = ""
+    Public Shared Field42 As String = ""
+    Public Shared Field43 As String = ""
+    Public Shared Field44 As String = ""
+    Public Shared Field45 As String = ""
+    Public Shared Field46 As String = ""
+    Public Shared Field47 As String = ""
+    Public Shared Field48 As String = ""
+    Public Shared Field49 As String = ""
+    Public Shared Field50 As String = ""
+    Public Shared Field51 As String = ""
+    Public Shared Field52 As String = ""
+    Public Shared Field53 As String = ""
+End Class
+
+''' <summary>The return being saved: its type, year, challan date, consolidated sheet and challans (piece 62).</summary>
+Partial Public NotInheritable Class frmExcelSave
+    Public Shared ReturnType As String = ""
+    Public Shared ChallanDate As String = ""
+    Public Shared dtChallan As New DataTable
+
+    Public Shared ReadOnly Property year As String
+        Get
+            Return ModGlobal.financialYear
+        End Get
+    End Property
+
+    ''' <summary>The parameters sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property frmConsolidated As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
+        If value = "" OrElse find = "" Then Return value
+        Return Replace(value, find, replacement)
+    End Function
+
+    ''' <summary>The form's code: its name without the word "Form" and without spaces.</summary>
+    Public Shared Function GetFormCode(ByVal formName As String) As String
+        Return UCase(Replace(Replace(formName, "Form", "", Compare:=CompareMethod.Text), " ", ""))
+    End Function
+
+    ''' <summary>Empties the deductee detail record.</summary>
+    Public Shared Sub ClearRecord()
+        For Each f As Reflection.FieldInfo In GetType(DeducteeDetail).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+            f.SetValue(Nothing, "")
+        Next
+    End Sub
+End Class
+
+''' <summary>The form and dates of the refund lines (piece 64).</summary>
+Partial Public NotInheritable Class ComVar
+    Public Shared strFormName As String = ""
+    Public Shared strDeptDate As String = ""
+
+    Public Shared ReadOnly Property ddtTDSREgYEAR As String
+        Get
+            Return ModGlobal.financialYear
+        End Get
+    End Property
+End Class
+
+''' <summary>One row of the refund lines (piece 64): the deductee's and the challan's fields.</summary>
+Public Class RefundLine
+    Public aAddress As String = ""
+    Public aAmtPaid As String = ""
+    Public aAreaCode As String = ""
+    Public aAreaCode1 As String = ""
+    Public aBSRCode As String = ""
+    Public aBnkAccNo As String = ""
+    Public aBnkCol As String = ""
+    Public aChallanNo As String = ""
+    Public aCol36 As String = ""
+    Public aCol37 As String = ""
+    Public aCol38 As String = ""
+    Public aCol39 As String = ""
+    Public aCol40 As String = ""
+    Public aCol41 As String = ""
+    Public aCol42 As String = ""
+    Public aCol43 As String = ""
+    Public aCol44 As String = ""
+    Public aCol45 As String = ""
+    Public aCol46 As String = ""
+    Public aCol47 As String = ""
+    Public aDateDeposit As String = ""
+    Public aDeductee As String = ""
+    Public aEduCess As String = ""
+    Public aEmail As String = ""
+    Public aEmail1 As String = ""
+    Public aHSCess As String = ""
+    Public aIntCh As String = ""
+    Public aModeDeposit As String = ""
+    Public aNatureDeduct As String = ""
+    Public aNo As String = ""
+    Public aOthCh As String = ""
+    Public aPan As String = ""
+    Public aPayInd As String = ""
+    Public aPin As String = ""
+    Public aRmarks As String = ""
+    Public aSRNo As String = ""
+    Public aSurcharge As String = ""
+    Public aTDSDeducted As String = ""
+    Public aTDSDeposit As String = ""
+    Public aTelCode As String = ""
+    Public aTelCode1 As String = ""
+    Public aTelExt As String = ""
+    Public aTelExt1 As String = ""
+    Public aTelNo As String = ""
+    Public aTelNo1 As String = ""
+    Public aTranDate As String = ""
+    Public cch As String = ""
+    Public dcSrNo As String = ""
+End Class
+
+''' <summary>The challan master sheet the nil-challan batch header reads (piece 67); nothing sets it yet.</summary>
+Partial Public NotInheritable Class FileConvt
+    Public Shared ITChallanMast As DevExpress.Spreadsheet.Worksheet
+End Class
+End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The 3A line being built (piece 63): one field per position.</summary>
+Partial Public NotInheritable Class tempRow
+    Public Shared c1 As String = ""
+    Public Shared c2 As String = ""
+    Public Shared c3 As String = ""
+    Public Shared c4 As String = ""
+    Public Shared c5 As String = ""
+    Public Shared c6 As String = ""
+    Public Shared c7 As String = ""
+    Public Shared c8 As String = ""
+    Public Shared c9 As String = ""
+    Public Shared c10 As String = ""
+    Public Shared c11 As String = ""
+    Public Shared c12 As String = ""
+    Public Shared c13 As String = ""
+    Public Shared c14 As String = ""
+    Public Shared c15 As String = ""
+    Public Shared c16 As String = ""
+    Public Shared c17 As String = ""
+    Public Shared c18 As String = ""
+    Public Shared c19 As String = ""
+    Public Shared c20 As String = ""
+    Public Shared c21 As String = ""
+    Public Shared c22 As String = ""
+    Public Shared c23 As String = ""
+    Public Shared c24 As String = ""
+    Public Shared c25 As String = ""
+    Public Shared c26 As String = ""
+    Public Shared c27 As String = ""
+    Public Shared c28 As String = ""
+    Public Shared c29 As String = ""
+    Public Shared c30 As String = ""
+    Public Shared c31 As String = ""
+    Public Shared c32 As String = ""
+    Public Shared c33 As String = ""
+    Public Shared c34 As String = ""
+    Public Shared c35 As String = ""
+    Public Shared c36 As String = ""
+    Public Shared c37 As String = ""
+    Public Shared c38 As String = ""
+    Public Shared c39 As String = ""
+    Public Shared c40 As String = ""
+    Public Shared c41 As String = ""
+    Public Shared c42 As String = ""
+    Public Shared c43 As String = ""
+    Public Shared c44 As String = ""
+    Public Shared c45 As String = ""
+    Public Shared c46 As String = ""
+    Public Shared c47 As String = ""
+    Public Shared c48 As String = ""
+    Public Shared c49 As String = ""
+    Public Shared c50 As String = ""
+    Public Shared c51 As String = ""
+    Public Shared c52 As String = ""
+    Public Shared c53 As String = ""
+    Public Shared c54 As String = ""
+End Class
+
+''' <summary>The year the 3A lines compare with (piece 63).</summary>
+Partial Public NotInheritable Class tdsConfig
+    Public Shared ReadOnly Property gv_financialYear As Double
+        Get
+            Return Val(ModGlobal.financialYear)
+        End Get
+    End Property
+End Class
+End Namespace
