@@ -14,6 +14,7 @@ Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
     Private Function RemoveColan(ByVal input As String) As String
+        Return Replace(input, ":", "")
     End Function
 
 End Class

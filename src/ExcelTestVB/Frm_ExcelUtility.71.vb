@@ -13,7 +13,7 @@ Partial Public Class Frm_ExcelUtility
         Dim nFvou As Integer
         Dim dTotalrecord As Double
         Dim bFirstDone As Boolean
-        Dim sPanNo, sName As String
+        Dim sPanNo, sName, sPan As String
         Dim sb As System.Text.StringBuilder
         Dim nWriteCount As Double
         Dim aRows2 As IEnumerable(Of DataRow)
@@ -367,7 +367,7 @@ Partial Public Class Frm_ExcelUtility
                             ' rebuilt from its day, month and year before formatting.
                             If Trim(dr("")).ToUpper = "" Or Trim(dr("")).ToUpper = "" Then
                                 sCertSrNo = PreAddZero(Trim(dr("")), 5) & FieldSep()
-                                Dim oDay As Object = Day(CDate(dr("").ToString))
+                                Dim oDay As Object = DateAndTime.Day(CDate(dr("").ToString))
                                 Dim oMonth As Object = Month(CDate(dr("").ToString))
                                 Dim oYear As Object = Year(CDate(dr("").ToString))
                                 sDt = CDate(oDay & "" & oMonth & "" & oYear).ToString("")

@@ -33,6 +33,7 @@ Partial Public Class Frm_ExcelUtility
         Dim tanno As String
         Dim isfoundnext As Boolean
         Dim Marker As Double
+        Dim Rate As String
         Try
             Dim yr As Integer
             ' Drops the "-24Q" suffix and keeps the leading number, e.g. "3-24Q" gives 3. This is

@@ -403,7 +403,7 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The text with each run of white space made one space.</summary>
     Private Function SpaceReplace(ByVal text As Object) As String
         Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
-        Return Text.RegularExpressions.Regex.Replace(value, "\s+", " ")
+        Return System.Text.RegularExpressions.Regex.Replace(value, "\s+", " ")
     End Function
 
     ''' <summary>The row's value of the annexure record; the row names no such column, so it is empty.</summary>
@@ -653,6 +653,328 @@ Partial Public Class Frm_ExcelUtility
     Private DD_Field77 As String = ""
     Private DD_Field78 As String = ""
     Private DD_Field79 As String = ""
+
+#End Region
+
+#Region "Piece 72: challan detail lines"
+
+    ''' <summary>The challan sheet the challan detail lines read; nothing sets it yet.</summary>
+    Private ExcelSheet As Worksheet
+    ''' <summary>The challan lines built so far, by index.</summary>
+    Private SQL_Array_DATA() As ChallanLine = {}
+    Private ChallanArrayIndex As Double
+    Private LineNumber As Double
+    Private HasChallanRows As Boolean
+    Private iCntDDO As Double
+    Private iRwC As Double
+    ''' <summary>The contact id whose rows are counted for the DDO lines; nothing sets it yet.</summary>
+    Private TotalRip As Double
+
+    ' The values the challan lines write and compare with.
+    Private NewChallanx_ As String = ""
+    Private DefaultChallanFlag As String = ""
+    Private Const BlankAmountText As String = "0.00"
+    Private Const ShortDeductionMark As String = "Y"
+    Private Const NoShortDeductionMark As String = "N"
+    Private Const PartA As String = "PARTA"
+    Private Const PartC As String = "PARTC"
+    Private Const SHORT_DEDUCTION As String = "SHORT_DEDUCTION"
+    Private ReadOnly PartC_9() As String = {"PARTC_9"}
+
+    Private ReadOnly Property FinancialY As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    ' The characters taken out of dates and names (the same three the other writers take out).
+    Private Function DateChar1() As String
+        Return "/"
+    End Function
+
+    Private Function DateChar2() As String
+        Return "-"
+    End Function
+
+    Private Function DateChar3() As String
+        Return "."
+    End Function
+
+    Private Function StripChar1() As String
+        Return DateChar1()
+    End Function
+
+    Private Function StripChar2() As String
+        Return DateChar2()
+    End Function
+
+    Private Function StripChar3() As String
+        Return DateChar3()
+    End Function
+
+    ' The section codes whose rows carry the deduction marks, each named by its own name.
+    Private Function SpecialCode1() As String
+        Return "SPECIALCODE1"
+    End Function
+
+    Private Function SpecialCode2() As String
+        Return "SPECIALCODE2"
+    End Function
+
+    Private Function SpecialCode3() As String
+        Return "SPECIALCODE3"
+    End Function
+
+    ''' <summary>The code of a challan's section as the sheet writes it.</summary>
+    Private Function LookupCode(ByVal text As Object) As String
+        Return UCase(Trim(CStr(text)))
+    End Function
+
+    ''' <summary>The code in a "name (code)" text, or the text itself when it has none.</summary>
+    Private Function ExtractCode(ByVal text As String) As String
+        Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(If(text, ""), "\(([^)]*)\)")
+        If m.Success Then Return m.Groups(1).Value
+        Return If(text, "")
+    End Function
+
+    ''' <summary>The number of nil challans; nothing counts them yet.</summary>
+    Private Function TotalNochallan() As String
+        Return "0"
+    End Function
+
+    ''' <summary>The closing DDO lines; their layout is in no file, so none are written.</summary>
+    Private Function BuildDdoLines(ByVal serial As Double, ByVal recordType As Integer, ByVal lookup As String, ByVal summary As String, ByVal lineNo As Double, ByVal skip As Boolean, ByVal save As Boolean) As String
+        Return ""
+    End Function
+
+    ''' <summary>Records the step the bulk upload reached.</summary>
+    Private Sub NecWebSave_Replace(ByVal text As String)
+        LogFile.ShowLog(text, Me.Name, "")
+    End Sub
+
+    Private Sub NecGap_ColumnName(ByVal column As String, ByVal text As String, ByVal category As String)
+        LogFile.ShowLog(text, category, column)
+    End Sub
+
+    ''' <summary>Ends a failed run: the wait cursor goes.</summary>
+    Private Sub StopProcessing()
+        prgbar_Close()
+    End Sub
+
+#End Region
+
+#Region "Pieces 71, 73: deductee lines of the time-pad and EPF exports"
+
+    ''' <summary>The sheet the time-pad lines read, its row table and its rate table; nothing sets them yet.</summary>
+    Private ActivWorkSheet As Worksheet
+    Private objData_Temp As New DataTable
+    Private objData_Rates As New DataTable
+    ''' <summary>The deductee record the first rows of the time-pad lines are read into.</summary>
+    Private udtDeductee As New TimePadDeductee
+    ''' <summary>The text files the time-pad and EPF lines are written to. Nothing opens them yet, so they write nowhere.</summary>
+    Private swOutFile As IO.TextWriter = IO.TextWriter.Null
+    Private sw As IO.TextWriter = IO.TextWriter.Null
+    Private nCountrecord As Double
+    Private gnDeducteeNo As Double
+    Private gnTotalLineCnt As Double
+    Private nLastSrNo As Double
+    Private lTotalFound As Boolean
+
+    Private ReadOnly Property gFinYear As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    ' The fields of a time-pad line (piece 71).
+    Private sSection As String = ""
+    Private sLineNo As String = ""
+    Private sRecordType As String = ""
+    Private sType As String = ""
+    Private sVoucher As String = ""
+    Private sDeducteeSrNo As String = ""
+    Private sMode As String = ""
+    Private sBlank1 As String = ""
+    Private sDeducteeCode As String = ""
+    Private sBlank2 As String = ""
+    Private sBlank3 As String = ""
+    Private sRefNo As String = ""
+    Private sPartyName As String = ""
+    Private sTdsAmt As String = ""
+    Private sSurcharge As String = ""
+    Private sCess As String = ""
+    Private sTotalTax As String = ""
+    Private sBlank4 As String = ""
+    Private sTaxDeposited As String = ""
+    Private sBlank5 As String = ""
+    Private sTotalTaxDeposited As String = ""
+    Private sAmountPaid As String = ""
+    Private sPaymentDate As String = ""
+    Private sDeductionDate As String = ""
+    Private sBlank6 As String = ""
+    Private sRate As String = ""
+    Private sGrossingUp As String = ""
+    Private sBookEntry As String = ""
+    Private sBlank7 As String = ""
+    Private sRemark As String = ""
+    Private sFlag1 As String = ""
+    Private sFlag2 As String = ""
+    Private sCertNo As String = ""
+    Private sTreatyFlag As String = ""
+    Private sCertSrNo As String = ""
+    Private sCertDate As String = ""
+    Private sBlank8 As String = ""
+    Private sBlank9 As String = ""
+    Private sBlank10 As String = ""
+    Private sBlank11 As String = ""
+    Private sBlank12 As String = ""
+    Private sBlank13 As String = ""
+    Private sSectionCode As String = ""
+    Private sBlank14 As String = ""
+    Private sBlank15 As String = ""
+    Private sBlank16 As String = ""
+    Private sBlank17 As String = ""
+    Private sNewField As String = ""
+    Private sBlank18 As String = ""
+    Private sBlank19 As String = ""
+    Private sBlank20 As String = ""
+    Private sBlank21 As String = ""
+
+    ''' <summary>The value as text; Nothing and DBNull give an empty text.</summary>
+    Private Function NullCheckString(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return CStr(value)
+    End Function
+
+    Private Function ObjToString(ByVal value As Object) As String
+        Return NullCheckString(value)
+    End Function
+
+    Private Function NullToString(ByVal value As Object) As String
+        Return NullCheckString(value)
+    End Function
+
+    Private Function AddLeadZero(ByVal text As Object, ByVal length As Integer) As String
+        Return PreAddZero(text, length)
+    End Function
+
+    ''' <summary>The text trimmed, without line breaks and tabs.</summary>
+    Private Function CleanText(ByVal value As Object) As String
+        Dim text As String = NullCheckString(value)
+        Return Trim(text.Replace(vbCr, "").Replace(vbLf, "").Replace(vbTab, ""))
+    End Function
+
+    ''' <summary>The first length characters of the text.</summary>
+    Private Function FindString(ByVal text As String, ByVal length As Integer) As String
+        Return Strings.Left(text, length)
+    End Function
+
+    ''' <summary>The date text without its separators.</summary>
+    Private Function ReplaceDateseparator(ByVal text As String) As String
+        Return ReplaceText(ReplaceText(ReplaceText(text, DateChar1(), ""), DateChar2(), ""), DateChar3(), "")
+    End Function
+
+    ''' <summary>The bank's BSR code: seven digits.</summary>
+    Private Function FormatBSR(ByVal text As String) As String
+        Return PreAddZero(text, 7)
+    End Function
+
+    Private Function FormatInterest(ByVal text As String) As String
+        Return FormatAmount(text, 2)
+    End Function
+
+    ''' <summary>The total lines of the time-pad and the end-of-file lines of the EPF export: their layout is
+    ''' in no file, so none are written.</summary>
+    Private Function cTotalLine(ByVal serial As Double, ByVal recordType As Integer, ByVal lineType As String, ByVal voucher As String, ByVal lineNo As Double, ByVal totalMatch As Boolean, ByVal justOne As Boolean) As String
+        Return ""
+    End Function
+
+    Private Function Write_EndofFileError(ByVal serial As Double, ByVal recordType As Double, ByVal rangeName As String, ByVal quarter As String, ByVal lineNo As Double, ByVal lastRow As Boolean, ByVal lastQuarter As Boolean) As String
+        Return ""
+    End Function
+
+    Private Sub WriteErrorLog_Start()
+        LogFile.ShowLog("Error log start", Me.Name, "")
+    End Sub
+
+    Private Sub ProcessTerminate()
+        prgbar_Close()
+    End Sub
+
+    Private Sub ErrorToText(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>The EPF sheet, its rows and its totals; nothing sets them yet.</summary>
+    Private Sheet_NewFormat As Worksheet
+    Private fgsheet__NewFormat As New DataTable
+    Private Tds_totalAmountCol_NewFormat As New DataTable
+
+    Private ReadOnly Property FYStartYear As Double
+        Get
+            Return Val(financialYear)
+        End Get
+    End Property
+
+    Private ExcelRowIndex As Double
+    Private ProgressRow_RT As Double
+    Private SrnoVal As Double
+    Private DeducteeRecordCount As Double
+    Private stop_filehead As Double
+    Private Is_No_Record_Qtr As Boolean
+
+    ' The fields of an EPF deductee line (piece 73; some are shared with pieces 81 and 83).
+    Private BSRCode As String = ""
+    Private RecordLineNo As String = ""
+    Private RecordType As String = ""
+    Private BatchNumber As String = ""
+    Private QuarterStr As String = ""
+    Private DeducteeSrNo As String = ""
+    Private ModeStatus As String = ""
+    Private EmployeeSrNo As String = ""
+    Private EmployeeRefNo As String = ""
+    Private LastPAN As String = ""
+    Private PAN As String = ""
+    Private PANRefNo As String = ""
+    Private Category As String = ""
+    Private TDSAmount As String = ""
+    Private SRFRate As String = ""
+    Private ExcessAmount As String = ""
+    Private E_Appliciblerate As String = ""
+    Private TDSonExcess As String = ""
+    Private LowerTaxAppliedVal As String = ""
+    Private CertificateNoLowerTax As String = ""
+    Private AmountPaid As String = ""
+    Private PaymentDate As String = ""
+    Private DeductionDate As String = ""
+    Private DepositDate As String = ""
+    Private DeductionRate As String = ""
+    Private GrossingUpFlag As String = ""
+    Private transdate As String = ""
+    Private ReasonBlank As String = ""
+    Private ReasonCode As String = ""
+    Private Filler1 As String = ""
+    Private Filler2 As String = ""
+    Private TransactionDate As String = ""
+    Private ChallanNo As String = ""
+    Private ChequeDDNo As String = ""
+    Private TotalTDS As String = ""
+    Private InterestPaidbyDeductor As String = ""
+    Private CertificatenumberOther As String = ""
+    Private certificatedateOther As String = ""
+    Private cert_remitanceamtOther As String = ""
+    Private cert_dateOther As String = ""
+    Private Chaptervii_C As String = ""
+    Private GrossAmtUnderChiV_OtherQtrs As String = ""
+    Private TDS_deposited_GovtTreasury As String = ""
+    Private TotalcolB_colC As String = ""
+    Private TotalcolA_colC As String = ""
+    Private Dates_TotalTDS As String = ""
+    Private Cheque_DD_Details_ChallanNo As String = ""
+    Private Total_ColA_ColB_ColC_ColD__IncomeTaxAct As String = ""
+    Private Cheque_DD_Details_challanNote_12_CNHeader As String = ""
+    Private Cheque_DD_Details_Challan_Note12_cheque_DD As String = ""
+    Private Cheque_DD_Details_DateChallan As String = ""
 
 #End Region
 
