@@ -43,7 +43,7 @@ Partial Public Class Frm_ExcelUtility
 
             Dim strTAN As String = DeductorTAN.Replace("#", "")
 
-            For Each row In qyCreditData
+            For Each row As DataRow In qyCreditData
                 Dim strTDSDate As String
                 Dim strDateText As String
                 Dim dt1 As Date
@@ -174,7 +174,7 @@ Partial Public Class Frm_ExcelUtility
                             strDateText = ""
                             acknofile(AckFileIndex).Ack35 = PreAddZero(Trim(row.Item("CERTIFICATENO")), 5) & Newline()
 
-                            Dim dDay As Object = Day(CDate(row.Item("DATEDEDUCTION").ToString))
+                            Dim dDay As Object = DateAndTime.Day(CDate(row.Item("DATEDEDUCTION").ToString))
                             Dim dMonth As Object = Month(CDate(row.Item("DATEDEDUCTION").ToString))
                             Dim dYear As Object = Year(CDate(row.Item("DATEDEDUCTION").ToString))
 

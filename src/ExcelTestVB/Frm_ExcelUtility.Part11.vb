@@ -978,5 +978,471 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
+#Region "Pieces 74-76: challan deductee, 26Q parse and zipped invoice lines"
+
+    ' The fields of a challan deductee line (piece 74).
+    Private mField01 As String = ""
+    Private mField02 As String = ""
+    Private mField03 As String = ""
+    Private mField04 As String = ""
+    Private mField05 As String = ""
+    Private mField06 As String = ""
+    Private mField07 As String = ""
+    Private mField08 As String = ""
+    Private mField09 As String = ""
+    Private mField10 As String = ""
+    Private mField11 As String = ""
+    Private mField12 As String = ""
+    Private mField13 As String = ""
+    Private mField14 As String = ""
+    Private mField15 As String = ""
+    Private mField16 As String = ""
+    Private mField17 As String = ""
+    Private mField18 As String = ""
+    Private mField19 As String = ""
+    Private mField20 As String = ""
+    Private mField21 As String = ""
+    Private mField22 As String = ""
+    Private mField23 As String = ""
+    Private mField24 As String = ""
+    Private mField25 As String = ""
+    Private mField26 As String = ""
+    Private mField27 As String = ""
+    Private mField28 As String = ""
+    Private mField29 As String = ""
+    Private mField30 As String = ""
+    Private mField31 As String = ""
+    Private mField32 As String = ""
+    Private mField33 As String = ""
+    Private mField34 As String = ""
+    Private mField35 As String = ""
+    Private mField36 As String = ""
+    Private mField37 As String = ""
+    Private mField38 As String = ""
+    Private mField39 As String = ""
+    Private mField40 As String = ""
+    Private mField41 As String = ""
+    Private mField42 As String = ""
+    Private mField43 As String = ""
+    Private mField44 As String = ""
+    Private mField45 As String = ""
+    Private mField46 As String = ""
+    Private mField47 As String = ""
+    Private mSerialCounter As Double
+    Private mLastDeducteeSerial As Double
+    Private mHasNilRecord As Boolean
+    ''' <summary>The sheet row the challan deductee lines are at.</summary>
+    Private CurrentRow As Integer
+
+    ''' <summary>The nil-deduction record after the last challan: its layout is in no file, so it is empty.</summary>
+    Private Function BuildNilDeducteeText(ByVal serial As Double, ByVal recordType As Integer, ByVal challanNo As String, ByVal challanText As String, ByVal lineNo As Double, ByVal hasTaxDeducted As Boolean, ByVal includeNil As Boolean) As String
+        Return ""
+    End Function
+
+    ' The fields of a 26Q deductee line that sit outside ObjClsRecord (piece 75).
+    Private str1 As String = ""
+    Private str2 As String = ""
+    Private str3 As String = ""
+    Private str4 As String = ""
+    Private str5 As String = ""
+    Private str6 As String = ""
+    Private str7 As String = ""
+    Private str8 As String = ""
+    Private str9 As String = ""
+    Private str10 As String = ""
+    Private str11 As String = ""
+    Private str12 As String = ""
+    Private str13 As String = ""
+    Private str14 As String = ""
+    Private str15 As String = ""
+    Private str16 As String = ""
+    Private str17 As String = ""
+    Private str18 As String = ""
+    Private str19 As String = ""
+    Private str20 As String = ""
+    Private str21 As String = ""
+    Private str22 As String = ""
+    Private str23 As String = ""
+    Private str24 As String = ""
+    Private str25 As String = ""
+    Private str26 As String = ""
+    Private str27 As String = ""
+    Private str28 As String = ""
+    Private str29 As String = ""
+    Private str30 As String = ""
+    Private str31 As String = ""
+    Private str32 As String = ""
+    Private str33 As String = ""
+    Private str34 As String = ""
+    Private str35 As String = ""
+    Private str36 As String = ""
+    Private str37 As String = ""
+    Private str38 As String = ""
+    Private str39 As String = ""
+    Private str40 As String = ""
+    Private str41 As String = ""
+    Private str42 As String = ""
+    Private str43 As String = ""
+    Private str44 As String = ""
+    Private str45 As String = ""
+    Private str46 As String = ""
+    Private str47 As String = ""
+    Private str48 As String = ""
+    Private str49 As String = ""
+    Private str50 As String = ""
+    Private str51 As String = ""
+    Private str52 As String = ""
+    Private str53 As String = ""
+    Private G_Record_Counter As Double
+    ''' <summary>The challan count of the 26Q parse; nothing sets it yet.</summary>
+    Private TotalChallan As Double
+    Private AssessmentYear_MoreThan_2012 As Double
+    Private dblLastCounter As Double
+    Private blnHasZeroRecord As Boolean
+
+    Private ReadOnly Property strAssessmentYear As Double
+        Get
+            Return dblAssessmentYear
+        End Get
+    End Property
+
+    Private Function ConvertToString(ByVal value As Object) As String
+        Return NullCheckString(value)
+    End Function
+
+    Private Function ReplaceChars(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    Private Function ConvertSection(ByVal section As Object) As String
+        Return getSectionCodeFY2013(NullCheckString(section))
+    End Function
+
+    ''' <summary>A flag as the text file writes it: trimmed, in capitals.</summary>
+    Private Function ConvertFlag(ByVal value As Object) As String
+        Return UCase(Trim(NullCheckString(value)))
+    End Function
+
+    Private Function ConvertCode(ByVal value As Object) As String
+        Return ExtractCode(NullCheckString(value))
+    End Function
+
+    ''' <summary>The PAN cut or padded to its length.</summary>
+    Private Function GetPANWithValidation(ByVal pan As Object, ByVal length As Integer) As String
+        Return SetLength(pan, length)
+    End Function
+
+    ''' <summary>The sheet the zipped invoice lines read, and the lines built so far; nothing sets the sheet yet.</summary>
+    Private grd_finsheet As Worksheet
+    Private zp() As ZippedInvoiceLine = {}
+    Private ZippedInvIndex As Double
+    Private TotalRowCount As Double
+    Private DeducteeCount As Double
+    Private flgdch As Boolean
+
+    Private ReadOnly Property FinYear As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    ' The fields of a zipped invoice line written outside zp (piece 76).
+    Private HDBill As String = ""
+    Private ZNarr As String = ""
+    Private ZParty As String = ""
+    Private ZCRDR As String = ""
+    Private ZAmnt As String = ""
+    Private ZStDate As String = ""
+    Private ZRecMode As String = ""
+    Private ZBlank1 As String = ""
+    Private ZChlNo As String = ""
+    Private ZBlank2 As String = ""
+    Private ZChlDt As String = ""
+    Private ZBlank3 As String = ""
+    Private ZSeqNo As String = ""
+    Private ZLSNo As String = ""
+    Private ZAddcrg As String = ""
+    Private ZTotal As String = ""
+    Private ZHamali As String = ""
+    Private ZErrExp As String = ""
+    Private ZStax As String = ""
+    Private Zothr As String = ""
+    Private ZOthVal As String = ""
+    Private Zletcharge As String = ""
+    Private ZPkg As String = ""
+    Private ZDTyp As String = ""
+    Private ZBillDate As String = ""
+    Private ZCrdt As String = ""
+    Private Zcsrn As String = ""
+    Private ZADTyp As String = ""
+    Private ZDteChk As String = ""
+    Private ZBillName As String = ""
+    Private ZBilDesc As String = ""
+    Private ZConsgn As String = ""
+    Private ZCSrNa As String = ""
+    Private ZBrkgnname As String = ""
+    Private ZBrokno As String = ""
+    Private Ztype As String = ""
+    Private ZDeclVal As String = ""
+    Private ZLorryHire As String = ""
+    Private ZLorRmks As String = ""
+    Private Zremrk As String = ""
+    Private ZLRREM As String = ""
+    Private zletter As String = ""
+    Private ZPMt As String = ""
+    Private ZADt As String = ""
+    Private ZPD As String = ""
+    Private ZLRRem1 As String = ""
+    Private ZDtlsnderadd As String = ""
+
+    Private Function fn4excln(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    ''' <summary>The name in a "name (code)" text: the part before the code, trimmed.</summary>
+    Private Function GetPartyName(ByVal text As String) As String
+        Dim value As String = If(text, "")
+        Dim i As Integer = value.IndexOf("("c)
+        If i >= 0 Then value = value.Substring(0, i)
+        Return Trim(value)
+    End Function
+
+    ''' <summary>A row type or reason code as the text file writes it: trimmed, in capitals.</summary>
+    Private Function GetRowTypeCode(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Private Function GetReasonCode(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Private Sub write_to_file(ByVal text As String)
+        LogFile.ShowLog(text, Me.Name, "")
+    End Sub
+
+#End Region
+
+#Region "Pieces 77-79: acknowledgement, deductee and reference lines"
+
+    ''' <summary>The 24Q sheet and the credit rows the acknowledgement lines read; nothing sets them yet.</summary>
+    Private Sheet24Q As Worksheet
+    Private dtCreditData As New DataTable
+    ''' <summary>The acknowledgement lines built so far, by index.</summary>
+    Private acknofile() As AcknowledgementLine = {}
+    Private AckFileIndex As Double
+    ''' <summary>The text file the acknowledgement lines are written to. Nothing opens it yet, so it writes nowhere.</summary>
+    Private CreateFile As IO.TextWriter = IO.TextWriter.Null
+    Private blnDataFound As Boolean
+    ''' <summary>The last row number the acknowledgement lines compare with; nothing sets it yet.</summary>
+    Private LastRowNo As Double
+    Private LastAckNo As Double
+    Private ExtraRecordCount As Double
+
+    ' The fields of an acknowledgement line written outside acknofile (piece 77).
+    Private ACKData As String = ""
+    Private Ack1 As String = ""
+    Private Ack2 As String = ""
+    Private Ack3 As String = ""
+    Private Ack4 As String = ""
+    Private Ack5 As String = ""
+    Private Ack6 As String = ""
+    Private Ack7 As String = ""
+    Private Ack8 As String = ""
+    Private Ack9 As String = ""
+    Private Ack10 As String = ""
+    Private Ack11 As String = ""
+    Private Ack12 As String = ""
+    Private Ack13 As String = ""
+    Private Ack14 As String = ""
+    Private Ack15 As String = ""
+    Private Ack16 As String = ""
+    Private Ack17 As String = ""
+    Private Ack18 As String = ""
+    Private Ack19 As String = ""
+    Private Ack20 As String = ""
+    Private Ack21 As String = ""
+    Private Ack22 As String = ""
+    Private Ack23 As String = ""
+    Private Ack24 As String = ""
+    Private Ack25 As String = ""
+    Private Ack26 As String = ""
+    Private Ack27 As String = ""
+    Private Ack28 As String = ""
+    Private Ack29 As String = ""
+    Private Ack30 As String = ""
+    Private Ack31 As String = ""
+    Private Ack32 As String = ""
+    Private Ack33 As String = ""
+    Private Ack34 As String = ""
+    Private Ack35 As String = ""
+    Private Ack36 As String = ""
+    Private Ack37 As String = ""
+    Private Ack38 As String = ""
+    Private Ack39 As String = ""
+    Private Ack40 As String = ""
+    Private Ack41 As String = ""
+
+    Private ReadOnly Property finYr As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    Private ReadOnly Property qtr As String
+        Get
+            Return quarter
+        End Get
+    End Property
+
+    ''' <summary>The period id of a year and quarter, as the credit rows' PERIODID holds it.</summary>
+    Private Function GetPeriodID(ByVal year As String, ByVal quarterName As String) As String
+        Return year & quarterName
+    End Function
+
+    Private Function CheckNull(ByVal value As Object) As String
+        Return NullCheckString(value)
+    End Function
+
+    Private Function CleanName(ByVal text As Object) As String
+        Return RemoveSpecialChars(text)
+    End Function
+
+    ''' <summary>A name as the text file writes it: trimmed, in capitals.</summary>
+    Private Function FormatName(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Private Function PadZero(ByVal text As Object, ByVal length As Integer) As String
+        Return PreAddZero(text, length)
+    End Function
+
+    Private Function ReplaceCharactorsInLine(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    ' The fields of a deductee line (piece 78) and of a reference line (piece 79).
+    Private recordField01 As String = ""
+    Private recordField02 As String = ""
+    Private recordField03 As String = ""
+    Private recordField04 As String = ""
+    Private recordField05 As String = ""
+    Private recordField06 As String = ""
+    Private recordField07 As String = ""
+    Private recordField08 As String = ""
+    Private recordField09 As String = ""
+    Private recordField10 As String = ""
+    Private recordField11 As String = ""
+    Private recordField12 As String = ""
+    Private recordField13 As String = ""
+    Private recordField14 As String = ""
+    Private recordField15 As String = ""
+    Private recordField16 As String = ""
+    Private recordField17 As String = ""
+    Private recordField18 As String = ""
+    Private recordField19 As String = ""
+    Private recordField20 As String = ""
+    Private recordField21 As String = ""
+    Private recordField22 As String = ""
+    Private recordField23 As String = ""
+    Private recordField24 As String = ""
+    Private recordField25 As String = ""
+    Private recordField26 As String = ""
+    Private recordField27 As String = ""
+    Private recordField28 As String = ""
+    Private recordField29 As String = ""
+    Private recordField30 As String = ""
+    Private recordField31 As String = ""
+    Private recordField32 As String = ""
+    Private recordField33 As String = ""
+    Private recordField34 As String = ""
+    Private recordField35 As String = ""
+    Private recordField36 As String = ""
+    Private recordField37 As String = ""
+    Private recordField38 As String = ""
+    Private recordField39 As String = ""
+    Private recordField40 As String = ""
+    Private recordField41 As String = ""
+    Private recordField42 As String = ""
+    Private recordField43 As String = ""
+    Private recordField44 As String = ""
+    Private recordField45 As String = ""
+    Private recordField46 As String = ""
+    Private recordField47 As String = ""
+    Private recordField48 As String = ""
+    Private recordField49 As String = ""
+    Private recordField50 As String = ""
+    Private recordField51 As String = ""
+    Private recordField52 As String = ""
+    Private recordField53 As String = ""
+    Private Col01 As String = ""
+    Private Col02 As String = ""
+    Private Col03 As String = ""
+    Private Col04 As String = ""
+    Private Col05 As String = ""
+    Private Col06 As String = ""
+    Private Col07 As String = ""
+    Private Col08 As String = ""
+    Private Col09 As String = ""
+    Private Col10 As String = ""
+    Private Col11 As String = ""
+    Private Col12 As String = ""
+    Private Col13 As String = ""
+    Private Col14 As String = ""
+    Private Col15 As String = ""
+    Private Col16 As String = ""
+    Private Col17 As String = ""
+    Private Col18 As String = ""
+    Private Col19 As String = ""
+    Private Col20 As String = ""
+    Private Col21 As String = ""
+    Private Col22 As String = ""
+    Private Col23 As String = ""
+    Private Col24 As String = ""
+    Private Col25 As String = ""
+    Private Col26 As String = ""
+    Private Col27 As String = ""
+    Private Col28 As String = ""
+    Private Col29 As String = ""
+    Private Col30 As String = ""
+    Private Col31 As String = ""
+    Private Col32 As String = ""
+    Private Col33 As String = ""
+    Private Col34 As String = ""
+    Private Col35 As String = ""
+    Private Col36 As String = ""
+    Private Col37 As String = ""
+    Private Col38 As String = ""
+    Private Col39 As String = ""
+    Private Col40 As String = ""
+    Private Col41 As String = ""
+    Private Col42 As String = ""
+    Private Col43 As String = ""
+    Private Col44 As String = ""
+    Private Col45 As String = ""
+    Private Col46 As String = ""
+    Private Col47 As String = ""
+    Private Col48 As String = ""
+    Private Col49 As String = ""
+    Private Col50 As String = ""
+    Private Col51 As String = ""
+    Private Col52 As String = ""
+    Private Col53 As String = ""
+    Private lastSerialNo As Double
+    Private zeroRowFound As Boolean
+    Private currentRowIndex As Double
+    ''' <summary>The totals the deductee lines check against; nothing fills it yet.</summary>
+    Private summaryTable As New DataTable
+    Private LastRefSlNo As Double
+    Private blnStopRead As Boolean
+    ''' <summary>The serial of the zero-amount reference lines.</summary>
+    Private SlNo As Double
+
+    ''' <summary>The closing lines after the last deductee: their layout is in no file, so none are written.</summary>
+    Private Function BuildClosingLines(ByVal serial As Double, ByVal recordType As Integer, ByVal batch As String, ByVal lineNo As Double, ByVal challanText As String, ByVal hasZero As Boolean, ByVal allowZero As Boolean) As String
+        Return ""
+    End Function
+
+#End Region
+
 End Class
 End Namespace

@@ -797,3 +797,432 @@ Public Class TimePadDeductee
     Public sVoucher As String = ""
 End Class
 End Namespace
+
+Namespace ExcelTestVB
+''' <summary>One zipped invoice line (piece 76): one field per position.</summary>
+Public Class ZippedInvoiceLine
+    Public HDBill As String = ""
+    Public ZADTyp As String = ""
+    Public ZADt As String = ""
+    Public ZAddcrg As String = ""
+    Public ZAmnt As String = ""
+    Public ZBilDesc As String = ""
+    Public ZBillDate As String = ""
+    Public ZBillName As String = ""
+    Public ZBlank1 As String = ""
+    Public ZBlank2 As String = ""
+    Public ZBlank3 As String = ""
+    Public ZBrkgnname As String = ""
+    Public ZBrokno As String = ""
+    Public ZCRDR As String = ""
+    Public ZCSrNa As String = ""
+    Public ZChlDt As String = ""
+    Public ZChlNo As String = ""
+    Public ZConsgn As String = ""
+    Public ZCrdt As String = ""
+    Public ZDTyp As String = ""
+    Public ZDeclVal As String = ""
+    Public ZDteChk As String = ""
+    Public ZDtlsnderadd As String = ""
+    Public ZErrExp As String = ""
+    Public ZHamali As String = ""
+    Public ZLRREM As String = ""
+    Public ZLRRem1 As String = ""
+    Public ZLSNo As String = ""
+    Public ZLorRmks As String = ""
+    Public ZLorryHire As String = ""
+    Public ZNarr As String = ""
+    Public ZOthVal As String = ""
+    Public ZPD As String = ""
+    Public ZPMt As String = ""
+    Public ZParty As String = ""
+    Public ZPkg As String = ""
+    Public ZRecMode As String = ""
+    Public ZSeqNo As String = ""
+    Public ZStDate As String = ""
+    Public ZStax As String = ""
+    Public ZTotal As String = ""
+    Public Zcsrn As String = ""
+    Public Zletcharge As String = ""
+    Public Zothr As String = ""
+    Public Zremrk As String = ""
+    Public Ztype As String = ""
+    Public zletter As String = ""
+End Class
+
+''' <summary>One 26Q deductee line (piece 75): one field per position.</summary>
+Public Class DeducteeTextRecord
+    Public str1 As String = ""
+    Public str2 As String = ""
+    Public str3 As String = ""
+    Public str4 As String = ""
+    Public str5 As String = ""
+    Public str6 As String = ""
+    Public str7 As String = ""
+    Public str8 As String = ""
+    Public str9 As String = ""
+    Public str10 As String = ""
+    Public str11 As String = ""
+    Public str12 As String = ""
+    Public str13 As String = ""
+    Public str14 As String = ""
+    Public str15 As String = ""
+    Public str16 As String = ""
+    Public str17 As String = ""
+    Public str18 As String = ""
+    Public str19 As String = ""
+    Public str20 As String = ""
+    Public str21 As String = ""
+    Public str22 As String = ""
+    Public str23 As String = ""
+    Public str24 As String = ""
+    Public str25 As String = ""
+    Public str26 As String = ""
+    Public str27 As String = ""
+    Public str28 As String = ""
+    Public str29 As String = ""
+    Public str30 As String = ""
+    Public str31 As String = ""
+    Public str32 As String = ""
+    Public str33 As String = ""
+    Public str34 As String = ""
+    Public str35 As String = ""
+    Public str36 As String = ""
+    Public str37 As String = ""
+    Public str38 As String = ""
+    Public str39 As String = ""
+    Public str40 As String = ""
+    Public str41 As String = ""
+    Public str42 As String = ""
+    Public str43 As String = ""
+    Public str44 As String = ""
+    Public str45 As String = ""
+    Public str46 As String = ""
+    Public str47 As String = ""
+    Public str48 As String = ""
+    Public str49 As String = ""
+    Public str50 As String = ""
+    Public str51 As String = ""
+    Public str52 As String = ""
+    Public str53 As String = ""
+    Public str54 As String = ""
+End Class
+
+''' <summary>The record and the sheet the 26Q parse works on (piece 75 imports these by name).</summary>
+Partial Public NotInheritable Class clsExcelHandler
+    Public Shared ObjClsRecord As New DeducteeTextRecord
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property ActiveDataTab As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+End Class
+
+''' <summary>The text file the 26Q lines are written to (piece 75). Nothing opens it yet, so it writes nowhere.</summary>
+Partial Public NotInheritable Class FileHandler
+    Public Shared oWriter As IO.TextWriter = IO.TextWriter.Null
+End Class
+
+''' <summary>The progress of the 26Q parse (piece 75); the form shows none, so it is only kept.</summary>
+Partial Public NotInheritable Class clsActivityHandler
+    Public Shared Progress As String = ""
+
+    Public Shared Sub UpdateProgress(ByVal text As String)
+        Progress = text
+    End Sub
+End Class
+End Namespace
+
+Namespace AppCore
+''' <summary>The sheet, year and helpers the challan deductee lines use (piece 74 imports AppCore).</summary>
+Partial Public NotInheritable Class GlobalModule
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property ActiveSheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return ExcelTestVB.CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property AssessmentYear As Double
+        Get
+            Return ModGlobal.dblAssessmentYear
+        End Get
+    End Property
+
+    ''' <summary>The number of the last challan; nothing sets it yet.</summary>
+    Public Shared LastChallanNo As Double
+
+    Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ExcelTestVB.frmExcelSave.ReplaceText(text, find, replacement)
+    End Function
+
+    ''' <summary>The text cut or padded with spaces on the right to the given length.</summary>
+    Public Shared Function CheckDate(ByVal text As String, ByVal length As Integer) As String
+        Dim value As String = If(text, "")
+        If value.Length > length Then Return value.Substring(0, length)
+        Return value.PadRight(length)
+    End Function
+
+    ''' <summary>The code in a "name (code)" text, or the text itself when it has none.</summary>
+    Public Shared Function ConvertCode(ByVal text As String) As String
+        Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(If(text, ""), "\(([^)]*)\)")
+        If m.Success Then Return m.Groups(1).Value
+        Return If(text, "")
+    End Function
+
+    Public Shared Sub AddLog(ByVal text As String)
+        ExcelTestVB.LogFile.ShowLog(text, "GlobalModule", "")
+    End Sub
+
+    Public Shared Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        ModGlobal.WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>There is no wait window: the main window's cursor goes back to normal.</summary>
+    Public Shared Sub HideWaitForm()
+        My.Forms.Frm_ExcelUtility.Cursor = Cursors.Default
+    End Sub
+End Class
+
+''' <summary>The counters and text helpers of the challan deductee lines (piece 74).</summary>
+Partial Public NotInheritable Class DataModule
+    Public Shared RecordCounter As Double
+    Public Shared NilRecordCount As Double
+
+    ''' <summary>The text trimmed, without line breaks and tabs.</summary>
+    Public Shared Function CleanText(ByVal text As String) As String
+        Return Trim(If(text, "").Replace(vbCr, "").Replace(vbLf, "").Replace(vbTab, ""))
+    End Function
+
+    ''' <summary>A cell's text as the text file writes it: trimmed, in capitals.</summary>
+    Public Shared Function NormalizeText(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Public Shared Function FormatCellText(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+End Class
+End Namespace
+
+''' <summary>A cell's value without line breaks and tabs, trimmed (piece 74).</summary>
+Partial Public NotInheritable Class TextHelper
+    Public Shared Function CleanValue(ByVal text As String) As String
+        Return AppCore.DataModule.CleanText(text)
+    End Function
+End Class
+
+Namespace ExcelTestVB
+''' <summary>One acknowledgement line (piece 77): one field per position.</summary>
+Public Class AcknowledgementLine
+    Public ACKData As String = ""
+    Public Ack1 As String = ""
+    Public Ack2 As String = ""
+    Public Ack3 As String = ""
+    Public Ack4 As String = ""
+    Public Ack5 As String = ""
+    Public Ack6 As String = ""
+    Public Ack7 As String = ""
+    Public Ack8 As String = ""
+    Public Ack9 As String = ""
+    Public Ack10 As String = ""
+    Public Ack11 As String = ""
+    Public Ack12 As String = ""
+    Public Ack13 As String = ""
+    Public Ack14 As String = ""
+    Public Ack15 As String = ""
+    Public Ack16 As String = ""
+    Public Ack17 As String = ""
+    Public Ack18 As String = ""
+    Public Ack19 As String = ""
+    Public Ack20 As String = ""
+    Public Ack21 As String = ""
+    Public Ack22 As String = ""
+    Public Ack23 As String = ""
+    Public Ack24 As String = ""
+    Public Ack25 As String = ""
+    Public Ack26 As String = ""
+    Public Ack27 As String = ""
+    Public Ack28 As String = ""
+    Public Ack29 As String = ""
+    Public Ack30 As String = ""
+    Public Ack31 As String = ""
+    Public Ack32 As String = ""
+    Public Ack33 As String = ""
+    Public Ack34 As String = ""
+    Public Ack35 As String = ""
+    Public Ack36 As String = ""
+    Public Ack37 As String = ""
+    Public Ack38 As String = ""
+    Public Ack39 As String = ""
+    Public Ack40 As String = ""
+    Public Ack41 As String = ""
+    Public Ack42 As String = ""
+    Public Ack43 As String = ""
+    Public Ack44 As String = ""
+    Public Ack45 As String = ""
+    Public Ack46 As String = ""
+    Public Ack47 As String = ""
+    Public Ack48 As String = ""
+    Public Ack49 As String = ""
+    Public Ack50 As String = ""
+    Public Ack51 As String = ""
+    Public Ack52 As String = ""
+    Public Ack53 As String = ""
+End Class
+
+''' <summary>The reference line being built (piece 79): one field per position.</summary>
+Partial Public NotInheritable Class DedRow
+    Public Shared Col01 As String = ""
+    Public Shared Col02 As String = ""
+    Public Shared Col03 As String = ""
+    Public Shared Col04 As String = ""
+    Public Shared Col05 As String = ""
+    Public Shared Col06 As String = ""
+    Public Shared Col07 As String = ""
+    Public Shared Col08 As String = ""
+    Public Shared Col09 As String = ""
+    Public Shared Col10 As String = ""
+    Public Shared Col11 As String = ""
+    Public Shared Col12 As String = ""
+    Public Shared Col13 As String = ""
+    Public Shared Col14 As String = ""
+    Public Shared Col15 As String = ""
+    Public Shared Col16 As String = ""
+    Public Shared Col17 As String = ""
+    Public Shared Col18 As String = ""
+    Public Shared Col19 As String = ""
+    Public Shared Col20 As String = ""
+    Public Shared Col21 As String = ""
+    Public Shared Col22 As String = ""
+    Public Shared Col23 As String = ""
+    Public Shared Col24 As String = ""
+    Public Shared Col25 As String = ""
+    Public Shared Col26 As String = ""
+    Public Shared Col27 As String = ""
+    Public Shared Col28 As String = ""
+    Public Shared Col29 As String = ""
+    Public Shared Col30 As String = ""
+    Public Shared Col31 As String = ""
+    Public Shared Col32 As String = ""
+    Public Shared Col33 As String = ""
+    Public Shared Col34 As String = ""
+    Public Shared Col35 As String = ""
+    Public Shared Col36 As String = ""
+    Public Shared Col37 As String = ""
+    Public Shared Col38 As String = ""
+    Public Shared Col39 As String = ""
+    Public Shared Col40 As String = ""
+    Public Shared Col41 As String = ""
+    Public Shared Col42 As String = ""
+    Public Shared Col43 As String = ""
+    Public Shared Col44 As String = ""
+    Public Shared Col45 As String = ""
+    Public Shared Col46 As String = ""
+    Public Shared Col47 As String = ""
+    Public Shared Col48 As String = ""
+    Public Shared Col49 As String = ""
+    Public Shared Col50 As String = ""
+    Public Shared Col51 As String = ""
+    Public Shared Col52 As String = ""
+    Public Shared Col53 As String = ""
+    Public Shared SectionValue As String = ""
+End Class
+End Namespace
+
+Namespace Modules
+''' <summary>The sheets, table, writer and helpers of the deductee lines (piece 78).</summary>
+Partial Public NotInheritable Class MainModule
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property SourceSheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return ExcelTestVB.CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    Public Shared TargetSheet As DevExpress.Spreadsheet.Worksheet
+    ''' <summary>The deductee rows the lines are made from; nothing fills it yet.</summary>
+    Public Shared ScratchTable As New DataTable
+    ''' <summary>The text file the lines are written to. Nothing opens it yet, so it writes nowhere.</summary>
+    Public Shared OutputWriter As IO.TextWriter = IO.TextWriter.Null
+
+    Public Shared ReadOnly Property FinancialYear As Double
+        Get
+            Return Val(ModGlobal.financialYear)
+        End Get
+    End Property
+
+    Public Shared Function CleanText(ByVal text As Object) As String
+        Return AppCore.DataModule.CleanText(If(text Is Nothing OrElse IsDBNull(text), "", CStr(text)))
+    End Function
+
+    Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ExcelTestVB.frmExcelSave.ReplaceText(text, find, replacement)
+    End Function
+
+    Public Shared Sub WriteLog(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        ExcelTestVB.LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    ''' <summary>There is no status line: the main window's cursor goes back to normal.</summary>
+    Public Shared Sub ResetStatus()
+        My.Forms.Frm_ExcelUtility.Cursor = Cursors.Default
+    End Sub
+End Class
+
+''' <summary>The line counters of the deductee lines (piece 78).</summary>
+Partial Public NotInheritable Class RecordCounters
+    Public Shared LineNumber As Double
+    Public Shared MatchCount As Double
+End Class
+
+Partial Public NotInheritable Class TextHelper
+    Public Shared Function ToText(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return CStr(value)
+    End Function
+End Class
+End Namespace
+
+Namespace Core
+''' <summary>The table, writer and helpers of the reference lines (piece 79).</summary>
+Partial Public NotInheritable Class ModMain
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property DataSheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return ExcelTestVB.CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    ''' <summary>The deductee rows the lines are made from; nothing fills it yet.</summary>
+    Public Shared DeducteeTable As New DataTable
+    ''' <summary>The text file the lines are written to. Nothing opens it yet, so it writes nowhere.</summary>
+    Public Shared OutWriter As IO.TextWriter = IO.TextWriter.Null
+    ''' <summary>The last date (as year, month and day digits) whose rows are taken; nothing sets it yet.</summary>
+    Public Shared UptoDate As Double
+
+    Public Shared ReadOnly Property FinYear As Double
+        Get
+            Return Val(ModGlobal.financialYear)
+        End Get
+    End Property
+
+    Public Shared Function CleanText(ByVal text As Object) As String
+        Return AppCore.DataModule.CleanText(If(text Is Nothing OrElse IsDBNull(text), "", CStr(text)))
+    End Function
+
+    Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ExcelTestVB.frmExcelSave.ReplaceText(text, find, replacement)
+    End Function
+
+    Public Shared Function PadZero(ByVal text As Object, ByVal length As Integer) As String
+        Return If(text Is Nothing OrElse IsDBNull(text), "", CStr(text)).PadLeft(length, "0"c)
+    End Function
+End Class
+
+''' <summary>The step the program is at (piece 79); nothing sets it yet.</summary>
+Partial Public NotInheritable Class AppState
+    Public Shared ProcessCode As Double
+End Class
+End Namespace
