@@ -28,7 +28,7 @@ Namespace ExcelTestVB
                 Dim lrRemark As String
 
                 ' Row indices 0 and 1 are never read.
-                For lr = 2 To lastRow
+                For lr As Integer = 2 To lastRow
                     Dim dtVal As Date
                     ' Blank column 8 text gives Val 0, so it takes this branch. chk1 is only set
                     ' inside this branch, so passing blnchk = True keeps this branch from running

@@ -23,6 +23,7 @@ Partial Public Class Frm_ExcelUtility
             Dim TextLine = ""
             Dim sb As New Text.StringBuilder
             Dim CountEntry As Double = 1
+            Dim RowNo As Integer
             ' Batch numbers start one past the given start: a StartSrNo of 4 makes the first
             ' line's batch 5.
             SrNo = StartSrNo + 1

@@ -38,6 +38,7 @@ Partial Public Class Frm_ExcelUtility
             Dim totals As String
             Dim boolNotExported As Boolean
             Dim iCount As Double
+            Dim Year, Month As String
             Dim fso As New Scripting.FileSystemObject
             Dim myLastRowTDSSheet As Integer = MyTDSSheet.GetDataRange().BottomRowIndex
 

@@ -16,6 +16,7 @@ Partial Public Class Frm_ExcelUtility
     Private Function TRCSV_Tranjection(ByVal acc_branch As Integer, ByVal acc_year As String, ByVal Srl As Integer, Optional ByVal CategoryID As String = "", Optional ByVal Blank_Default_YEAR As Boolean = False, Optional ByVal Is_Default_YEAR As Boolean = False, Optional ByVal FileName As String = "") As String
         Dim sCode As String
         Dim sName As String
+        Dim CLOSING As String
         Try
             Dim Year1 As Integer = CInt(Val(Replace(CategoryID, LookupText(6871), "")))
             Dim sb As New System.Text.StringBuilder

@@ -1444,5 +1444,543 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
+#Region "Pieces 80, 81: dummy deductee and TDS array lines"
+
+    ''' <summary>The year the dummy deductee lines compare with.</summary>
+    Private ReadOnly Property GetTDS_FYYear As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    Private DummyDeductCnt As Double
+    Private LastRcNo As Double
+    Private IsDummyFound As Boolean
+
+    ''' <summary>The TDS lines built so far, by index.</summary>
+    Private arrayTDS() As TdsArrayLine = {}
+    Private ITSectionCode As Double
+    Private IsTDSArrayFilled As Boolean
+
+    ' The fields of a TDS line written outside arrayTDS (piece 81; some are shared with pieces 83 and 100).
+    Private DeducteeCode As String = ""
+    Private SectionCode As String = ""
+    Private TypOfRec As String = ""
+    Private RecordMode As String = ""
+    Private LastDeducteePAN As String = ""
+    Private LastPANRefNo As String = ""
+    Private LastTotalTaxDeducted As String = ""
+    Private LastTotalTaxDeposited As String = ""
+    Private TotalPurchaseValue As String = ""
+    Private DateOfDeduction As String = ""
+    Private GrossingUpIndicator As String = ""
+    Private BookEntryFlag As String = ""
+    Private FurnishingDate As String = ""
+    Private Remarks2 As String = ""
+    Private Remarks3 As String = ""
+    Private CertificateNo As String = ""
+    Private RemittanceRate As String = ""
+    Private RemittanceNature As String = ""
+    Private AcknowledgementNo As String = ""
+    Private CountryCode As String = ""
+    Private PayHeadCode1 As String = ""
+    Private PayHeadCode2 As String = ""
+    Private PayHeadDetail As String = ""
+    Private PayHeadCode3 As String = ""
+    Private RecordIndicator As String = ""
+    Private ChallanRecordNo As String = ""
+    Private SequenceNo As String = ""
+    Private DeducteePAN As String = ""
+    Private DedudateeRefNo As String = ""
+    Private Surcharge As String = ""
+    Private EducationCess As String = ""
+    Private TotalTaxDeposited As String = ""
+    Private TotalTaxDeducted As String = ""
+    Private DeductionRatePercent As String = ""
+    Private Reason As String = ""
+
+    ''' <summary>The pay head code of a transaction: its text trimmed, in capitals.</summary>
+    Private Function GetPayHeadCode(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    ''' <summary>The dummy deductee lines' fields written outside DDRec, and the DDRec record (piece 80 imports these).</summary>
+    Public NotInheritable Class SitManegement
+        Public Shared g_01 As String = ""
+        Public Shared g_02 As String = ""
+        Public Shared g_03 As String = ""
+        Public Shared g_04 As String = ""
+        Public Shared g_05 As String = ""
+        Public Shared g_06 As String = ""
+        Public Shared g_07 As String = ""
+        Public Shared g_08 As String = ""
+        Public Shared g_09 As String = ""
+        Public Shared g_10 As String = ""
+        Public Shared g_11 As String = ""
+        Public Shared g_12 As String = ""
+        Public Shared g_13 As String = ""
+        Public Shared g_14 As String = ""
+        Public Shared g_15 As String = ""
+        Public Shared g_16 As String = ""
+        Public Shared g_17 As String = ""
+        Public Shared g_18 As String = ""
+        Public Shared g_19 As String = ""
+        Public Shared g_20 As String = ""
+        Public Shared g_21 As String = ""
+        Public Shared g_22 As String = ""
+        Public Shared g_23 As String = ""
+        Public Shared g_24 As String = ""
+        Public Shared g_25 As String = ""
+        Public Shared g_26 As String = ""
+        Public Shared g_27 As String = ""
+        Public Shared g_28 As String = ""
+        Public Shared g_29 As String = ""
+        Public Shared g_30 As String = ""
+        Public Shared g_31 As String = ""
+        Public Shared g_32 As String = ""
+        Public Shared g_33 As String = ""
+        Public Shared g_34 As String = ""
+        Public Shared g_35 As String = ""
+        Public Shared g_36 As String = ""
+        Public Shared g_37 As String = ""
+        Public Shared g_38 As String = ""
+        Public Shared g_39 As String = ""
+        Public Shared g_40 As String = ""
+        Public Shared g_41 As String = ""
+        Public Shared g_42 As String = ""
+
+        ''' <summary>The dummy deductee line being built: one field per position.</summary>
+        Public NotInheritable Class DDRec
+        Public Shared SecCode As String = ""
+        Public Shared g_01 As String = ""
+        Public Shared g_02 As String = ""
+        Public Shared g_03 As String = ""
+        Public Shared g_04 As String = ""
+        Public Shared g_05 As String = ""
+        Public Shared g_06 As String = ""
+        Public Shared g_07 As String = ""
+        Public Shared g_08 As String = ""
+        Public Shared g_09 As String = ""
+        Public Shared g_10 As String = ""
+        Public Shared g_11 As String = ""
+        Public Shared g_12 As String = ""
+        Public Shared g_13 As String = ""
+        Public Shared g_14 As String = ""
+        Public Shared g_15 As String = ""
+        Public Shared g_16 As String = ""
+        Public Shared g_17 As String = ""
+        Public Shared g_18 As String = ""
+        Public Shared g_19 As String = ""
+        Public Shared g_20 As String = ""
+        Public Shared g_21 As String = ""
+        Public Shared g_22 As String = ""
+        Public Shared g_23 As String = ""
+        Public Shared g_24 As String = ""
+        Public Shared g_25 As String = ""
+        Public Shared g_26 As String = ""
+        Public Shared g_27 As String = ""
+        Public Shared g_28 As String = ""
+        Public Shared g_29 As String = ""
+        Public Shared g_30 As String = ""
+        Public Shared g_31 As String = ""
+        Public Shared g_32 As String = ""
+        Public Shared g_33 As String = ""
+        Public Shared g_34 As String = ""
+        Public Shared g_35 As String = ""
+        Public Shared g_36 As String = ""
+        Public Shared g_37 As String = ""
+        Public Shared g_38 As String = ""
+        Public Shared g_39 As String = ""
+        Public Shared g_40 As String = ""
+        Public Shared g_41 As String = ""
+        Public Shared g_42 As String = ""
+        Public Shared g_43 As String = ""
+        Public Shared g_44 As String = ""
+        Public Shared g_45 As String = ""
+        Public Shared g_46 As String = ""
+        Public Shared g_47 As String = ""
+        Public Shared g_48 As String = ""
+        Public Shared g_49 As String = ""
+        Public Shared g_50 As String = ""
+        Public Shared g_51 As String = ""
+        Public Shared g_52 As String = ""
+        Public Shared g_53 As String = ""
+        End Class
+    End Class
+
+#End Region
+
+#Region "Pieces 82, 83: TCS collection lines and assessee lines"
+
+    ''' <summary>The party rows the TCS collection lines are made from; nothing fills it yet.</summary>
+    Private INDT As New DataTable
+
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Private ReadOnly Property ActiveSheet As Worksheet
+        Get
+            Return SpreadsheetControl1.Document.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    Private ReadOnly Property CurrentFY As Double
+        Get
+            Return Val(financialYear)
+        End Get
+    End Property
+
+    Private SrNo As Double
+    Private HasRows As Boolean
+    Private LastEntryNo As Double
+
+    ' The fields of a TCS collection line (piece 82).
+    Private cSectionCode As String = ""
+    Private cBatch As String = ""
+    Private cRecordHeader As String = ""
+    Private cFileName As String = ""
+    Private cCollectorAIN As String = ""
+    Private strRow As String = ""
+    Private cCollectionTotal As String = ""
+    Private strBlank As String = ""
+    Private strAllIn As String = ""
+    Private strMID As String = ""
+    Private strPName As String = ""
+    Private strAIN As String = ""
+    Private strPan As String = ""
+    Private strMinorHead As String = ""
+    Private cAmt As String = ""
+    Private cSProvAmt As String = ""
+    Private cTCSAmt As String = ""
+    Private cInterestAmt As String = ""
+    Private cTSChallanTransferred As String = ""
+    Private cOtherAmt As String = ""
+    Private cDateChallanTransferred As String = ""
+    Private cTotalAmt As String = ""
+    Private cTotalDeposit As String = ""
+    Private cDateReceipt As String = ""
+    Private cDateDeposit As String = ""
+    Private cTSRefNo As String = ""
+    Private cRate As String = ""
+    Private cMisc As String = ""
+    Private cSerialNo As String = ""
+    Private cSpace As String = ""
+    Private cTransCode As String = ""
+    Private cFiller1 As String = ""
+    Private cFiller2 As String = ""
+    Private cLateFeeClass As String = ""
+    Private cStatus As String = ""
+    Private cDeducteeCode As String = ""
+    Private cDeducteeMasterDateAdded As String = ""
+    Private cPanChnalResubmit As String = ""
+    Private cDeducteeName As String = ""
+    Private CNeddNewD As String = ""
+    Private cNeddAckNo As String = ""
+    Private cNeddDateAdded As String = ""
+
+    Private Function ToStringValue(ByVal value As Object) As String
+        Return NullCheckString(value)
+    End Function
+
+    Private Function AddLeadingZero(ByVal text As Object, ByVal length As Integer) As String
+        Return PreAddZero(text, length)
+    End Function
+
+    Private Function AddPreZero(ByVal text As Object, ByVal length As Integer) As String
+        Return PreAddZero(text, length)
+    End Function
+
+    Private Function ReplaceStr(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    ''' <summary>The minor head of a head of account: its code trimmed, in capitals.</summary>
+    Private Function Set_HOA_BOT_CT_MID(ByVal headCode As String) As String
+        Return UCase(Trim(headCode))
+    End Function
+
+    ''' <summary>The TDS sheet and master rows the assessee lines read; nothing sets them yet.</summary>
+    Private MyTDSSheet As Worksheet
+    Private dtMaster As New DataTable
+    ''' <summary>The assessee lines built so far, by index.</summary>
+    Private arrDXC() As AssesseeLine = {}
+    Private DXCIndex As Double
+    Private ItemIndex As Double
+    Private LastRowCount As Double
+    Private boolAccountBanksAedNotExported As Boolean
+
+    Private ReadOnly Property FinancialYearStart As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    ' The fields of an assessee line written outside arrDXC (piece 83).
+    Private AssNo As String = ""
+    Private TLNo As String = ""
+    Private RuleName As String = ""
+    Private TLSerial As String = ""
+    Private MyRowNo As String = ""
+    Private IsCalc As String = ""
+    Private BilNo As String = ""
+    Private BillPeriod As String = ""
+    Private CompanyAddress As String = ""
+    Private Reference As String = ""
+    Private BookedExpenses As String = ""
+    Private TdsDeducted As String = ""
+    Private RateOfTds As String = ""
+    Private PartNoOfChallan As String = ""
+    Private TdsDeposited As String = ""
+    Private StorDate As String = ""
+    Private AmountCredited As String = ""
+    Private BankDate As String = ""
+    Private DateTrans As String = ""
+    Private RateActApp As String = ""
+    Private CertificateNumber As String = ""
+    Private RemitNoChnNo As String = ""
+    Private BranchCode As String = ""
+    Private remark1 As String = ""
+    Private remark2 As String = ""
+    Private NatureOfPayment As String = ""
+    Private AmtTransferedDedDate As String = ""
+    Private BankName As String = ""
+    Private MyMasterSheetDate As String = ""
+    Private MyAssesseeNo As String = ""
+    Private DedType As String = ""
+    Private CompanyPan As String = ""
+    Private Tds As String = ""
+    Private RuleTds As String = ""
+
+    Private Sub SaveDetails(ByVal text As String)
+        LogFile.ShowLog(text, Me.Name, "")
+    End Sub
+
+    ''' <summary>The text with XML's special characters written as entities.</summary>
+    Private Function FormatXMLStr(ByVal text As Object) As String
+        Return Security.SecurityElement.Escape(NullCheckString(text))
+    End Function
+
+#End Region
+
+#Region "Pieces 85, 86: ledger CSV and quarterly record lines"
+
+    ''' <summary>The parameters sheet of the open workbook, as the ledger and quarterly lines name it.</summary>
+    Private ReadOnly Property CTRL_SHEET As Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    Private ReadOnly Property xlInfoSheet As Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    ''' <summary>The sheet and rows the ledger lines read; nothing sets them yet.</summary>
+    Private CURR_SHEET As Worksheet
+    Private CURR_EX_TAB As New DataTable
+    ''' <summary>The text files the ledger and quarterly lines are written to. Nothing opens them yet, so they write nowhere.</summary>
+    Private logMessage As IO.TextWriter = IO.TextWriter.Null
+
+    Private ReadOnly Property CURR_FIN_YEAR As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    Private Default_Row_Count As Double
+    Private CURR_CSV_Row_IX As Double
+    Private CURR_CSV_Year_Count As Double
+    Private CURR_EX_Row_IX As Double
+    Private Last_SrlNo As Double
+    Private Has_Default_Entry As Boolean
+    ''' <summary>The export format and the nature id of the ledger lines; nothing sets them yet.</summary>
+    Private EXPORT_FORMAT As String = ""
+    Private NATURE_ID As Double
+
+    ' The fields of a ledger line written outside DefaultRow (piece 85).
+    Private TDS_Rule As String = ""
+    Private REF As String = ""
+    Private ENTRY_TYPE As String = ""
+    Private branchYear As String = ""
+    Private Account_No As String = ""
+    Private Account_SrNo As String = ""
+    Private ENTRY_MODE As String = ""
+    Private ACCOUNT_CD As String = ""
+    Private ACCOUNT_NM As String = ""
+    Private DESCRIPT As String = ""
+    Private PARY_CD As String = ""
+    Private ACCNTCATNAME As String = ""
+    Private ParentName As String = ""
+    Private CATEGORY_CD As String = ""
+    Private OpeningBalance As String = ""
+    Private DR As String = ""
+    Private CR As String = ""
+    Private DRTYPE As String = ""
+    Private Total_DR As String = ""
+    Private CRTYPE As String = ""
+    Private CHILD_DR As String = ""
+    Private Total_CR As String = ""
+    Private VDATE As String = ""
+    Private TRANDT As String = ""
+    Private FILENM As String = ""
+    Private NARRATION As String = ""
+    Private HEADNM As String = ""
+    Private SHORTNM As String = ""
+    Private ORDBY As String = ""
+    Private CLONO As String = ""
+    Private LR As String = ""
+    Private PINVNO As String = ""
+    Private TDS_Sections As String = ""
+    Private Sinvno As String = ""
+    Private SLS_PUR As String = ""
+    Private DOC_NO As String = ""
+    Private PAYMENT_BY As String = ""
+    Private CHEQUE_NO As String = ""
+    Private Param_chqdate As String = ""
+    Private RECONCILE As String = ""
+    Private ReconDate As String = ""
+    Private CRMemoNo As String = ""
+    Private BODY As String = ""
+    Private CHALFILNO As String = ""
+    Private GR_NO As String = ""
+    Private Guid_HEAD_ID As String = ""
+    Private Guid_Branch_ID As String = ""
+    Private BANK_NM As String = ""
+    Private BANK_ADDRESS As String = ""
+    Private BANK_ACNO As String = ""
+    Private BANK_IFSC As String = ""
+    Private LINKED_CD As String = ""
+
+    Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>The code in a "name (code)" text, as the ledger and party codes are written.</summary>
+    Private Function GetLedgerCode(ByVal text As Object) As String
+        Return ExtractCode(NullCheckString(text))
+    End Function
+
+    Private Function GetPartyCode(ByVal text As Object) As String
+        Return ExtractCode(NullCheckString(text))
+    End Function
+
+    Private Function GetAccountCode(ByVal text As Object) As String
+        Return ExtractCode(NullCheckString(text))
+    End Function
+
+    ''' <summary>The name in a "name (code)" text.</summary>
+    Private Function GetLedgerName(ByVal text As Object) As String
+        Return GetPartyName(NullCheckString(text))
+    End Function
+
+    ''' <summary>A name as the text file writes it: trimmed, in capitals.</summary>
+    Private Function PadName(ByVal text As Object) As String
+        Return FormatName(NullCheckString(text))
+    End Function
+
+    Private Function PadCode(ByVal text As Object, ByVal length As Integer) As String
+        Return PreAddZero(text, length)
+    End Function
+
+    ''' <summary>A date as the ledger and quarterly lines write it.</summary>
+    Private Function FormatDate(ByVal value As Date) As String
+        Return value.ToString(FormatPattern)
+    End Function
+
+    Private Function getDateFormat(ByVal value As Date) As String
+        Return FormatDate(value)
+    End Function
+
+    ''' <summary>The field separator of the quarterly lines (piece 86).</summary>
+    Private Function BN() As String
+        Return FieldSeparator()
+    End Function
+
+    Private Function NormalizeText(ByVal text As Object) As String
+        Return CleanText(text)
+    End Function
+
+    Private Function ReplaceAll(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ReplaceText(text, find, replacement)
+    End Function
+
+    Private Function FixedText(ByVal text As Object, ByVal length As Integer) As String
+        Return SetLength(text, length)
+    End Function
+
+    ''' <summary>A rate's code as the text file writes it: the rate with two decimals.</summary>
+    Private Function GetRateCode(ByVal text As Object) As String
+        Return FormatAmount(NullCheckString(text), 2)
+    End Function
+
+    ''' <summary>The rows the quarterly lines are made from, and the row they are at; nothing fills them yet.</summary>
+    Private DtExcel As New DataTable
+    Private DCTDS As New SheetRowCursor
+
+    Private ReadOnly Property gYear As String
+        Get
+            Return financialYear
+        End Get
+    End Property
+
+    Private gBatchNo As Double
+    Private gCountRecordNumber As Double
+    Private gChallanCount As Double
+    Private gLastMonth As Double
+    Private gLastRowNumber As Double
+    Private gCountInvoiceNumber As Boolean
+    Private qtHeader As String = ""
+    Private qtDeductee As String = ""
+    Private qtInvoice As String = ""
+    Private gFormNo As String = ""
+
+    ' The fields of a quarterly line written outside qRecord (piece 86).
+    Private qsHighEduCess As String = ""
+    Private qsTdsType As String = ""
+    Private qsRowNumber As String = ""
+    Private qsPaymentType As String = ""
+    Private qsSection As String = ""
+    Private qsTdsExchangeRate As String = ""
+    Private qsHsn As String = ""
+    Private qsReverseChargeYN As String = ""
+    Private qsTdsYn As String = ""
+    Private qsValueExTaxInr As String = ""
+    Private qsTdsDeductedInInr As String = ""
+    Private qsValueExTaxInForeign As String = ""
+    Private qsActualDeductionInForeign As String = ""
+    Private qsTdsDeductibleInForeign As String = ""
+    Private qsRateOfTax As String = ""
+    Private qsTaxDeductedAtSource As String = ""
+    Private qsTaxDeposited As String = ""
+    Private qsDateCr As String = ""
+    Private qsDateDeduction As String = ""
+    Private qsTypeOfPaymentEcf As String = ""
+    Private qsLinkType As String = ""
+    Private qsCertificateNo As String = ""
+    Private qsDateOfIssue As String = ""
+    Private qsTypeOfPayment As String = ""
+    Private qsCertificateNoEcf As String = ""
+    Private qsRefrenceNumberEcf As String = ""
+    Private qsBsrCode As String = ""
+    Private qsFeeDeductedPayable As String = ""
+    Private qsSurcharge As String = ""
+    Private qsCessAdd As String = ""
+    Private qsTotalTaxesDeposit As String = ""
+    Private qsDateDeductionDftc As String = ""
+    Private qsPanDeductee As String = ""
+    Private qsPanStatus As String = ""
+    Private qsFiller1 As String = ""
+    Private qsFiller2 As String = ""
+    Private qsFiller3 As String = ""
+    Private qsFiller4 As String = ""
+    Private qsFiller5 As String = ""
+
+    ''' <summary>Records that a handler caught an exception (piece 85 calls it with nothing to add).</summary>
+    Private Sub CatchMessage()
+        catchmessage("", Me.Name, "")
+    End Sub
+
+#End Region
+
 End Class
 End Namespace

@@ -1226,3 +1226,387 @@ Partial Public NotInheritable Class AppState
     Public Shared ProcessCode As Double
 End Class
 End Namespace
+
+Namespace ExcelTestVB
+''' <summary>One TDS line (piece 81): one field per position.</summary>
+Public Class TdsArrayLine
+    Public AcknowledgementNo As String = ""
+    Public AmountPaid As String = ""
+    Public BatchNumber As String = ""
+    Public BookEntryFlag As String = ""
+    Public CertificateNo As String = ""
+    Public ChallanRecordNo As String = ""
+    Public CountryCode As String = ""
+    Public DateOfDeduction As String = ""
+    Public DeducteeCode As String = ""
+    Public DeducteeName As String = ""
+    Public DeducteePAN As String = ""
+    Public DeductionRatePercent As String = ""
+    Public DedudateeRefNo As String = ""
+    Public DepositDate As String = ""
+    Public EducationCess As String = ""
+    Public EmployeeSrNo As String = ""
+    Public FurnishingDate As String = ""
+    Public GrossingUpIndicator As String = ""
+    Public LastDeducteePAN As String = ""
+    Public LastPANRefNo As String = ""
+    Public LastTotalTaxDeducted As String = ""
+    Public LastTotalTaxDeposited As String = ""
+    Public OtherAmount As String = ""
+    Public PayHeadCode1 As String = ""
+    Public PayHeadCode2 As String = ""
+    Public PayHeadCode3 As String = ""
+    Public PayHeadDetail As String = ""
+    Public PaymentDate As String = ""
+    Public Reason As String = ""
+    Public RecordIndicator As String = ""
+    Public RecordMode As String = ""
+    Public Remarks2 As String = ""
+    Public Remarks3 As String = ""
+    Public RemittanceNature As String = ""
+    Public RemittanceRate As String = ""
+    Public Reserved1 As String = ""
+    Public Reserved2 As String = ""
+    Public Reserved3 As String = ""
+    Public SectionCode As String = ""
+    Public SectionName As String = ""
+    Public SequenceNo As String = ""
+    Public Surcharge As String = ""
+    Public TDSAmount As String = ""
+    Public TotalPurchaseValue As String = ""
+    Public TotalTaxDeducted As String = ""
+    Public TotalTaxDeposited As String = ""
+    Public TypOfRec As String = ""
+End Class
+
+''' <summary>The serial, codes and helpers of the dummy deductee lines (piece 80).</summary>
+Partial Public NotInheritable Class TdsGlobals
+    Public Shared SalesTaxDNo As Double
+
+    ''' <summary>The section code (the code table of piece 87).</summary>
+    Public Shared Function GetSectionCode(ByVal section As Object) As String
+        Return My.Forms.Frm_ExcelUtility.getSectionCodeFY2013(If(section Is Nothing OrElse IsDBNull(section), "", CStr(section)))
+    End Function
+
+    ''' <summary>An acknowledgement number as the text file writes it: its digits only.</summary>
+    Public Shared Function FormatAckNo(ByVal text As String) As String
+        Return New String(If(text, "").Where(Function(ch) Char.IsDigit(ch)).ToArray())
+    End Function
+
+    ''' <summary>A flag as the text file writes it: trimmed, in capitals.</summary>
+    Public Shared Function FormatFlag(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+End Class
+
+''' <summary>The row the TDS array lines are at (piece 81).</summary>
+Partial Public NotInheritable Class GlobalVars
+    Public Shared outcount As Integer
+End Class
+
+''' <summary>The sheet, year and helpers of the TDS array lines (piece 81).</summary>
+Partial Public NotInheritable Class oDataGrid
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property DataSheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property Financialyear As String
+        Get
+            Return ModGlobal.financialYear
+        End Get
+    End Property
+
+    Public Shared Function PadText(ByVal text As String, ByVal length As Integer) As String
+        Return If(text, "").PadLeft(length, "0"c)
+    End Function
+
+    Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return frmExcelSave.ReplaceText(text, find, replacement)
+    End Function
+End Class
+
+''' <summary>The row number and code helpers of the TDS array lines (piece 81).</summary>
+Partial Public NotInheritable Class ModTDS
+    Public Shared RowNumber As Double
+
+    Public Shared Function GetSectionCode(ByVal section As String) As String
+        Return TdsGlobals.GetSectionCode(section)
+    End Function
+
+    ''' <summary>A remittance or country code as the text file writes it: trimmed, in capitals.</summary>
+    Public Shared Function GetRemittanceCode(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Public Shared Function GetCountryCode(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+End Class
+End Namespace
+
+Namespace Utility
+''' <summary>The sheet, deductee rows and text helpers of the dummy deductee lines (piece 80 imports Utility).</summary>
+Partial Public NotInheritable Class GeneralFunc
+    ''' <summary>The active sheet of the open workbook.</summary>
+    Public Shared ReadOnly Property WrkSheet As DevExpress.Spreadsheet.Worksheet
+        Get
+            Return ExcelTestVB.CommonClass.wb16BABACE.Worksheets.ActiveWorksheet
+        End Get
+    End Property
+
+    ''' <summary>The deductee rows the lines are made from; nothing fills it yet.</summary>
+    Public Shared DtDeductee As New DataTable
+
+    Public Shared Function ReplaceStr(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
+        Return ExcelTestVB.frmExcelSave.ReplaceText(text, find, replacement)
+    End Function
+
+    ''' <summary>A name with only its letters, digits and spaces.</summary>
+    Public Shared Function CleanName(ByVal text As String) As String
+        Return New String(If(text, "").Where(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = " "c).ToArray())
+    End Function
+
+    ''' <summary>The text without underscores, cut to the given length.</summary>
+    Public Shared Function RemoveUnderScore(ByVal text As String, ByVal length As Integer) As String
+        Return Strings.Left(Replace(If(text, ""), "_", ""), length)
+    End Function
+End Class
+End Namespace
+
+''' <summary>A value as text; Nothing and DBNull give an empty text (piece 80).</summary>
+Partial Public NotInheritable Class TextFunc
+    Public Shared Function NullToStr(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return CStr(value)
+    End Function
+End Class
+
+Namespace ExcelTestVB
+''' <summary>One assessee line (piece 83): one field per position.</summary>
+Public Class AssesseeLine
+    Public AmountCredited As String = ""
+    Public AmountPaid As String = ""
+    Public AmtTransferedDedDate As String = ""
+    Public AssNo As String = ""
+    Public BankDate As String = ""
+    Public BankName As String = ""
+    Public BilNo As String = ""
+    Public BillPeriod As String = ""
+    Public BookedExpenses As String = ""
+    Public BranchCode As String = ""
+    Public CertificateNumber As String = ""
+    Public ChallanNo As String = ""
+    Public CompanyAddress As String = ""
+    Public CompanyPan As String = ""
+    Public DateTrans As String = ""
+    Public DedType As String = ""
+    Public DeducteeCode As String = ""
+    Public DeducteeName As String = ""
+    Public DeductionSection As String = ""
+    Public ExemptionAmount As String = ""
+    Public IsCalc As String = ""
+    Public Month As String = ""
+    Public MyAssesseeNo As String = ""
+    Public MyMasterSheetDate As String = ""
+    Public MyRowNo As String = ""
+    Public NatureOfPayment As String = ""
+    Public OriginalSection As String = ""
+    Public PartNoOfChallan As String = ""
+    Public RateActApp As String = ""
+    Public RateOfTds As String = ""
+    Public Reference As String = ""
+    Public Remark3 As String = ""
+    Public Remark4 As String = ""
+    Public Remark5 As String = ""
+    Public RemitNoChnNo As String = ""
+    Public RuleName As String = ""
+    Public RuleTds As String = ""
+    Public SectionCode As String = ""
+    Public StorDate As String = ""
+    Public TAN As String = ""
+    Public TLNo As String = ""
+    Public TLSerial As String = ""
+    Public Tds As String = ""
+    Public TdsDeducted As String = ""
+    Public TdsDeposited As String = ""
+    Public Year As String = ""
+    Public remark1 As String = ""
+    Public remark2 As String = ""
+End Class
+
+''' <summary>The TCS collection line being built (piece 82): one field per position.</summary>
+Partial Public NotInheritable Class TCSRec
+    Public Shared CNeddNewD As String = ""
+    Public Shared cAmt As String = ""
+    Public Shared cBatch As String = ""
+    Public Shared cCollectionTotal As String = ""
+    Public Shared cCollectorAIN As String = ""
+    Public Shared cDateChallanTransferred As String = ""
+    Public Shared cDateDeposit As String = ""
+    Public Shared cDateReceipt As String = ""
+    Public Shared cDeducteeCode As String = ""
+    Public Shared cDeducteeMasterDateAdded As String = ""
+    Public Shared cDeducteeName As String = ""
+    Public Shared cDefaultStatus As String = ""
+    Public Shared cFileName As String = ""
+    Public Shared cFiller1 As String = ""
+    Public Shared cFiller2 As String = ""
+    Public Shared cFiller3 As String = ""
+    Public Shared cFiller4 As String = ""
+    Public Shared cFiller5 As String = ""
+    Public Shared cFiller6 As String = ""
+    Public Shared cFiller8 As String = ""
+    Public Shared cFiller9 As String = ""
+    Public Shared cFiller10 As String = ""
+    Public Shared cFiller11 As String = ""
+    Public Shared cInterestAmt As String = ""
+    Public Shared cInterestClass As String = ""
+    Public Shared cLateFeeClass As String = ""
+    Public Shared cMisc As String = ""
+    Public Shared cNeddAckNo As String = ""
+    Public Shared cNeddDateAdded As String = ""
+    Public Shared cNeddTransferred As String = ""
+    Public Shared cNewcImp As String = ""
+    Public Shared cOtherAmt As String = ""
+    Public Shared cPanChnalResubmit As String = ""
+    Public Shared cRate As String = ""
+    Public Shared cRecordHeader As String = ""
+    Public Shared cSProvAmt As String = ""
+    Public Shared cSectionCode As String = ""
+    Public Shared cSerialNo As String = ""
+    Public Shared cSpace As String = ""
+    Public Shared cStatus As String = ""
+    Public Shared cTCSAmt As String = ""
+    Public Shared cTSChallanTransferred As String = ""
+    Public Shared cTSRefNo As String = ""
+    Public Shared cTotalAmt As String = ""
+    Public Shared cTotalDeposit As String = ""
+    Public Shared cTransCode As String = ""
+    Public Shared strAIN As String = ""
+    Public Shared strAllIn As String = ""
+    Public Shared strBlank As String = ""
+    Public Shared strMID As String = ""
+    Public Shared strMinorHead As String = ""
+    Public Shared strPName As String = ""
+    Public Shared strPan As String = ""
+    Public Shared strRow As String = ""
+End Class
+End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The ledger line being built (piece 85): one field per position.</summary>
+Partial Public NotInheritable Class DefaultRow
+    Public Shared ACCNTCATNAME As String = ""
+    Public Shared ACCOUNT_CD As String = ""
+    Public Shared ACCOUNT_NM As String = ""
+    Public Shared Account_No As String = ""
+    Public Shared Account_SrNo As String = ""
+    Public Shared BANK_ACNO As String = ""
+    Public Shared BANK_ADDRESS As String = ""
+    Public Shared BANK_IFSC As String = ""
+    Public Shared BANK_NM As String = ""
+    Public Shared BODY As String = ""
+    Public Shared CATEGORY_CD As String = ""
+    Public Shared CHALFILNO As String = ""
+    Public Shared CHEQUE_NO As String = ""
+    Public Shared CHILD_DR As String = ""
+    Public Shared CLONO As String = ""
+    Public Shared CLOSING As String = ""
+    Public Shared CR As String = ""
+    Public Shared CRMemoNo As String = ""
+    Public Shared CRTYPE As String = ""
+    Public Shared DESCRIPT As String = ""
+    Public Shared DOC_NO As String = ""
+    Public Shared DR As String = ""
+    Public Shared DRTYPE As String = ""
+    Public Shared ENTRY_MODE As String = ""
+    Public Shared ENTRY_TYPE As String = ""
+    Public Shared FILENM As String = ""
+    Public Shared GR_NO As String = ""
+    Public Shared Guid_Branch_ID As String = ""
+    Public Shared Guid_HEAD_ID As String = ""
+    Public Shared HEADNM As String = ""
+    Public Shared LINKED_CD As String = ""
+    Public Shared LR As String = ""
+    Public Shared NARRATION As String = ""
+    Public Shared ORDBY As String = ""
+    Public Shared OpeningBalance As String = ""
+    Public Shared PARY_CD As String = ""
+    Public Shared PAYMENT_BY As String = ""
+    Public Shared PINVNO As String = ""
+    Public Shared Param_chqdate As String = ""
+    Public Shared ParentName As String = ""
+    Public Shared RECONCILE As String = ""
+    Public Shared REF As String = ""
+    Public Shared ReconDate As String = ""
+    Public Shared SHORTNM As String = ""
+    Public Shared SLS_PUR As String = ""
+    Public Shared Sinvno As String = ""
+    Public Shared TDS_Rule As String = ""
+    Public Shared TDS_Sections As String = ""
+    Public Shared TRANDT As String = ""
+    Public Shared Total_CR As String = ""
+    Public Shared Total_DR As String = ""
+    Public Shared VDATE As String = ""
+    Public Shared branchYear As String = ""
+End Class
+
+''' <summary>The quarterly line being built (piece 86): one field per position.</summary>
+Partial Public NotInheritable Class qRecord
+    Public Shared qsActualDeductionInForeign As String = ""
+    Public Shared qsBsrCode As String = ""
+    Public Shared qsCertificateNo As String = ""
+    Public Shared qsCertificateNoEcf As String = ""
+    Public Shared qsCessAdd As String = ""
+    Public Shared qsDateCr As String = ""
+    Public Shared qsDateDeduction As String = ""
+    Public Shared qsDateDeductionDftc As String = ""
+    Public Shared qsDateOfIssue As String = ""
+    Public Shared qsFeeDeductedPayable As String = ""
+    Public Shared qsFiller1 As String = ""
+    Public Shared qsFiller2 As String = ""
+    Public Shared qsFiller3 As String = ""
+    Public Shared qsFiller4 As String = ""
+    Public Shared qsFiller5 As String = ""
+    Public Shared qsFiller6 As String = ""
+    Public Shared qsFiller7 As String = ""
+    Public Shared qsFiller8 As String = ""
+    Public Shared qsFiller9 As String = ""
+    Public Shared qsFiller10 As String = ""
+    Public Shared qsHighEduCess As String = ""
+    Public Shared qsHsn As String = ""
+    Public Shared qsLinkType As String = ""
+    Public Shared qsPanDeductee As String = ""
+    Public Shared qsPanStatus As String = ""
+    Public Shared qsPaymentType As String = ""
+    Public Shared qsRateOfTax As String = ""
+    Public Shared qsRefrenceNumberEcf As String = ""
+    Public Shared qsReverseChargeYN As String = ""
+    Public Shared qsRowNumber As String = ""
+    Public Shared qsSection As String = ""
+    Public Shared qsSurcharge As String = ""
+    Public Shared qsTaxDeductedAtSource As String = ""
+    Public Shared qsTaxDeposited As String = ""
+    Public Shared qsTdsDeductedInInr As String = ""
+    Public Shared qsTdsDeductibleInForeign As String = ""
+    Public Shared qsTdsExchangeRate As String = ""
+    Public Shared qsTdsType As String = ""
+    Public Shared qsTdsYn As String = ""
+    Public Shared qsTotalTaxesDeposit As String = ""
+    Public Shared qsTypeOfPayment As String = ""
+    Public Shared qsTypeOfPaymentEcf As String = ""
+    Public Shared qsValueExTaxInForeign As String = ""
+    Public Shared qsValueExTaxInr As String = ""
+    Public Shared qtDeductee As String = ""
+    Public Shared qtHeader As String = ""
+    Public Shared qtInvoice As String = ""
+End Class
+
+''' <summary>The sheet row a line is read from (piece 86).</summary>
+Public Class SheetRowCursor
+    Public index As Integer
+End Class
+End Namespace
