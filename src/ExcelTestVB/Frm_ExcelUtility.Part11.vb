@@ -1982,5 +1982,400 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
+#Region "Pieces 92, 93, 95: regular return, shareholder and annexure tables"
+
+    ''' <summary>A table with the given columns, each holding any value.</summary>
+    Private Shared Function NewTableOf(ByVal columns() As String) As DataTable
+        Dim table As New DataTable
+        For Each name As String In columns
+            table.Columns.Add(name, GetType(Object))
+        Next
+        Return table
+    End Function
+
+    ''' <summary>The regular return rows (piece 92), with the columns the reader fills.</summary>
+    Private tblTDS24QXlsxDemo1Regular As New DataTable
+
+    Private Sub CreateTblTDSXlsxDemo1Regular()
+        tblTDS24QXlsxDemo1Regular = NewTableOf({"ReceiptNumber", "DateOfPayment", "DateOfDeduction", "Address", "ParentStateDDO", "CodeOfParentSBr", "ItChallanNumber", "SurchargeChallanNumber", "SurchargeVerificationNumber", "Bsr", "BsrSurcharge", "TaxDeposited", "Surcharge", "EducationCess", "IntrestOnTaxPayable", "IntrestOnDelayDeduction", "Fee", "Penalty", "Interest", "OfficeOfDDO", "MajorHead", "MinorHead", "Remarks", "DeductionSection", "DeductorReferenceNumber", "AadhaarStatus", "HasPan", "PanStatus", "PensionerType", "DateOfBirth", "ZeroandLowerRate", "TotalAmountPaidCredited", "AmountPaid", "TaxDeducted", "IntrestOnDelayDeductionTaxDeducted", "TaxDeposit", "IntrestOnDelayDeductionTaxDeposit", "EduCessTaxPayable", "RateOfDeduction", "DividendConsideredAmount", "Natureofpayment", "TaxDeductionDeposited", "DateOfDeduction1", "ReceiptNumber1", "TaxDeducted1", "dblSurcharge1", "EducationCess1", "InterestOnDelayedDeduction1", "InterestOnDelayedDeposit1", "TaxDeposited1", "LowerRate", "DividendAmount", "DateOfDeduction2", "ReceiptNumber2", "TaxDeducted2", "dblSurcharge2", "EducationCess2", "InterestOnDelayedDeduction2", "InterestOnDelayedDeposit2", "TaxDeposited2", "LowerRate2", "NatureOfPayment2", "AmountPaid2", "TaxDeduct2", "LowerTaxDeductionRate", "LowerTaxDeductionCertificateNo", "TaxDeductionLowerRate", "IncomeTaxDetermined"})
+    End Sub
+
+    ''' <summary>The sheet the regular return is read from, and the parameters sheet; nothing sets the name yet.</summary>
+    Private dmworksheet As Worksheet
+    Private gstrSheetTDSRegular As String = ""
+    Private gstrFiscalYear As String = ""
+    Private RowCnt As Double
+
+    Private ReadOnly Property gWorksheet As Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    Private ReadOnly Property SheetNameTDSXlsxFileRegular As String
+        Get
+            Return gstrSheetTDSRegular
+        End Get
+    End Property
+
+    ''' <summary>The value a blank rate code is stored as.</summary>
+    Private Const NotApplicable As String = "NA"
+
+    ''' <summary>The stand-in draws no cell borders, so there are none to take off.</summary>
+    Private Sub SetAllBorderTypeNone(ByVal sheetName As String, ByVal range As String, ByVal style As String)
+    End Sub
+
+    Private Sub ErrorDetails(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>The shareholder rows (piece 93), with the columns the reader fills.</summary>
+    Private Dt_TDS_Share As DataTable = NewTableOf({"Company_Id", "Share", "Date", "PanNo", "PanStatus", "DeductionRate", "ResidentialStatus", "IT_Total", "VAT_Total", "PAN_Total", "SHBN_Total", "Gross_Interest", "TDS_Deduction", "Remark1", "Remark2", "Bill_no", "Cn1", "Cn2", "Cn3", "CN4", "Cn5", "Cn6", "Cn7", "Cn8", "p1", "p2", "Extra_23", "Extra_24", "Extra_25", "p3", "p4", "v1", "v2", "v3", "v4", "s1", "s2", "s3", "s4", "B1", "B2", "B3", "B4", "SCB", "C_D_IDBI", "jan", "feb", "mar", "apr", "Extra_46", "Extra_47", "Extra_48", "Extra_49", "Extra_50", "Extra_51", "Extra_52", "Extra_53", "Extra_54", "Extra_55", "Extra_56", "Extra_57", "Extra_58", "Extra_59", "Extra_60", "Extra_61", "Extra_62", "Extra_63", "Extra_64", "Extra_65", "Extra_66", "Extra_67"})
+    Private Document As IWorkbook
+    Private ws1 As Worksheet
+    ''' <summary>The shareholder sheet's name; nothing sets it yet.</summary>
+    Private SheetName_TDS_Share As String = ""
+    Private Count_Total As Double
+    Private ResultTotal As Double
+    Private YearDate As String = ""
+
+    ''' <summary>The parameters sheet of the open workbook.</summary>
+    Private ReadOnly Property ws As Worksheet
+        Get
+            Return objCommon.Sheet_Name
+        End Get
+    End Property
+
+    ''' <summary>Brings the spreadsheet to the front, as the readers start.</summary>
+    Private Sub Set_Focus_Excel_Sheet()
+        SpreadsheetControl1.Focus()
+    End Sub
+
+    ''' <summary>Ends a failed read: the wait cursor goes.</summary>
+    Private Sub Ent_Ctrl_L()
+        prgbar_Close()
+    End Sub
+
+    Private Sub Write_Log(ByVal message As Object, ByVal source As Object, ByVal procedure As Object)
+        LogFile.ShowLog(message, source, procedure)
+    End Sub
+
+    ' The annexure table's columns (piece 95), each named by its own name.
+    Private ReadOnly Cell_No001 As New AnnexureColumn("Cell_No001")
+    Private ReadOnly Cell_No002 As New AnnexureColumn("Cell_No002")
+    Private ReadOnly Cell_No003 As New AnnexureColumn("Cell_No003")
+    Private ReadOnly Cell_No004 As New AnnexureColumn("Cell_No004")
+    Private ReadOnly Cell_No005 As New AnnexureColumn("Cell_No005")
+    Private ReadOnly Cell_No006 As New AnnexureColumn("Cell_No006")
+    Private ReadOnly Cell_No007 As New AnnexureColumn("Cell_No007")
+    Private ReadOnly Cell_No008 As New AnnexureColumn("Cell_No008")
+    Private ReadOnly Cell_No009 As New AnnexureColumn("Cell_No009")
+    Private ReadOnly Cell_No011 As New AnnexureColumn("Cell_No011")
+    Private ReadOnly Cell_No012 As New AnnexureColumn("Cell_No012")
+    Private ReadOnly Cell_No013 As New AnnexureColumn("Cell_No013")
+    Private ReadOnly Cell_No014 As New AnnexureColumn("Cell_No014")
+    Private ReadOnly Cell_No015 As New AnnexureColumn("Cell_No015")
+    Private ReadOnly Cell_No016 As New AnnexureColumn("Cell_No016")
+    Private ReadOnly Cell_No017 As New AnnexureColumn("Cell_No017")
+    Private ReadOnly Cell_No018 As New AnnexureColumn("Cell_No018")
+    Private ReadOnly Cell_No020 As New AnnexureColumn("Cell_No020")
+    Private ReadOnly Cell_No021 As New AnnexureColumn("Cell_No021")
+    Private ReadOnly Cell_No022 As New AnnexureColumn("Cell_No022")
+    Private ReadOnly Cell_No023 As New AnnexureColumn("Cell_No023")
+    Private ReadOnly Cell_No024 As New AnnexureColumn("Cell_No024")
+    Private ReadOnly Cell_No025 As New AnnexureColumn("Cell_No025")
+    Private ReadOnly Cell_No026 As New AnnexureColumn("Cell_No026")
+    Private ReadOnly Cell_No027 As New AnnexureColumn("Cell_No027")
+    Private ReadOnly Cell_No028 As New AnnexureColumn("Cell_No028")
+    Private ReadOnly Cell_No029 As New AnnexureColumn("Cell_No029")
+    Private ReadOnly Cell_No030 As New AnnexureColumn("Cell_No030")
+
+#End Region
+
+#Region "Pieces 100-104: TDS, AAR, departmental, regular and liability tables"
+
+    ' The columns of the TDS table and the values the TDS reader compares with (piece 100), each named by its own name.
+    Private Const C_TotalTaxDepositBook As String = "TotalTaxDepositBook"
+    Private Const DateOfDeposit As String = "DateOfDeposit"
+    Private Const TransferVoucherChallanNo As String = "TransferVoucherChallanNo"
+    Private Const C_TDSSheet As String = "TDSSheet"
+    Private Const C_Misc_TDSRef As String = "Misc_TDSRef"
+    Private Const C_TDSRowNo As String = "TDSRowNo"
+    Private Const C_TDSSheetName As String = "TDSSheetName"
+    Private Const Column1 As String = "Column1"
+    Private Const strNameOfDeductee As String = "strNameOfDeductee"
+    Private Const C_PANOfDeductee As String = "PANOfDeductee"
+    Private Const C_DeducteeRefernceNo As String = "DeducteeRefernceNo"
+    Private Const C_GrossAmount As String = "GrossAmount"
+    Private Const C_SurchargeAmount As String = "SurchargeAmount"
+    Private Const C_EducationCessAmount As String = "EducationCessAmount"
+    Private Const C_TotalTax As String = "TotalTax"
+    Private Const C_InterestAmount As String = "InterestAmount"
+    Private Const C_OtherAmount As String = "OtherAmount"
+    Private Const C_coltdsRow As String = "coltdsRow"
+    Private Const C_ImportSuccesMsz As String = "ImportSuccesMsz"
+    Private Const C_TDSDateType1 As String = "TDSDateType1"
+    Private Const C_TDSDateType2 As String = "TDSDateType2"
+    Private Const C_TDSDateType3 As String = "TDSDateType3"
+    Private Const C_TDSMMyY As String = "mmyy"
+    Private Const C_TDSYM As String = "ym"
+    Private Const C_TDSYmD As String = "ymd"
+    Private Const C_TDSmY As String = "my"
+    Private Const C_TDSmyy As String = "myy"
+    Private Const C_TDSmmy As String = "mmy"
+    Private Const C_Tdsm As String = "m"
+    Private Const C_TDSMyM As String = "mym"
+    Private objSplittFYEAR As Double
+    Private objDefaultFyear As Double
+    ''' <summary>The TDS rows read from the sheet.</summary>
+    Private dt_Tds_Data As New DataTable
+
+    ''' <summary>Makes dt_Tds_Data anew with the TDS reader's columns.</summary>
+    Private Sub cls_Create_Remove_DataTable()
+        dt_Tds_Data = NewTableOf({C_TDSRowNo, C_TDSSheetName, Column1, strNameOfDeductee, C_PANOfDeductee, C_DeducteeRefernceNo, C_GrossAmount, C_SurchargeAmount, C_EducationCessAmount, C_TotalTax, C_InterestAmount, C_OtherAmount, C_TotalTaxDepositBook, DateOfDeposit, TransferVoucherChallanNo})
+    End Sub
+
+    Private Function get_Lower(ByVal text As Object) As String
+        Return LCase(NullCheckString(text))
+    End Function
+
+    Private Function get_String(ByVal text As Object) As String
+        Return NullCheckString(text)
+    End Function
+
+    Private Sub Save_LogEntry(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    ''' <summary>The log is written at once; there is no queue to clear.</summary>
+    Private Sub ClearLogQue()
+    End Sub
+
+    ' The columns of the AAR table and the form codes the AAR reader compares with (piece 101), each named by its own name.
+    Private Const TAXDEDUCTEDAT_ISSPANHOLDEROTHR As String = "TAXDEDUCTEDAT_ISSPANHOLDEROTHR"
+    Private Const PANNumber As String = "PANNumber"
+    Private Const EICPersonal As String = "EICPersonal"
+    Private Const ASSESSEE_NAME As String = "ASSESSEE_NAME"
+    Private Const FATHER_NAME As String = "FATHER_NAME"
+    Private Const FlatDoorBuilding As String = "FlatDoorBuilding"
+    Private Const TowmRoadStreet As String = "TowmRoadStreet"
+    Private Const AreaLocality As String = "AreaLocality"
+    Private Const CITY As String = "CITY"
+    Private Const STATE As String = "STATE"
+    Private Const PINCode As String = "PINCode"
+    Private Const TELEPHONE_NUM As String = "TELEPHONE_NUM"
+    Private Const MOBIL_NUM As String = "MOBIL_NUM"
+    Private Const EMAIL_ID As String = "EMAIL_ID"
+    Private Const GSTN As String = "GSTN"
+    Private Const DDOREGNo As String = "DDOREGNo"
+    Private Const RuleNO As String = "RuleNO"
+    Private Const TDS_CIRCLE_WARDNUM As String = "TDS_CIRCLE_WARDNUM"
+    Private Const NATURE_OF_PAYMENT As String = "NATURE_OF_PAYMENT"
+    Private Const RateAsAttrct_NO_PAN_HLDR As String = "RateAsAttrct_NO_PAN_HLDR"
+    Private Const RateAsAttrctOTH_THAN_NO_PAN_HLDR As String = "RateAsAttrctOTH_THAN_NO_PAN_HLDR"
+    Private Const RateAsPer_DTAA_NO_PAN_HLDR As String = "RateAsPer_DTAA_NO_PAN_HLDR"
+    Private Const RateAsPer_DTAA_OTH_THAN_NO_PAN_HLDR As String = "RateAsPer_DTAA_OTH_THAN_NO_PAN_HLDR"
+    Private Const AMTTDSDEPFORPrd As String = "AMTTDSDEPFORPrd"
+    Private Const FirstFormCode As String = "FirstFormCode"
+    Private Const EICForFirstForm As String = "EICForFirstForm"
+    Private Const OtherFormCode1 As String = "OtherFormCode1"
+    Private Const OtherFormCode2 As String = "OtherFormCode2"
+    Private Const OtherFormCode3 As String = "OtherFormCode3"
+    Private Const OtherFormCode4 As String = "OtherFormCode4"
+    Private Const OtherFormCode5 As String = "OtherFormCode5"
+    Private Const OtherFormCode6 As String = "OtherFormCode6"
+    Private Const EICForOtherForms As String = "EICForOtherForms"
+    Private Const EICDefault As String = "EICDefault"
+    Private Const LogFillStarted As String = "LogFillStarted"
+    Private Const LogFillFinished As String = "LogFillFinished"
+    Private Const LogSource As String = "LogSource"
+    Private Const LogDetail As String = "LogDetail"
+    Private Const NACode As String = "NA"
+    Private Const DefaultPINCode As String = "000000"
+    Private Const RowErrorMessage As String = "Error in row "
+    ''' <summary>The workbook and sheets the AAR reader works on.</summary>
+    Private ReadOnly SAppMngr_ExcelUtility As New AarSheetSet
+
+    Private Sub LogRequestPanPcBsepwise()
+        LogFile.ShowLog("AAR read started", Me.Name, "FillC_R_24_AAR")
+    End Sub
+
+    ' The departmental reader's hidden strings (piece 102): each is the one look-up's text for its number.
+    Private ReadOnly Property iStr06 As String
+        Get
+            Return StringDecoder.GetString(6)
+        End Get
+    End Property
+    Private ReadOnly Property iStr209 As String
+        Get
+            Return StringDecoder.GetString(209)
+        End Get
+    End Property
+    Private ReadOnly Property iStr86 As String
+        Get
+            Return StringDecoder.GetString(86)
+        End Get
+    End Property
+    Private ReadOnly Property iStr401 As String
+        Get
+            Return StringDecoder.GetString(401)
+        End Get
+    End Property
+    Private ReadOnly Property iStr30 As String
+        Get
+            Return StringDecoder.GetString(30)
+        End Get
+    End Property
+    Private ReadOnly Property iStr50 As String
+        Get
+            Return StringDecoder.GetString(50)
+        End Get
+    End Property
+    Private ReadOnly Property iStr663 As String
+        Get
+            Return StringDecoder.GetString(663)
+        End Get
+    End Property
+    Private ReadOnly Property iStr630 As String
+        Get
+            Return StringDecoder.GetString(630)
+        End Get
+    End Property
+    Private ReadOnly Property iStr619 As String
+        Get
+            Return StringDecoder.GetString(619)
+        End Get
+    End Property
+    Private ReadOnly Property iStr634 As String
+        Get
+            Return StringDecoder.GetString(634)
+        End Get
+    End Property
+    Private ReadOnly Property iStr664 As String
+        Get
+            Return StringDecoder.GetString(664)
+        End Get
+    End Property
+    Private ReadOnly Property iStr668 As String
+        Get
+            Return StringDecoder.GetString(668)
+        End Get
+    End Property
+    Private ReadOnly Property iStr673 As String
+        Get
+            Return StringDecoder.GetString(673)
+        End Get
+    End Property
+    Private ReadOnly Property iStr679 As String
+        Get
+            Return StringDecoder.GetString(679)
+        End Get
+    End Property
+    Private ReadOnly Property iStr686 As String
+        Get
+            Return StringDecoder.GetString(686)
+        End Get
+    End Property
+    Private ReadOnly Property iStr700 As String
+        Get
+            Return StringDecoder.GetString(700)
+        End Get
+    End Property
+    Private ReadOnly Property iStr716 As String
+        Get
+            Return StringDecoder.GetString(716)
+        End Get
+    End Property
+    Private ReadOnly Property iStr750 As String
+        Get
+            Return StringDecoder.GetString(750)
+        End Get
+    End Property
+    Private ReadOnly Property iStr802 As String
+        Get
+            Return StringDecoder.GetString(802)
+        End Get
+    End Property
+    Private ReadOnly Property iStr818 As String
+        Get
+            Return StringDecoder.GetString(818)
+        End Get
+    End Property
+    Private ReadOnly Property iStr658 As String
+        Get
+            Return StringDecoder.GetString(658)
+        End Get
+    End Property
+    Private ReadOnly Property iStr825 As String
+        Get
+            Return StringDecoder.GetString(825)
+        End Get
+    End Property
+    Private ReadOnly Property iStr838 As String
+        Get
+            Return StringDecoder.GetString(838)
+        End Get
+    End Property
+    Private ReadOnly Property iStr854 As String
+        Get
+            Return StringDecoder.GetString(854)
+        End Get
+    End Property
+    Private ReadOnly Property iStr867 As String
+        Get
+            Return StringDecoder.GetString(867)
+        End Get
+    End Property
+    Private ReadOnly Property iStr886 As String
+        Get
+            Return StringDecoder.GetString(886)
+        End Get
+    End Property
+    Private ReadOnly Property iStr1058 As String
+        Get
+            Return StringDecoder.GetString(1058)
+        End Get
+    End Property
+    Private ReadOnly Property iStr1108 As String
+        Get
+            Return StringDecoder.GetString(1108)
+        End Get
+    End Property
+    Private ReadOnly Property iStr1161 As String
+        Get
+            Return StringDecoder.GetString(1161)
+        End Get
+    End Property
+    Private ReadOnly Property iStr1208 As String
+        Get
+            Return StringDecoder.GetString(1208)
+        End Get
+    End Property
+    Private ReadOnly Property iStr702 As String
+        Get
+            Return StringDecoder.GetString(702)
+        End Get
+    End Property
+    ''' <summary>The department type of the departmental rows; nothing sets it yet.</summary>
+    Private strDeptType As String = ""
+    Private objBook As IWorkbook
+    Private objSheet As Worksheet
+
+    ''' <summary>Empties the departmental rows read before.</summary>
+    Private Sub DeletethedatafromtemporaryDepartmentalTransactionsDetails()
+        If dtFormNinec IsNot Nothing Then dtFormNinec.Clear()
+    End Sub
+
+    Private Sub LogException(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        WriteErrorLog(message, source, detail)
+    End Sub
+
+    ''' <summary>Shows the spreadsheet's content again after a read.</summary>
+    Private Sub readspreadsheetcontent()
+        SpreadsheetControl1.Refresh()
+    End Sub
+
+#End Region
+
 End Class
 End Namespace

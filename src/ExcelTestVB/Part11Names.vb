@@ -1610,3 +1610,160 @@ Public Class SheetRowCursor
     Public index As Integer
 End Class
 End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The name of a column of the annexure table (piece 95).</summary>
+Public Class AnnexureColumn
+    Public Sub New(ByVal name As String)
+        CreateAnnextureTDS_Cash_itThresholdAdentry = name
+    End Sub
+
+    Public ReadOnly Property CreateAnnextureTDS_Cash_itThresholdAdentry As String
+End Class
+End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The workbook and sheets the AAR reader works on (piece 101).</summary>
+Public Class AarSheetSet
+    Public CurrentWorkbook As DevExpress.Spreadsheet.IWorkbook
+    Public CurrentWorksheet As DevExpress.Spreadsheet.Worksheet
+    Public CurrentTSASheet As DevExpress.Spreadsheet.Worksheet
+
+    ''' <summary>A cell's text as the reader compares it: trimmed, in capitals.</summary>
+    Public Function The_String_Value_of_first_Row(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
+
+    Public Sub UpdateStatus(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    ''' <summary>Ends the update the failed read had begun.</summary>
+    Public Sub ResetAfterError()
+        If CurrentWorkbook IsNot Nothing Then CurrentWorkbook.EndUpdate()
+    End Sub
+End Class
+
+''' <summary>The names of the sheets the AAR reader reads (piece 101), each named by its own name.</summary>
+Partial Public NotInheritable Class SheetNames
+    Public Const C_R_24_AAR As String = "C_R_24_AAR"
+    Public Const TSA As String = "TSA"
+End Class
+End Namespace
+
+Namespace ExcelTestVB.CoreDevexpress
+''' <summary>The workbook and sheets the TDS reader works on (piece 100 imports these by name).</summary>
+Partial Public NotInheritable Class BaseClass
+    Public Shared ExcelBook As DevExpress.Spreadsheet.IWorkbook
+    Public Shared ExcelWorkSheet As DevExpress.Spreadsheet.Worksheet
+    Public Shared ExcelWorkSheet_TDSRef As DevExpress.Spreadsheet.Worksheet
+End Class
+End Namespace
+
+Namespace ExcelTestVB
+''' <summary>The workbook, sheet, table, column names and log helpers of the regular TDS reader (piece 103 imports these by name).</summary>
+Partial Public NotInheritable Class CustomHelpers
+    Public Shared ExApp As DevExpress.Spreadsheet.IWorkbook
+    Public Shared wSheet As DevExpress.Spreadsheet.Worksheet
+    ''' <summary>The text of the public-methods cell, once read.</summary>
+    Public Shared gClass_PublicMethods As String = ""
+    ''' <summary>How many entries the activity log holds, and how often its prompt was shown.</summary>
+    Public Shared i_ActiveLog As Double
+    Public Shared i_CountActiveLogCall As Double
+
+    ' The columns of the regular TDS rows, each named by its own name.
+    Public Const c_ID As String = "ID"
+    Public Const c_RowID As String = "RowID"
+    Public Const c_ActivityID As String = "ActivityID"
+    Public Const c_Customer_Name As String = "Customer_Name"
+    Public Const c_PAN_No As String = "PAN_No"
+    Public Const c_Is_Compnay As String = "Is_Compnay"
+    Public Const c_Date_Of_Birth As String = "Date_Of_Birth"
+    Public Const c_Father_Name As String = "Father_Name"
+    Public Const c_Section_Code As String = "Section_Code"
+    Public Const c_Nature_Of_Payment As String = "Nature_Of_Payment"
+    Public Const c_Mobile_No As String = "Mobile_No"
+    Public Const c_Email_ID As String = "Email_ID"
+    Public Const c_TDS_Amount As String = "TDS_Amount"
+    Public Const c_Total_Amount_Credited As String = "Total_Amount_Credited"
+    Public Const c_Total_TDS_Deposited As String = "Total_TDS_Deposited"
+    Public Const c_Amount_Credited As String = "Amount_Credited"
+    Public Const c_Date_Of_Credit As String = "Date_Of_Credit"
+    Public Const c_Add_State As String = "Add_State"
+    Public Const c_Add1 As String = "Add1"
+    Public Const c_Add2 As String = "Add2"
+    Public Const c_Add3 As String = "Add3"
+    Public Const c_Add_PinCode As String = "Add_PinCode"
+    Public Const c_Add_Country As String = "Add_Country"
+    Public Const c_Email_Address As String = "Email_Address"
+    Public Const c_Select As String = "Select"
+    Public Const c_PostStatus As String = "PostStatus"
+    Public Const c_Is_Deductor As String = "Is_Deductor"
+    Public Const c_Deductor_Email_ID As String = "Deductor_Email_ID"
+    Public Const c_Deducte_Name As String = "Deducte_Name"
+    Public Const c_IsVT_Accno_Freeze_All As String = "IsVT_Accno_Freeze_All"
+
+    ''' <summary>The regular TDS rows read from the sheet.</summary>
+    Public Shared dt_FillExcelData As DataTable = NewTable()
+
+    Private Shared Function NewTable() As DataTable
+        Dim table As New DataTable
+        For Each name As String In {c_Add1, c_Add2, c_Add3, c_ID, c_RowID, c_ActivityID, c_Customer_Name, c_PAN_No, c_Is_Compnay, c_Date_Of_Birth, c_Father_Name, c_Section_Code, c_Nature_Of_Payment, c_Mobile_No, c_Email_ID, c_TDS_Amount, c_Total_Amount_Credited, c_Total_TDS_Deposited, c_Amount_Credited, c_Date_Of_Credit, c_Add_State, c_Add_PinCode, c_Add_Country, c_Email_Address, c_Select, c_PostStatus, c_Is_Deductor, c_Deductor_Email_ID, c_Deducte_Name, c_IsVT_Accno_Freeze_All}
+            table.Columns.Add(name, GetType(Object))
+        Next
+        Return table
+    End Function
+
+    ''' <summary>Records a step of the activity (or an exception) in the log, and counts it.</summary>
+    Public Shared Sub ChangeActivityStatus(ByVal message As Object, ByVal source As Object, ByVal detail As String)
+        i_ActiveLog += 1
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    Public Shared Sub clearActiveLog()
+        i_ActiveLog = 0
+    End Sub
+
+    ''' <summary>There is no activity log panel: the log is the program's log file.</summary>
+    Public Shared Sub ExportLogShow()
+        LogFile.ShowLog("Activity log: " & i_ActiveLog & " entries", "CustomHelpers", "")
+    End Sub
+End Class
+
+''' <summary>The workbook, sheets, table and log of the liability reader (piece 104 imports these by name).</summary>
+Partial Public NotInheritable Class ClsMain
+    Public Shared DocBLC As DevExpress.Spreadsheet.IWorkbook
+    Public Shared WsBLC As DevExpress.Spreadsheet.Worksheet
+    Public Shared WsTDS As DevExpress.Spreadsheet.Worksheet
+    ''' <summary>The names of the liabilities and deductor sheets, each named by its own name.</summary>
+    Public Const WsLiabilities As String = "Liabilities"
+    Public Const WsDeductor As String = "Deductor"
+    ''' <summary>The flow the deductor check follows; nothing sets it yet.</summary>
+    Public Shared sFlowType As String = ""
+    Public Shared sHeadSource As String = ""
+    Public Shared dLiabilityCount As Double
+    ''' <summary>The liability rows read from the sheet.</summary>
+    Public Shared dtLiabilities As New DataTable
+
+    ''' <summary>Makes dtLiabilities anew with the columns the reader fills.</summary>
+    Public Shared Sub PrepareLiabilityTable()
+        dtLiabilities = New DataTable
+        For Each name As String In {"No", "Financial_Year", "GridNo", "Date", "InstTyp", "InstName", "PAN", "InterestAmount", "DeducteeTyp", "InterestTyp", "Percentage", "Remark", "OtherAmountTyp", "InterestFromIncomeTaxRefund", "InterestFromOthers", "TotalAmount", "AccountNo", "ITK_5A", "PropertyAddress", "propertyType", "NumberOfDays", "UndertheHeadSource", "TDSDeposited", "TDSAmountDeposited", "ManuallyAddedInterestAmount", "SecAdjustment"}
+            dtLiabilities.Columns.Add(name, GetType(Object))
+        Next
+    End Sub
+
+    Public Shared Sub LogBLC(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    ''' <summary>The count of liabilities read so far.</summary>
+    Public Shared Sub RefreshStatus()
+        dLiabilityCount = dtLiabilities.Rows.Count
+    End Sub
+
+    ''' <summary>The stand-in keeps no cell formats besides number formats, so there is none to apply.</summary>
+    Public Shared Sub ApplyLiabilityFormat()
+    End Sub
+End Class
+End Namespace
