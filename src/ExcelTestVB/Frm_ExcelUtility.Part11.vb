@@ -64,16 +64,12 @@ Partial Public Class Frm_ExcelUtility
         Return ""
     End Function
 
-    ''' <summary>The employee's total income on the row: the sum of its numeric cells.</summary>
+    ''' <summary>The employee's total income and deductions on the row. The writer names none of the row's
+    ''' columns, so neither can be read: both are 0.</summary>
     Private Function GetTotalIncome(ByVal row As DataRow) As Double
-        Dim total As Double
-        For Each value As Object In row.ItemArray
-            If Not IsDBNull(value) AndAlso IsNumeric(value) Then total += CDbl(value)
-        Next
-        Return total
+        Return 0
     End Function
 
-    ''' <summary>The deductions on the row; the row names no deduction column, so none.</summary>
     Private Function GetDeductionAmt(ByVal row As DataRow) As Double
         Return 0
     End Function
