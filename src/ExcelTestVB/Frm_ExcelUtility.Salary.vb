@@ -133,7 +133,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 
     ''' <summary>A check's start, end or failure, to the program's log (message, source, detail).</summary>
-    Friend Shared Sub WriteLog(ByVal message As Object, ByVal source As Object, ByVal detail As Object)
+    Friend Shared Sub WriteLog(ByVal message As Object, Optional ByVal source As Object = "", Optional ByVal detail As Object = "")
         LogFile.ShowLog(message, source, detail)
     End Sub
 
