@@ -29,8 +29,9 @@ Public Class SalaryTests
         form.SendOption(file, AppStart.FormType26Q)
         form.Show()
         AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
-        ' The verify job sets its main sheet before it calls the salary checks.
+        ' The verify job sets its main sheet and the year read from it before it calls the salary checks.
         ModGlobal.wsMain = form.SpreadsheetControl1.Document.Worksheets("26429")
+        ModGlobal.financialYear = Left(year, 4)
         Return form
     End Function
 

@@ -4,8 +4,16 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>The sheet being verified. The checks name it in many ways; they are all this sheet.</summary>
-    Private verifySheet As Worksheet
+    ''' <summary>The sheet being verified. The checks name it in many ways (the salary checks keep it as
+    ''' ExcelColumn.Worksheet1); they are all this sheet.</summary>
+    Private Property verifySheet As Worksheet
+        Get
+            Return ExcelColumn.Worksheet1
+        End Get
+        Set(value As Worksheet)
+            ExcelColumn.Worksheet1 = value
+        End Set
+    End Property
 
     Private Property Worksheet As Worksheet
         Get
@@ -43,13 +51,11 @@ Partial Public Class Frm_ExcelUtility
         End Set
     End Property
 
-    Private Property Range_Sheet1 As Worksheet
+    ''' <summary>The salary sheet whose PANs the higher-rate check reads.</summary>
+    Private ReadOnly Property Range_Sheet1 As Worksheet
         Get
-            Return verifySheet
+            Return ExcelColumn.Worksheet1
         End Get
-        Set(value As Worksheet)
-            verifySheet = value
-        End Set
     End Property
 
     Private ReadOnly Property ExcelActiveSheetChallan As Worksheet
@@ -60,13 +66,13 @@ Partial Public Class Frm_ExcelUtility
 
     Private ReadOnly Property ExcelActiveSheetSalary As Worksheet
         Get
-            Return verifySheet
+            Return ExcelColumn.Worksheet1
         End Get
     End Property
 
     Private ReadOnly Property ExcelActive194P As Worksheet
         Get
-            Return verifySheet
+            Return book_datatable.sheet_194j_P
         End Get
     End Property
 
@@ -84,7 +90,7 @@ Partial Public Class Frm_ExcelUtility
 
     Private ReadOnly Property ExcelActiveSheetNameSalary As String
         Get
-            Return verifySheet.Name
+            Return ExcelColumn.Worksheet1.Name
         End Get
     End Property
 
