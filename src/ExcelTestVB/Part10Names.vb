@@ -1,0 +1,130 @@
+' Names the main form's pieces 5-48 (part 10) use that no file defined, written from their callers.
+Imports DevExpress.Spreadsheet
+
+Namespace ExcelTestVB
+
+''' <summary>One TDS adjustment entry (piece 16, CalculateAdjustedAmount).</summary>
+Public Structure TDSAdjustment
+    Public Acknowledgement As String
+    Public AdjustedAmount As Double
+End Structure
+
+''' <summary>One row of the salary-head sheet, each field the cell's display text (piece 27, InitlizeSalaryTDS).</summary>
+Public Structure SalaryTypeTDS
+    Public SalaryTypeName As String
+    Public GroupType As String
+    Public Description As String
+    Public Remark As String
+    Public RemarkTransl As String
+    Public OpeBal As String
+    Public Addition As String
+    Public Deduction As String
+    Public Abatments As String
+    Public ContEmployer As String
+    Public Pension As String
+    Public Baremee As String
+    Public InsuranceGroup As String
+    Public Cessie As String
+    Public Punishment As String
+    Public AdaptionBareme As String
+    Public ActualBareminFlag As String
+    Public Holidays As String
+    Public Bonus As String
+    Public NoBonus As String
+    Public AgeUnder As String
+    Public AgeOver As String
+    Public AgeRange2263 As String
+    Public AgeRange1821 As String
+    Public Position As String
+    Public Bonus8PercentFlag As String
+End Structure
+
+''' <summary>One row of the Annexure V sheet, each field the cell's display text (piece 28, Split_PAN).</summary>
+Public Structure Annexure_V_Type
+    Public Annexure_V_Order_No As String
+    Public Annexure_V_PAN As String
+    Public Annexure_V_No As String
+    Public Annexure_V_Emp_Ref_No As String
+    Public Annexure_V_Emp_Title As String
+    Public Annexure_V_Emp_Fname As String
+    Public Annexure_V_Emp_Lname As String
+    Public Annexure_V_DOB As String
+    Public Annexure_V_Father_Name As String
+    Public Annexure_V_Proof_of_Address As String
+    Public Annexure_V_Address1 As String
+    Public Annexure_V_Address2 As String
+    Public Annexure_V_City_Town_District As String
+    Public Annexure_V_State As String
+    Public Annexure_V_Pincode As String
+    Public Annexure_V_Phone_No As String
+    Public Annexure_V_Email As String
+    Public Annexure_V_Flat_Door_Block As String
+    Public Annexure_V_Road_Street_Lane As String
+    Public Annexure_V_Area_Location As String
+    Public Annexure_V_Header_Code As String
+    Public Annexure_V_Code1 As String
+    Public Annexure_V_Code2 As String
+    Public Annexure_V_Code3 As String
+    Public Annexure_V_Code4 As String
+    Public Annexure_V_Code5 As String
+    Public Annexure_V_Section_192_Salary_Total As String
+    Public Annexure_V_Section_192_TDS As String
+    Public Annexure_V_Section_192_Surcharge As String
+    Public Annexure_V_Section_192_Cess As String
+    Public Annexure_V_Certificatenumber_204 As String
+    Public Annexure_V_Date_Deduction_Made_192 As String
+    Public Annexure_V_Section_194A_banks_etc As String
+    Public Annexure_V_Section_194A_Deposit As String
+    Public Annexure_V_Section_194A_Interest_Payment As String
+    Public Annexure_V_Section_194A_TDS As String
+    Public Annexure_V_Section_194A_Surcharge As String
+    Public Annexure_V_Section_194A_Cess As String
+    Public Annexure_V_Date_Deduction_Made_194A As String
+    Public Annexure_V_Section_194B_Prizes As String
+    Public Annexure_V_Section_194B_TDS As String
+    Public Annexure_V_Section_194B_Eductional_Scholarship As String
+    Public Annexure_V_Date_Deduction_Made_194B As String
+    Public Annexure_V_Section_94C_Transporters As String
+    Public Annexure_V_Section_194C_TDS As String
+    Public Annexure_V_Section_194D_TDS As String
+    Public Annexure_V_Date_Deduction_Made_194C As String
+    Public Annexure_V_Certificate_Number_195 As String
+    Public Annexure_V_Section_195_Payment_to_NonResident As String
+    Public Annexure_V_Section_195_TDS As String
+    Public Annexure_V_Section_195_Surcharge As String
+    Public Annexure_V_Section_195_Cess As String
+    Public Annexure_V_Date_Deduction_Made_195 As String
+    Public Annexure_V_Section_196_Payments_to_Non_Indian As String
+    Public Annexure_V_Section_196_TDS As String
+    Public Annexure_V_Section_196_Surcharge As String
+    Public Annexure_V_Section_196_Cess As String
+    Public Annexure_V_Date_Deduction_Made_196 As String
+    Public Annexure_V_D As String
+End Structure
+
+End Namespace
+
+Namespace ExcelTestVB
+
+''' <summary>The company the program works for (piece 38); nothing here loads it, so it stays empty.</summary>
+Public NotInheritable Class DataCollection
+    Public NotInheritable Class CompanyInfo
+        Public Shared RegistrationType As String = ""
+    End Class
+End Class
+
+''' <summary>Messages of the purpose-code check (piece 48), named by their entries.</summary>
+Public Enum E_LanguageEntryName
+    MSG_GRID_DATE_LESS_MAY_2015
+    MSG_GRID_USE_PURPOSE
+    MSG_GRID_DATE_ARRERS_SEP_2016
+End Enum
+
+''' <summary>The message of an entry; its text is not to be had here, so the entry's name stands for it.</summary>
+Public NotInheritable Class LanguageHelper
+    Public Shared Function LangVal(ByVal entry As E_LanguageEntryName) As String
+        Return entry.ToString()
+    End Function
+End Class
+
+End Namespace
