@@ -12,8 +12,6 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    Private d As Integer
-
     ''' <summary>
     ''' Checks one cell at zero-based row y, column x, against the rules for the current form. A bad
     ''' cell is turned red and gets a row in the error sheet.

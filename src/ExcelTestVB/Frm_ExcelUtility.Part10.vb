@@ -14,11 +14,28 @@ Partial Public Class Frm_ExcelUtility
     Partial Private Sub AddtoListError(ByVal lstrCheck As String, ByVal lintSrNo As Integer, ByVal lstrSeqNo As String, ByVal lstrDeducteeName As String, ByVal lstrDeductee As String, ByVal lstrValue As String)
     End Sub
 
+    ' The checks' names for it: sheet, row, value, error, cell, kind.
     Private Sub mRecordNotSaved(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
     Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub WriteExceptionLog(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub tabling_Usage_Error_sheet(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub Add_LogDetail_To_Grid(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub InsertRemarks(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 #End Region
@@ -31,24 +48,119 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ' Sheets the checks of pieces 40 and 46 read; nothing in the program sets them.
+    ''' <summary>The spreadsheet control of the cash-book checks (piece 47).</summary>
+    Private ReadOnly Property objSpreadSheet As SpreadsheetControl
+        Get
+            Return SpreadsheetControl1
+        End Get
+    End Property
+
+    Private ReadOnly Property Excel_WB As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    ''' <summary>The sheet shown, which the row checks of pieces 21 and 45 colour.</summary>
+    Private ReadOnly Property gWorkSheet As Worksheet
+        Get
+            Return SpreadsheetControl1.ActiveWorksheet
+        End Get
+    End Property
+
+    Private ReadOnly Property spdata As Worksheet
+        Get
+            Return SpreadsheetControl1.ActiveWorksheet
+        End Get
+    End Property
+
+    Private ReadOnly Property spdataOriginal As Worksheet
+        Get
+            Return SpreadsheetControl1.ActiveWorksheet
+        End Get
+    End Property
+
+    ' Sheets the checks read and set; nothing in the program sets the ones that are only read.
     Private _worksheet As Worksheet
     Private worksheet_E As Worksheet
+    Private Worksheet As Worksheet
+    Private CurrentSheet As Worksheet
+    Private CurrentWorksheet As Worksheet
+    Private gblobjWBSheet As Worksheet
+    Private gblobjWBSheetNonsalary As Worksheet
     Private _file_version As String = ""
+
+    ''' <summary>The sheet of salary heads InitlizeSalaryTDS reads (piece 27).</summary>
+    Private Const sheetSalaryHeadName As String = "SalaryHead"
+
+    ''' <summary>Hides rows of the sheet InitlizeSalaryTDS reads, by their one-based numbers.</summary>
+    Private Sub HideRowSpreadSheet(ByVal ParamArray rowNumbers() As String)
+        For Each rowNumber As String In rowNumbers
+            CurrentWorksheet.Rows(CInt(rowNumber) - 1).Visible = False
+        Next
+    End Sub
+
+    ''' <summary>Empties the list of salary heads before it is read.</summary>
+    Private Sub InitiateSalaryType()
+        lastRowSalary = 0
+        ReDim arrListSalaryType(0)
+    End Sub
 #End Region
 
 #Region "Values"
+    ''' <summary>The return's form type, as the repayment checks compare it (piece 45).</summary>
+    Private ReadOnly Property gProcess_Type As String
+        Get
+            Return formType
+        End Get
+    End Property
+
+    Private ReadOnly Property sFormName As String
+        Get
+            Return formType
+        End Get
+    End Property
+
+    ''' <summary>Whether the workbook is a salary one ("Salary") or not (piece 16); nothing sets it.</summary>
+    Private gblExcelType As String = ""
+    Private g_process_Type As String = ""
+    ''' <summary>The form of the wizard (FORM16, FORMCD, ...); nothing sets it.</summary>
+    Private FormWizMode As String = ""
+    Private PAN As String = ""
+    Private TAN As String = ""
+
     ''' <summary>The year the purpose-code check compares with (piece 48); no window shows it.</summary>
     Private ReadOnly txtYear As New DevExpress.XtraEditors.TextEdit()
 
-    Private Function GetDouble(ByVal text As Object) As Double
-        Return Val(CStr(text))
+    ''' <summary>The PAN in a cell's text.</summary>
+    Private Function GetPANFromExcel(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    ''' <summary>A cell's text as a number; 0 when it is empty or not a number.</summary>
+    Private Function ConvertToDoubleValue(ByVal value As Object) As Double
+        If value Is Nothing OrElse IsDBNull(value) OrElse Not IsNumeric(value) Then Return 0
+        Return CDbl(value)
+    End Function
+
+    Private Function Fn_Convert_To_Double(ByVal value As Object) As Double
+        Return ConvertToDoubleValue(value)
+    End Function
+
+    Private Function GetDouble(ByVal value As Object) As Double
+        Return ConvertToDoubleValue(value)
     End Function
 
     ''' <summary>The text without control characters (as a sheet's CLEAN gives).</summary>
     Private Function mCleanText(ByVal text As String) As String
         Return New String(CStr(text).Where(Function(ch) Not Char.IsControl(ch)).ToArray())
     End Function
+#End Region
+
+#Region "Log"
+    Private Sub TraceLogMessage(ByVal message As String)
+        LogFile.ShowLog(message, Name, "Trace")
+    End Sub
 #End Region
 
 End Class

@@ -128,3 +128,31 @@ Public NotInheritable Class LanguageHelper
 End Class
 
 End Namespace
+
+Namespace ExcelTestVB
+
+''' <summary>Messages and log lines of the version and window look-ups (piece 18).</summary>
+Public NotInheritable Class clipoc
+    Public Shared Sub ShowMessage(ByVal message As Object, ByVal title As Object, ByVal procedure As String)
+        LogFile.ShowLog(message, title, procedure)
+        MsgBox(If(TypeOf message Is Exception, DirectCast(message, Exception).Message, CStr(message)), MsgBoxStyle.OkOnly, CStr(title))
+    End Sub
+
+    Public Shared Sub WriteToLogFile(ByVal message As Object, ByVal title As String, ByVal procedure As String)
+        LogFile.ShowLog(message, title, procedure)
+    End Sub
+End Class
+
+''' <summary>The quarter of the cash-book checks (piece 47), compared as a year; nothing sets it.</summary>
+Public NotInheritable Class cls_Excel
+    Public Shared crctQtr As String = "0"
+End Class
+
+End Namespace
+
+''' <summary>The sheets of the annexure workbook, by kind (piece 28).</summary>
+Partial Public NotInheritable Class clsExcel
+    Public Enum enumExcelSheetName
+        AnnexureV
+    End Enum
+End Class

@@ -17,3 +17,50 @@ Namespace DevExpress.XtraEditors
     End Class
 
 End Namespace
+
+Namespace DevExpress.Spreadsheet
+
+    Partial Public Class Worksheet
+        ''' <summary>The sheet's rows, by zero-based index.</summary>
+        Public ReadOnly Property Rows As RowCollection
+            Get
+                Return New RowCollection(Me)
+            End Get
+        End Property
+    End Class
+
+    Public Class RowCollection
+        Private ReadOnly owner As Worksheet
+
+        Friend Sub New(owner As Worksheet)
+            Me.owner = owner
+        End Sub
+
+        Default Public ReadOnly Property Item(index As Integer) As Row
+            Get
+                Return New Row(owner, index)
+            End Get
+        End Property
+    End Class
+
+    Public Class Row
+        Private ReadOnly owner As Worksheet
+        Private ReadOnly index As Integer
+
+        Friend Sub New(owner As Worksheet, index As Integer)
+            Me.owner = owner
+            Me.index = index
+        End Sub
+
+        Public Property Visible As Boolean
+            Get
+                Return Not owner.Sheet.Row(index + 1).IsHidden
+            End Get
+            Set(value As Boolean)
+                If value Then owner.Sheet.Row(index + 1).Unhide() Else owner.Sheet.Row(index + 1).Hide()
+                owner.Workbook.OnChanged()
+            End Set
+        End Property
+    End Class
+
+End Namespace
