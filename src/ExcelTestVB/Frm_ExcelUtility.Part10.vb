@@ -19,6 +19,10 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
+    Private Sub HighlightTaxAuditCells(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
     Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -80,6 +84,16 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
+    ''' <summary>The name of a sheet of the annexure workbook (piece 28): the kind's name.</summary>
+    Private Function Get_Excel_Sheet_Name(ByVal kind As clsExcel.enumExcelSheetName) As String
+        Return kind.ToString()
+    End Function
+
+    ''' <summary>Sets the width, in characters, of the columns of a range of a sheet.</summary>
+    Private Sub xlRange_FillFontWidth(ByVal sheetName As String, ByVal reference As String, ByVal width As String)
+        SpreadsheetControl1.Document.Worksheets(sheetName).Range(reference).ColumnWidthInCharacters = Val(width)
+    End Sub
+
     ' Sheets the checks read and set; nothing in the program sets the ones that are only read.
     Private _worksheet As Worksheet
     Private worksheet_E As Worksheet
@@ -88,6 +102,8 @@ Partial Public Class Frm_ExcelUtility
     Private CurrentWorksheet As Worksheet
     Private gblobjWBSheet As Worksheet
     Private gblobjWBSheetNonsalary As Worksheet
+    Private mvWorksheet As Worksheet
+    Private cln As Worksheet
     Private _file_version As String = ""
 
     ''' <summary>The sheet of salary heads InitlizeSalaryTDS reads (piece 27).</summary>
@@ -129,6 +145,17 @@ Partial Public Class Frm_ExcelUtility
     Private PAN As String = ""
     Private TAN As String = ""
 
+    ''' <summary>The deductor type and form code the tax-audit check compares (piece 19); nothing sets them.</summary>
+    Private DeductorType As String = ""
+    Private Form_Code As String = ""
+    ''' <summary>The certificate numbers the tax-audit check looks rows up in; nothing fills it.</summary>
+    Private ddCertNo As New DataTable
+    ''' <summary>What an Annexure V field holds when its cell is blank.</summary>
+    Private Const NA As String = "NA"
+    Private mLastSrno As Double
+    ''' <summary>The month (year) of the values the download tool takes (piece 5); the configuration sets it, which is not here.</summary>
+    Private g_val_month As String = ""
+
     ''' <summary>The year the purpose-code check compares with (piece 48); no window shows it.</summary>
     Private ReadOnly txtYear As New DevExpress.XtraEditors.TextEdit()
 
@@ -155,9 +182,38 @@ Partial Public Class Frm_ExcelUtility
     Private Function mCleanText(ByVal text As String) As String
         Return New String(CStr(text).Where(Function(ch) Not Char.IsControl(ch)).ToArray())
     End Function
+
+    ''' <summary>The dealer's folder id; no registration is to be had here, so there is none.</summary>
+    Private Function GetDealerID() As String
+        Return ""
+    End Function
+
+    ''' <summary>The address line the download tool takes when the dealer has no address file: none.</summary>
+    Private Function GetDefaultAddress() As String
+        Return ""
+    End Function
+
+    ''' <summary>Whether the dealer has an address id for that kind of process.</summary>
+    Private Function ChecktdsAddress(ByVal addressId As String, ByVal kind As String, ByVal dealerId As String) As Boolean
+        Return Trim(addressId) <> ""
+    End Function
 #End Region
 
 #Region "Log"
+    ''' <summary>Records a step of the download timer (piece 5) in the log.</summary>
+    Private Sub SetValue(ByVal name As String, ByVal key As String, ByVal detail As String)
+        LogFile.ShowLog(detail, name, key)
+    End Sub
+
+    Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>Progress of a long step (piece 28), in the log: the form shows no progress bar.</summary>
+    Private Sub PB_Update(ByVal message As String)
+        LogFile.ShowLog(message, Name, "Progress")
+    End Sub
+
     Private Sub TraceLogMessage(ByVal message As String)
         LogFile.ShowLog(message, Name, "Trace")
     End Sub

@@ -156,3 +156,61 @@ Partial Public NotInheritable Class clsExcel
         AnnexureV
     End Enum
 End Class
+
+Namespace ExcelTestVB
+
+''' <summary>The dealer's registration (piece 5). No registration is to be had here: it is not
+''' registered and knows no e-mail, id or folder.</summary>
+Public NotInheritable Class CommonRegistration
+    Public Shared RegisteredEmail As String = ""
+
+    Public Shared ReadOnly Property IsRegistered As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    Public Shared Function getEmail(ByVal dealerId As String) As String
+        Return ""
+    End Function
+
+    Public Shared Function GetEmailByPrefix(ByVal prefix As String, ByVal dealerId As String) As String
+        Return ""
+    End Function
+
+    Public Shared Function getDealerbtnid(ByVal dealerId As String) As String
+        Return ""
+    End Function
+
+    Public Shared Function GetUserPath(ByVal dealerId As String) As String
+        Return ""
+    End Function
+End Class
+
+''' <summary>The program's globals (Globals_Renamed is the same module under the name an upgrade gave it).</summary>
+Public NotInheritable Class Globals_Renamed
+    ''' <summary>The workbook the program was started with.</summary>
+    Public Shared ReadOnly Property FirstOpenedFile As String
+        Get
+            Return CommonClass.Filename
+        End Get
+    End Property
+
+    Public Shared BASEAPPLICATION As String = ""
+    Public Shared BlnRegNoAIN As String = ""
+End Class
+
+Public NotInheritable Class Globals
+    Public Shared ReadOnly Property FirstOpenedFile As String
+        Get
+            Return Globals_Renamed.FirstOpenedFile
+        End Get
+    End Property
+End Class
+
+End Namespace
+
+''' <summary>The location screen the download timer (piece 5) reads its centre from; no window of it is made here.</summary>
+Partial Public NotInheritable Class Form1
+    Public Shared ReadOnly cmbCenter As New ComboBox With {.Name = "cmbCenter"}
+End Class

@@ -64,3 +64,24 @@ Namespace DevExpress.Spreadsheet
     End Class
 
 End Namespace
+
+Namespace DevExpress.Spreadsheet
+
+    Partial Public Class Range
+        ''' <summary>The width of the range's columns, in characters.</summary>
+        Public Property ColumnWidthInCharacters As Double
+            Get
+                If XLRange Is Nothing Then Return 0
+                Return XLRange.FirstColumn().WorksheetColumn().Width
+            End Get
+            Set(value As Double)
+                If XLRange Is Nothing Then Return
+                For Each column In XLRange.Columns()
+                    column.WorksheetColumn().Width = value
+                Next
+                Owner.Workbook.OnChanged()
+            End Set
+        End Property
+    End Class
+
+End Namespace
