@@ -115,12 +115,6 @@ Partial Public Class Frm_ExcelUtility
             CurrentWorksheet.Rows(CInt(rowNumber) - 1).Visible = False
         Next
     End Sub
-
-    ''' <summary>Empties the list of salary heads before it is read.</summary>
-    Private Sub InitiateSalaryType()
-        lastRowSalary = 0
-        ReDim arrListSalaryType(0)
-    End Sub
 #End Region
 
 #Region "Values"
