@@ -23,6 +23,18 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
+    Private Sub Assign_Red_PointRange_toCommApp_Excel(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub UserError(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub ErrorWrite(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
     Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -42,6 +54,117 @@ Partial Public Class Frm_ExcelUtility
     Private Sub InsertRemarks(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
+#End Region
+
+#Region "Cell checks of the imprest and challan uploads (pieces 13, 14)"
+    ' Each check reads the cell at zero-based (r, c) of the sheet shown; a cell that fails is coloured
+    ' red and gets a row in the error list.
+
+    Private Sub MarkCellError(ByVal r As Double, ByVal c As Double, ByVal message As String)
+        Dim cell As Cell = SpreadsheetControl1.ActiveWorksheet.Cells(r, c)
+        cell.FillColor = Color.Red
+        AddtoListError(SpreadsheetControl1.ActiveWorksheet.Name, r + 1, cell.DisplayText, message, cell.GetReferenceA1(), "")
+    End Sub
+
+    Private Function CellText(ByVal r As Double, ByVal c As Double) As String
+        Return Trim(SpreadsheetControl1.ActiveWorksheet.Cells(r, c).DisplayText)
+    End Function
+
+    Private Function IsWholeNumber(ByVal text As String) As Boolean
+        Return text <> "" AndAlso text.All(Function(ch) Char.IsDigit(ch))
+    End Function
+
+    Private Sub CheckCategory(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) = "" Then MarkCellError(r, c, "Category is blank.")
+    End Sub
+
+    Private Sub CheckSectionCode(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) = "" Then MarkCellError(r, c, "Section code is blank.")
+    End Sub
+
+    Private Sub CheckChallanFormate(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) = "" Then MarkCellError(r, c, "Challan format is blank.")
+    End Sub
+
+    Private Sub PaymentmodeTo_Oltas(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) = "" Then MarkCellError(r, c, "Payment mode is blank.")
+    End Sub
+
+    Private Sub CheckChallanserial(ByVal r As Double, ByVal c As Double)
+        If Not IsWholeNumber(CellText(r, c)) OrElse Val(CellText(r, c)) = 0 Then MarkCellError(r, c, "Challan serial number should be a number above 0.")
+    End Sub
+
+    Private Sub CheckTransactionSlno(ByVal r As Double, ByVal c As Double)
+        If Not IsWholeNumber(CellText(r, c)) OrElse Val(CellText(r, c)) = 0 Then MarkCellError(r, c, "Transaction serial number should be a number above 0.")
+    End Sub
+
+    Private Sub CheckChallan(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) <> "" AndAlso Not IsWholeNumber(CellText(r, c)) Then MarkCellError(r, c, "Challan should be a number.")
+    End Sub
+
+    Private Sub CheckChallanNumber(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) <> "" AndAlso Not IsWholeNumber(CellText(r, c)) Then MarkCellError(r, c, "Challan number should be a number.")
+    End Sub
+
+    ''' <summary>A BSR code is the bank branch's seven digits.</summary>
+    Private Sub CheckChallanBsr(ByVal r As Double, ByVal c As Double)
+        If Not (IsWholeNumber(CellText(r, c)) AndAlso CellText(r, c).Length = 7) Then MarkCellError(r, c, "BSR code should be seven digits.")
+    End Sub
+
+    Private Sub CheckChallanDate(ByVal r As Double, ByVal c As Double)
+        If Not IsDate(CellText(r, c)) Then MarkCellError(r, c, "Challan date is not a date.")
+    End Sub
+
+    Private Sub TCSDate(ByVal r As Double, ByVal c As Double)
+        If Not IsDate(CellText(r, c)) Then MarkCellError(r, c, "Section 206C(1H) date is not a date.")
+    End Sub
+
+    Private Sub validate_directPayment(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) <> "" AndAlso (Not IsNumeric(CellText(r, c)) OrElse Val(CellText(r, c)) < 0) Then MarkCellError(r, c, "Direct payment should be an amount of 0 or more.")
+    End Sub
+
+    Private Sub checkRoundoff_Minused(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) <> "" AndAlso (Not IsNumeric(CellText(r, c)) OrElse Val(CellText(r, c)) < 0) Then MarkCellError(r, c, "Value should be an amount of 0 or more.")
+    End Sub
+
+    Private Sub CheckPANdeductee(ByVal r As Double, ByVal c As Double)
+        If CellText(r, c) <> "" AndAlso Not ValidatePAN(CellText(r, c)) Then MarkCellError(r, c, "PAN of the deductee is not valid.")
+    End Sub
+
+    ''' <summary>A PAN: five letters, four digits, a letter.</summary>
+    Private Function ValidatePAN(ByVal text As String) As Boolean
+        Return System.Text.RegularExpressions.Regex.IsMatch(UCase(Trim(text)), "^[A-Z]{5}[0-9]{4}[A-Z]$")
+    End Function
+
+    Private Function IsValidPan(ByVal text As String) As Boolean
+        Return ValidatePAN(text)
+    End Function
+
+    ''' <summary>An AIN (accounts office identification number): seven digits.</summary>
+    Private Function ValidateAIN(ByVal text As String) As Boolean
+        Return IsWholeNumber(Trim(text)) AndAlso Trim(text).Length = 7
+    End Function
+
+    ''' <summary>A state code (TIN): two digits.</summary>
+    Private Function validateStateCodeTIN(ByVal text As String) As Boolean
+        Return IsWholeNumber(Trim(text)) AndAlso Trim(text).Length = 2
+    End Function
+
+    ''' <summary>A PIN code of the deductor sheet (xlSheet): six digits, not starting with 0.</summary>
+    Private Sub ValidatePinCode(ByVal r As Integer, ByVal c As Integer)
+        Dim text As String = Trim(xlSheet.Cells(r, c).DisplayText)
+        If Not (IsWholeNumber(text) AndAlso text.Length = 6 AndAlso Not text.StartsWith("0")) Then xlSheet.Cells(r, c).FillColor = Color.Red
+    End Sub
+
+    ''' <summary>Trims a cell of the deductor sheet (xlSheet) and closes up runs of spaces inside it.</summary>
+    Private Sub habdleExtendedSpace(ByVal r As Integer, ByVal c As Integer)
+        xlSheet.Cells(r, c).SetValue(System.Text.RegularExpressions.Regex.Replace(Trim(xlSheet.Cells(r, c).DisplayText), " {2,}", " "))
+    End Sub
+
+    ''' <summary>The code a category cell of the deductor sheet holds (N, NM, NA, ...).</summary>
+    Private Function SearchForSingle(ByVal text As String) As String
+        Return UCase(Trim(text))
+    End Function
 #End Region
 
 #Region "Sheets the checks read"
@@ -94,6 +217,55 @@ Partial Public Class Frm_ExcelUtility
         SpreadsheetControl1.Document.Worksheets(sheetName).Range(reference).ColumnWidthInCharacters = Val(width)
     End Sub
 
+    ''' <summary>The spreadsheet as the imprest upload (piece 13) works on it.</summary>
+    Private ReadOnly Property spd As SpreadsheetView
+        Get
+            Return New SpreadsheetView(SpreadsheetControl1)
+        End Get
+    End Property
+
+    Private ReadOnly Property exwb As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    ''' <summary>The challan sheet of the narration check (piece 14), which it reports from as well.</summary>
+    Private ReadOnly Property ExcelWS2 As Worksheet
+        Get
+            Return ExcelWS
+        End Get
+    End Property
+
+    ''' <summary>The deductor sheet of FormatSheet0910 (piece 23), whose cells it reports.</summary>
+    Private ReadOnly Property xlErrSheet As Worksheet
+        Get
+            Return xlSheet
+        End Get
+    End Property
+
+    ''' <summary>Makes the workbook's first sheet the one shown (after the imprest upload).</summary>
+    Private Sub ActivateSheetName9()
+        SpreadsheetControl1.Document.Worksheets.ActiveWorksheet = SpreadsheetControl1.Document.Worksheets(0)
+    End Sub
+
+    ''' <summary>Ends the editing of a cell, so that what was typed is in the sheet before it is read.</summary>
+    Private Sub ck_fieldchange()
+        SpreadsheetControl1.CloseCellEditor(CellEditorEnterValueMode.Default)
+    End Sub
+
+    Private Sub RefreshWorkbook()
+        SpreadsheetControl1.Refresh()
+    End Sub
+
+    Private Const ImprestSheetName As String = "Imprest"
+    ' Sheet and form names of the deductor sheet's checks (piece 23); the forms by their keys.
+    Private Const SheetName0910B As String = "0910B"
+    Private ReadOnly SheetName24Q As String = StringDecoder.GetString(17663)
+    Private ReadOnly SheetName26Q As String = StringDecoder.GetString(17675)
+    Private ReadOnly SheetName27Q As String = StringDecoder.GetString(17687)
+    Private ReadOnly SheetName27EQ As String = StringDecoder.GetString(17699)
+
     ' Sheets the checks read and set; nothing in the program sets the ones that are only read.
     Private _worksheet As Worksheet
     Private worksheet_E As Worksheet
@@ -103,6 +275,7 @@ Partial Public Class Frm_ExcelUtility
     Private gblobjWBSheet As Worksheet
     Private gblobjWBSheetNonsalary As Worksheet
     Private mvWorksheet As Worksheet
+    Private ExcelWS As Worksheet
     Private cln As Worksheet
     Private _file_version As String = ""
 
@@ -137,7 +310,6 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The form of the wizard (FORM16, FORMCD, ...); nothing sets it.</summary>
     Private FormWizMode As String = ""
     Private PAN As String = ""
-    Private TAN As String = ""
 
     ''' <summary>The deductor type and form code the tax-audit check compares (piece 19); nothing sets them.</summary>
     Private DeductorType As String = ""
@@ -149,6 +321,61 @@ Partial Public Class Frm_ExcelUtility
     Private mLastSrno As Double
     ''' <summary>The month (year) of the values the download tool takes (piece 5); the configuration sets it, which is not here.</summary>
     Private g_val_month As String = ""
+
+    ' The imprest upload (piece 13): its rows, counts and the activation year it compares.
+    Private dtImprestTemplate As New DataTable
+    Private TotalRow_Import As Integer
+    Private itemfctrs As String = ""
+    Private cnt_ck_fieldchange As Double
+    Private cnt_rowno_ck_fieldchange As Integer
+    Private MG_ActivationType As String = "0"
+    Private cbo_minus As String = ""
+    Private errPro_Bo As String = ""
+    ''' <summary>The natures of payment the imprest upload looks up; nothing fills it.</summary>
+    Private ReadOnly cmb_Month13 As DataTable = NewTable("NatureName")
+
+    ' The narration check (piece 14): its totals, the tax type (year) and the rows it collects.
+    Private lblamt As Double
+    Private lblcount As Integer
+    Private taxtype As String = ""
+    Private prCalType As String = ""
+    Private tcnt As String = ""
+    Private ilr As Double
+    Private ReadOnly dtData As DataTable = NewTable(Enumerable.Range(0, 25).Select(Function(i) "Col" & i).ToArray())
+
+    ' The deductor sheet's reference amounts and year (piece 23); nothing sets them.
+    Private BlnRefetherspend As Double
+    Private BlnRefpaytodirectors As Double
+    Private BlnRefpayotherthanBSD As Double
+    Private BlnRefpayother As Double
+    Private BlnRefpayog As Double
+    Private Const Year2000 As String = "2000"
+
+    Private Shared Function NewTable(ByVal ParamArray columns() As String) As DataTable
+        Dim table As New DataTable
+        For Each column As String In columns
+            table.Columns.Add(column)
+        Next
+        Return table
+    End Function
+
+    ''' <summary>Makes the imprest table anew, empty, with the columns the upload fills.</summary>
+    Private Sub CreatedDataTable(ByVal tableName As String, ByVal tableNamespace As String, ByVal prefix As String)
+        dtImprestTemplate = NewTable("srno", "Minusflag", "Employeecode", "PersonName", "PANNumber", "SectionCode", "NatureofPayment", "TDSAmount", "Surcharge", "ECess", "ImportType", "TotalTDSAmount", "ChallanSerialNo", "DirectPaidAmount", "Paymentdate", "Category", "SectionCodeSalary", "SectionCodeNonSalary", "ChallanCode", "TotalInterest", "InterestNCR", "InterestCR", "InterestSurcharge", "StatusBit", "ShortDeductionFlag")
+        dtImprestTemplate.TableName = tableName
+        dtImprestTemplate.Namespace = tableNamespace
+        dtImprestTemplate.Prefix = prefix
+    End Sub
+
+    ''' <summary>A cell value as text; empty for none.</summary>
+    Private Function CellValueText(ByVal value As Object) As String
+        If value Is Nothing OrElse IsDBNull(value) Then Return ""
+        Return value.ToString()
+    End Function
+
+    Private Function NullToBlank(ByVal value As Object) As String
+        Return CellValueText(value)
+    End Function
 
     ''' <summary>The year the purpose-code check compares with (piece 48); no window shows it.</summary>
     Private ReadOnly txtYear As New DevExpress.XtraEditors.TextEdit()
@@ -197,6 +424,23 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>Records a step of the download timer (piece 5) in the log.</summary>
     Private Sub SetValue(ByVal name As String, ByVal key As String, ByVal detail As String)
         LogFile.ShowLog(detail, name, key)
+    End Sub
+
+    Private Sub errorWindow(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)
+        WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>Steps of the narration check (piece 14) and its status, in the log: the form has no status line.</summary>
+    Private Sub HSSFWorkbook(ByVal sheetName As String, ByVal stepName As String, ByVal title As String)
+        LogFile.ShowLog(stepName, title, sheetName)
+    End Sub
+
+    Private Sub ShowStatus(ByVal message As String)
+        LogFile.ShowLog(message, Name, "Status")
+    End Sub
+
+    Private Sub ShowValidatingStatus()
+        ShowStatus("Validating")
     End Sub
 
     Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)

@@ -214,3 +214,32 @@ End Namespace
 Partial Public NotInheritable Class Form1
     Public Shared ReadOnly cmbCenter As New ComboBox With {.Name = "cmbCenter"}
 End Class
+
+Namespace ExcelTestVB
+
+''' <summary>The spreadsheet as the imprest upload (piece 13) works on it: the workbook, and the
+''' sheet it shows, which the upload sets.</summary>
+Public NotInheritable Class SpreadsheetView
+    Private ReadOnly control As DevExpress.XtraSpreadsheet.SpreadsheetControl
+
+    Public Sub New(ByVal control As DevExpress.XtraSpreadsheet.SpreadsheetControl)
+        Me.control = control
+    End Sub
+
+    Public ReadOnly Property Workbook As IWorkbook
+        Get
+            Return control.Document
+        End Get
+    End Property
+
+    Public Property ActiveWorksheet As Worksheet
+        Get
+            Return control.Document.Worksheets.ActiveWorksheet
+        End Get
+        Set(value As Worksheet)
+            control.Document.Worksheets.ActiveWorksheet = value
+        End Set
+    End Property
+End Class
+
+End Namespace

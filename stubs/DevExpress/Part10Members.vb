@@ -85,3 +85,18 @@ Namespace DevExpress.Spreadsheet
     End Class
 
 End Namespace
+
+Namespace DevExpress.Spreadsheet
+
+    Partial Public Class RowCollection
+        ''' <summary>The zero-based index of the last row with a value; -1 on an empty sheet.</summary>
+        Public ReadOnly Property LastUsedIndex As Integer
+            Get
+                Dim last = owner.Sheet.LastRowUsed()
+                If last Is Nothing Then Return -1
+                Return last.RowNumber() - 1
+            End Get
+        End Property
+    End Class
+
+End Namespace
