@@ -275,6 +275,7 @@ Partial Public Class Frm_ExcelUtility
     Private gblobjWBSheet As Worksheet
     Private gblobjWBSheetNonsalary As Worksheet
     Private mvWorksheet As Worksheet
+    Private CompleteRangeSalType As Worksheet
     Private ExcelWS As Worksheet
     Private cln As Worksheet
     Private _file_version As String = ""
@@ -287,6 +288,31 @@ Partial Public Class Frm_ExcelUtility
         For Each rowNumber As String In rowNumbers
             CurrentWorksheet.Rows(CInt(rowNumber) - 1).Visible = False
         Next
+    End Sub
+
+    ''' <summary>Clears the rows of the 28A sheet below the records read (piece 29).</summary>
+    Private Sub DeleteUnUsedRowsDevExpXL()
+        Dim first As Integer = FinalBspLine + 2
+        Dim last As Integer = CompleteRangeSalType.GetDataRange().BottomRowIndex
+        If last < first Then Return
+        Dim lastColumn As Integer = CompleteRangeSalType.GetDataRange().RightColumnIndex
+        CompleteRangeSalType.Clear(CompleteRangeSalType.Range(CompleteRangeSalType.Cells(first, 0).GetReferenceA1() & ":" & CompleteRangeSalType.Cells(last, lastColumn).GetReferenceA1()))
+    End Sub
+
+    ''' <summary>Turns the date cells of a sheet into the text they show, so that they are read as text.</summary>
+    Private Sub RemoveDateFieldsDevExpXL(ByVal sheetName As String, ByVal formName As String, ByVal procedure As String)
+        Try
+            Dim sheet As Worksheet = SpreadsheetControl1.Document.Worksheets(sheetName)
+            Dim used As Range = sheet.GetDataRange()
+            For r As Integer = used.TopRowIndex To used.BottomRowIndex
+                For c As Integer = used.LeftColumnIndex To used.RightColumnIndex
+                    Dim cell As Cell = sheet.Cells(r, c)
+                    If cell.Value.IsDateTime Then cell.SetValue(cell.DisplayText)
+                Next
+            Next
+        Catch ex As ArgumentException
+            WriteErrorLog(ex, formName, procedure)
+        End Try
     End Sub
 #End Region
 
@@ -377,6 +403,107 @@ Partial Public Class Frm_ExcelUtility
         Return CellValueText(value)
     End Function
 
+    ' The 28A sheet's rows (piece 29): the records read, their count and the sheet's last row.
+    Private OBJArrALLJSONInfo() As JSONInfo28A
+    Private FinalBspLine As Integer
+    Private FinalRIndex As Integer
+
+    ' The return generation of BtnFetchData_Click (piece 17): its settings, the year and names it
+    ' reads from the sheet, the files it saves, and the windows it opens. Nothing here sets the
+    ' settings: the cut-off flags and the 80C totals stay unset, so it stops at the cut-off check.
+    Private IniVerified As Boolean
+    Private TDSName As String = ""
+    Private UserType As String = ""
+    Private y As String = ""
+    Private mobileno As String = ""
+    Private TAN_No As String = ""
+    Private cerNumber As String = ""
+    Private TDS_SaveName As String = ""
+    Private CSIFILESAVENAME As String = ""
+    Private Convertedfile As String = ""
+    Private fileextension As String = ""
+    ''' <summary>The CSI file of the last download; nothing sets it here.</summary>
+    Private W3_CSI As String = ""
+    Private DeclarationNUll As Boolean
+    Private Flag_Login As Boolean
+    Private Flag_Session As Boolean
+    Private isCSICancel As Boolean
+    Private IsneeddownloadX3, IsneeddownloadX4, IsneeddownloadX5, IsneeddownloadX5P1, IsneeddownloadX5P2, IsneeddownloadX6, IsneeddownloadX7 As Boolean
+    Private IsneeddownloadX8P1, IsneeddownloadX8P2, IsneeddownloadX9, IsneeddownloadX10, IsneeddownloadX11 As Boolean
+    Private IsneeddownloadX11P1, IsneeddownloadX11P2, IsneeddownloadX11P3, IsneeddownloadX11P4, IsneeddownloadX11P5, IsneeddownloadX11P6, IsneeddownloadX11P7, IsneeddownloadX11P8 As Boolean
+    Private Dep_80C_L_V_VI_VIA_2012, Dep_80C_L_V_VI_VIA_2013, Dep_80C_L_V_VI_VIA_2014 As Double
+    ' The login, receipt and CSI date windows it opens.
+    Private FrmLogin As Form
+    Private ClickGrayfieldRemover As Form
+    Private frmCSIPresentTDS As Form
+    ''' <summary>The Excel application and combined text of a generation; nothing opens them here.</summary>
+    Private ExcelApp As IDisposable
+    Private String_Data_Combine As IDisposable
+
+    ''' <summary>The return's form name: CommonClass.FormName, which the generation sets from the sheet.</summary>
+    Private Property FormName As String
+        Get
+            Return CommonClass.FormName
+        End Get
+        Set(value As String)
+            CommonClass.FormName = value
+        End Set
+    End Property
+
+    Private ReadOnly Property TDSWorkbook As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    ''' <summary>The TDS sheet the generation reads its year, names and TAN from: the sheet shown.</summary>
+    Private ReadOnly Property shtTDSws As Worksheet
+        Get
+            Return SpreadsheetControl1.ActiveWorksheet
+        End Get
+    End Property
+
+    Private Function GetCurrentDirectory() As String
+        Return IO.Directory.GetCurrentDirectory()
+    End Function
+
+    ''' <summary>Whether the settings folder can be read (mode 1) or, for another mode, written.</summary>
+    Private Function CheckIniAccess(ByVal folder As String, ByVal mode As Integer) As Boolean
+        Try
+            If mode = 1 Then
+                IO.Directory.GetFiles(folder)
+            Else
+                Dim probe As String = IO.Path.Combine(folder, IO.Path.GetRandomFileName())
+                IO.File.WriteAllText(probe, "")
+                IO.File.Delete(probe)
+            End If
+            Return True
+        Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is IO.IOException
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Empties the names and files of the last generation before a new one.</summary>
+    Private Sub method_Nullmaker()
+        TAN_No = ""
+        TDS_SaveName = ""
+        CSIFILESAVENAME = ""
+        Convertedfile = ""
+        fileextension = ""
+        cerNumber = ""
+    End Sub
+
+    ''' <summary>Whether a process of that name (with or without ".exe") is running.</summary>
+    Private Function isprocessExists(ByVal processName As String) As Boolean
+        Return Process.GetProcessesByName(IO.Path.GetFileNameWithoutExtension(processName)).Length > 0
+    End Function
+
+    ' The Caps Lock key, as the generation turns it off.
+    Private Const VK_CAPITAL As Byte = &H14
+    Private Const KEYEVENTF_EXTENDEDKEY As Integer = &H1
+    Private Const KEYEVENTF_KEYUP As Integer = &H2
+    Private Declare Sub keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
+
     ''' <summary>The year the purpose-code check compares with (piece 48); no window shows it.</summary>
     Private ReadOnly txtYear As New DevExpress.XtraEditors.TextEdit()
 
@@ -441,6 +568,19 @@ Partial Public Class Frm_ExcelUtility
 
     Private Sub ShowValidatingStatus()
         ShowStatus("Validating")
+    End Sub
+
+    Private Sub WriteintoLogFile(ByVal message As Object, ByVal source As Object, ByVal detail As String)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    ''' <summary>The step after a generation, in the log.</summary>
+    Private Sub execute_performer()
+        LogFile.ShowLog("Generation done", Name, "execute_performer")
+    End Sub
+
+    Private Sub DisplayExceptionDevExpXL(ByVal ex As Exception, ByVal formName As String, ByVal procedure As String)
+        WriteErrorLog(ex, formName, procedure)
     End Sub
 
     Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)

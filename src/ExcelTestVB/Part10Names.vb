@@ -243,3 +243,105 @@ Public NotInheritable Class SpreadsheetView
 End Class
 
 End Namespace
+
+Namespace ExcelTestVB
+
+''' <summary>One row of the 28A sheet, each field the cell's display text or a total of them (piece 29, Prepare_28AJSONInfo).</summary>
+Public Structure JSONInfo28A
+    Public PStatus As String
+    Public PYear As String
+    Public PMonth As String
+    Public NIotype As String
+    Public DODMDO As String
+    Public NTDSLNo As String
+    Public NTTCHSec192bd As String
+    Public NTTCHSec193 As String
+    Public NTTCHSec194 As String
+    Public NTTCHSuchotherthan192b193194 As String
+    Public NTTCHSum1 As String
+    Public NTTCHSum2 As String
+    Public NSEC192VC As String
+    Public NTDEDSec192 As String
+    Public NSEC2DVIA As String
+    Public NSEC2DVIB As String
+    Public NSEC2DVIC As String
+    Public NSEC2DVID As String
+    Public NSEC2DVIE As String
+    Public NSEC2DVIF As String
+    Public NSEC2 As String
+    Public NSEC2D0 As String
+    Public NSEC2DIA As String
+    Public NSEC2DIB As String
+    Public NSEC2D As String
+    Public NSEC10A As String
+    Public NSEC10AVIA As String
+    Public NSEC10AVIB As String
+    Public NSEC10AVIC As String
+    Public NSEC10AVID As String
+    Public NSEC10AVIE As String
+    Public NSEC10AVIF As String
+    Public NSEC10AVIG As String
+    Public NSEC10AVIH As String
+    Public NSEC10AVII As String
+    Public NSEC10AVIJ As String
+    Public NSEC10AVIK As String
+    Public NSEC10AVIL As String
+    Public NSEC10AVIM As String
+    Public NSEC10AVIN As String
+    Public NSEC10AVI As String
+    Public NSEC10AVII2 As String
+    Public NSEC10AA As String
+    Public NSEC10MON As String
+    Public NSEC10ROY As String
+    Public NSEC10FAAU As String
+    Public NSEC10FARR As String
+    Public NSEC10FAA8 As String
+    Public NSEC10FAA1 As String
+    Public NSEC10FAA2 As String
+    Public NSEC10FAA3 As String
+    Public NSEC10FAA4 As String
+    Public NSEC10FAA5 As String
+    Public NSEC10FAA6 As String
+    Public NSEC10FAA7 As String
+    Public NSEC10FAA8A As String
+    Public NSEC10FAB As String
+    Public NSEC10FAC As String
+    Public NSEC10FAD As String
+    Public NSEC10FAE As String
+    Public NSEC10FAF As String
+    Public NSEC10FAG As String
+    Public NSEC10FAH As String
+    Public NSEC10FAI As String
+    Public NSEC10FA As String
+    Public NSEC10FB As String
+    Public NSEC10ADMISSABLE As String
+    Public NSEC89YRMO As String
+    Public NSEC89PLSCF As String
+    Public CSEC89PC As String
+    Public NSEC89HC As String
+    Public NSEC89OTHC As String
+    Public NSEC892AUDIT As String
+    Public NSEC892P As String
+    Public NSEC2PCA As String
+    Public NSECAYRON As String
+    Public NSECAH As String
+    Public NSEC88YRMO As String
+    Public NSEC88MP As String
+    Public NSEC88MA As String
+    Public NSEC88MCPA As String
+    Public NSEC88PFPS As String
+    Public NSEC88NOA As String
+    Public NSEC88C As String
+    Public NSEC882AUDIT As String
+    Public NTTAXDISCHARGED As String
+    Public NSECTWOE3I As String
+    Public NSECTWOE3IA As String
+    Public NSECTWOE3IB As String
+    Public NSECTWOE3IC As String
+    Public NSECTWOE3ID As String
+    Public NSECTWOE3IE As String
+    Public NSECTWOE3IF As String
+    Public CSEC17 As String
+End Structure
+
+End Namespace

@@ -100,3 +100,15 @@ Namespace DevExpress.Spreadsheet
     End Class
 
 End Namespace
+
+Namespace DevExpress.Spreadsheet
+
+    Partial Public Class CellValue
+        Public ReadOnly Property IsDateTime As Boolean
+            Get
+                Return TypeOf Raw Is Date
+            End Get
+        End Property
+    End Class
+
+End Namespace
