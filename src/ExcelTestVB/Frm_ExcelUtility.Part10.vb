@@ -35,6 +35,14 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
+    Private Sub AppendErrorLog(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub AddIndUtilityErrorLogWithRow(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
     Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -145,21 +153,86 @@ Partial Public Class Frm_ExcelUtility
         Return IsWholeNumber(Trim(text)) AndAlso Trim(text).Length = 7
     End Function
 
-    ''' <summary>A state code (TIN): two digits.</summary>
     Private Function validateStateCodeTIN(ByVal text As String) As Boolean
-        Return IsWholeNumber(Trim(text)) AndAlso Trim(text).Length = 2
+        Return fnBlankOrAllNumericChallanINIntSafe180(text)
     End Function
 
-    ''' <summary>A PIN code of the deductor sheet (xlSheet): six digits, not starting with 0.</summary>
-    Private Sub ValidatePinCode(ByVal r As Integer, ByVal c As Integer)
-        Dim text As String = Trim(xlSheet.Cells(r, c).DisplayText)
-        If Not (IsWholeNumber(text) AndAlso text.Length = 6 AndAlso Not text.StartsWith("0")) Then xlSheet.Cells(r, c).FillColor = Color.Red
+    ' The deductor sheets of the three header checks (pieces 22, 23, 24) are checked row by row
+    ' alike: rows 9 and 23 hold PIN codes, row 18 column C a text whose runs of spaces are closed up,
+    ' row 13 a blank or numeric code. Each check has its own name for these.
+
+    ''' <summary>Colours a cell red unless it holds a PIN code: six digits, not starting with 0.</summary>
+    Private Shared Sub MarkIfNotPinCode(ByVal sheet As Worksheet, ByVal r As Integer, ByVal c As Integer)
+        Dim text As String = Trim(sheet.Cells(r, c).DisplayText)
+        If Not (text.Length = 6 AndAlso text.All(Function(ch) Char.IsDigit(ch)) AndAlso Not text.StartsWith("0")) Then sheet.Cells(r, c).FillColor = Color.Red
     End Sub
 
-    ''' <summary>Trims a cell of the deductor sheet (xlSheet) and closes up runs of spaces inside it.</summary>
-    Private Sub habdleExtendedSpace(ByVal r As Integer, ByVal c As Integer)
-        xlSheet.Cells(r, c).SetValue(System.Text.RegularExpressions.Regex.Replace(Trim(xlSheet.Cells(r, c).DisplayText), " {2,}", " "))
+    ''' <summary>Trims a cell and closes up runs of spaces inside it.</summary>
+    Private Shared Sub CloseUpSpaces(ByVal sheet As Worksheet, ByVal r As Integer, ByVal c As Integer)
+        sheet.Cells(r, c).SetValue(System.Text.RegularExpressions.Regex.Replace(Trim(sheet.Cells(r, c).DisplayText), " {2,}", " "))
     End Sub
+
+    Private Sub ValidatePinCode(ByVal r As Integer, ByVal c As Integer)
+        MarkIfNotPinCode(xlSheet, r, c)
+    End Sub
+
+    Private Sub new_Check_Rows_From_16_to_19(ByVal r As Integer, ByVal c As Integer)
+        MarkIfNotPinCode(WorksheetTDS, r, c)
+    End Sub
+
+    Private Sub chkncommonname(ByVal r As Integer, ByVal c As Integer)
+        MarkIfNotPinCode(UseWorkSheet, r, c)
+    End Sub
+
+    Private Sub habdleExtendedSpace(ByVal r As Integer, ByVal c As Integer)
+        CloseUpSpaces(xlSheet, r, c)
+    End Sub
+
+    Private Sub fnSetCitizenStatusSR(ByVal r As Integer, ByVal c As Integer)
+        CloseUpSpaces(WorksheetTDS, r, c)
+    End Sub
+
+    ''' <summary>Colours a cell of the header sheet (UseWorkSheet) red unless it holds a date.</summary>
+    Private Sub CheckDates(ByVal r As Integer, ByVal c As Integer)
+        If Not IsDate(Trim(UseWorkSheet.Cells(r, c).DisplayText)) Then UseWorkSheet.Cells(r, c).FillColor = Color.Red
+    End Sub
+
+    ''' <summary>Blank, or digits only that fit an Integer.</summary>
+    Private Function fnBlankOrAllNumericChallanINIntSafe180(ByVal text As String) As Boolean
+        Dim value As Integer
+        Return Trim(text) = "" OrElse (IsWholeNumber(Trim(text)) AndAlso Integer.TryParse(Trim(text), value))
+    End Function
+
+    Private Function CheckString(ByVal text As String) As Boolean
+        Return fnBlankOrAllNumericChallanINIntSafe180(text)
+    End Function
+
+    ''' <summary>A TAN: four letters, five digits, a letter.</summary>
+    Private Function fnCheckTANInDB180_And_TAN_In_Form_26GH(ByVal text As String) As Boolean
+        Return System.Text.RegularExpressions.Regex.IsMatch(UCase(Trim(text)), "^[A-Z]{4}[0-9]{5}[A-Z]$")
+    End Function
+
+    ''' <summary>A TAN or a PAN.</summary>
+    Private Function fnCheckTANAPATANInDB180_And_TAN_PATAN_In_Form_26GH(ByVal text As String) As Boolean
+        Return fnCheckTANInDB180_And_TAN_In_Form_26GH(text) OrElse ValidatePAN(text)
+    End Function
+
+    Private Function CheckPANErr(ByVal text As String) As Boolean
+        Return ValidatePAN(text)
+    End Function
+
+    Private Function CheckFile(ByVal text As String) As Boolean
+        Return ValidateAIN(text)
+    End Function
+
+    ''' <summary>The code of the status a header sheet's row 16 shows: the cell holds the code itself.</summary>
+    Private Function GetCodeText(ByVal text As String) As String
+        Return Trim(text)
+    End Function
+
+    Private Function GetStatusCode(ByVal text As String) As String
+        Return GetCodeText(text)
+    End Function
 
     ''' <summary>The code a category cell of the deductor sheet holds (N, NM, NA, ...).</summary>
     Private Function SearchForSingle(ByVal text As String) As String
@@ -244,6 +317,32 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
+    Private ReadOnly Property WorkbookTDS As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    Private ReadOnly Property newBook As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    ''' <summary>The header sheet of the challan 281 check (piece 22), whose cells it reports.</summary>
+    Private ReadOnly Property SourceWorksheet As Worksheet
+        Get
+            Return WorksheetTDS
+        End Get
+    End Property
+
+    ''' <summary>The header sheet of ITCommonDataValidation (piece 24), whose cells it reports.</summary>
+    Private ReadOnly Property ErrLogDataSheet As Worksheet
+        Get
+            Return UseWorkSheet
+        End Get
+    End Property
+
     ''' <summary>Makes the workbook's first sheet the one shown (after the imprest upload).</summary>
     Private Sub ActivateSheetName9()
         SpreadsheetControl1.Document.Worksheets.ActiveWorksheet = SpreadsheetControl1.Document.Worksheets(0)
@@ -277,6 +376,8 @@ Partial Public Class Frm_ExcelUtility
     Private mvWorksheet As Worksheet
     Private CompleteRangeSalType As Worksheet
     Private ExcelWS As Worksheet
+    Private WorksheetTDS As Worksheet
+    Private UseWorkSheet As Worksheet
     Private cln As Worksheet
     Private _file_version As String = ""
 
@@ -376,6 +477,51 @@ Partial Public Class Frm_ExcelUtility
     Private BlnRefpayother As Double
     Private BlnRefpayog As Double
     Private Const Year2000 As String = "2000"
+
+    ' The header checks of pieces 22 and 24: the status codes (by their keys, as piece 24 and the
+    ' tax-audit check compare them), the counts written into rows 32 to 36, and the values kept.
+    Private ReadOnly Form26IsInserted180 As String = StringDecoder.GetString(29911)
+    Private ReadOnly DataBaseEmptyOrNull As String = StringDecoder.GetString(38480)
+    Private ReadOnly FY_Notequal_To_F_Y_OF_EnteredPeriod As String = StringDecoder.GetString(38483)
+    Private ReadOnly MsgAllAINsAreArdySaved As String = StringDecoder.GetString(38486)
+    Private ReadOnly Form26_2MGRP_2009_2014Nulled As String = StringDecoder.GetString(38495)
+    Private _196_287_2409_2015 As String = ""
+    Private Form26_BRANCHNAME2009_2014 As String = ""
+    Private OLD_TDS As String = ""
+    Private strForm26AddrSheet As String = ""
+    Private selectedfile As String = ""
+    Private strOldAin13 As String = ""
+    Private strSubStatus As String = ""
+    Private udtcnt, udtcnt00, udtcnt1, udtcnt44, udtcnt64 As Double
+
+    Private ReadOnly Property Form26_IACD_2009_2014 As Double
+        Get
+            Return PublicClass180.Form26_IACD_2009_2014
+        End Get
+    End Property
+
+    Private ReadOnly Property Form26_SRADCA_2009_2014 As Double
+        Get
+            Return PublicClass180.Form26_SRADCA_2009_2014
+        End Get
+    End Property
+
+    ''' <summary>The challan 281 check's texts, by name; the look-up hands back the name.</summary>
+    Private Function enumRegularService180(ByVal name As String) As String
+        Return StringDecoder.GetString(name)
+    End Function
+
+    Private Function enumRegularService196(ByVal index As Integer) As String
+        Return StringDecoder.GetString(index)
+    End Function
+
+    ''' <summary>The four acknowledgement codes (1 to 4) that rule out row 18's column C, by the keys
+    ''' piece 24 compares; any other index gives none.</summary>
+    Private Function Form26ANNFor180_287_3233(ByVal index As Integer) As String
+        Dim keys() As Integer = {39970, 39991, 40012, 40033}
+        If index < 1 OrElse index > keys.Length Then Return ""
+        Return StringDecoder.GetString(keys(index - 1))
+    End Function
 
     Private Shared Function NewTable(ByVal ParamArray columns() As String) As DataTable
         Dim table As New DataTable
@@ -581,6 +727,15 @@ Partial Public Class Frm_ExcelUtility
 
     Private Sub DisplayExceptionDevExpXL(ByVal ex As Exception, ByVal formName As String, ByVal procedure As String)
         WriteErrorLog(ex, formName, procedure)
+    End Sub
+
+    ''' <summary>Marks the start and end of the header checks (pieces 22, 24) in the log.</summary>
+    Private Sub NewPrintingIntegratedEXCEL1(ByVal stepName As String, ByVal sheetName As String, ByVal fileName As String)
+        LogFile.ShowLog(stepName, sheetName, fileName)
+    End Sub
+
+    Private Sub AddNamedExpression(ByVal stepName As String, ByVal sheetName As String, ByVal fileName As String)
+        NewPrintingIntegratedEXCEL1(stepName, sheetName, fileName)
     End Sub
 
     Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)

@@ -345,3 +345,15 @@ Public Structure JSONInfo28A
 End Structure
 
 End Namespace
+
+Namespace ExcelTestVB
+
+''' <summary>The e-payment code and counts the challan 281 check (piece 22) writes into its header
+''' sheet; nothing here sets them.</summary>
+Public NotInheritable Class PublicClass180
+    Public Shared EPaymentCode180 As String = ""
+    Public Shared Form26_IACD_2009_2014 As Double
+    Public Shared Form26_SRADCA_2009_2014 As Double
+End Class
+
+End Namespace
