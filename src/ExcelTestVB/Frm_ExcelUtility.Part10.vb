@@ -43,6 +43,14 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
+    Private Sub SetColorFoColor(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
+    Private Sub WriteErrorToErrorFile(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
+        AddtoListError(sheetName, rowNo, value, message, cell, kind)
+    End Sub
+
     Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -64,14 +72,18 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 #End Region
 
-#Region "Cell checks of the imprest and challan uploads (pieces 13, 14)"
+#Region "Cell checks of the uploads and header sheets (pieces 13, 14, 22, 23, 24)"
     ' Each check reads the cell at zero-based (r, c) of the sheet shown; a cell that fails is coloured
     ' red and gets a row in the error list.
 
     Private Sub MarkCellError(ByVal r As Double, ByVal c As Double, ByVal message As String)
-        Dim cell As Cell = SpreadsheetControl1.ActiveWorksheet.Cells(r, c)
+        MarkCellError(SpreadsheetControl1.ActiveWorksheet, r, c, message)
+    End Sub
+
+    Private Sub MarkCellError(ByVal sheet As Worksheet, ByVal r As Double, ByVal c As Double, ByVal message As String)
+        Dim cell As Cell = sheet.Cells(r, c)
         cell.FillColor = Color.Red
-        AddtoListError(SpreadsheetControl1.ActiveWorksheet.Name, r + 1, cell.DisplayText, message, cell.GetReferenceA1(), "")
+        AddtoListError(sheet.Name, r + 1, cell.DisplayText, message, cell.GetReferenceA1(), "")
     End Sub
 
     Private Function CellText(ByVal r As Double, ByVal c As Double) As String
@@ -234,9 +246,112 @@ Partial Public Class Frm_ExcelUtility
         Return GetCodeText(text)
     End Function
 
+    Private Function GetNewAdvanceExp(ByVal text As String) As String
+        Return GetCodeText(text)
+    End Function
+
     ''' <summary>The code a category cell of the deductor sheet holds (N, NM, NA, ...).</summary>
     Private Function SearchForSingle(ByVal text As String) As String
         Return UCase(Trim(text))
+    End Function
+#End Region
+
+#Region "Row checks of the 24Q and deductee sheets (pieces 26, 37)"
+    Private Shared Function IsAmount(ByVal text As String) As Boolean
+        Return Trim(text) = "" OrElse (IsNumeric(Trim(text)) AndAlso Val(Trim(text)) >= 0)
+    End Function
+
+    Private Sub CheckAmountPaid(ByVal r As Double, ByVal c As Double)
+        If Not IsAmount(ws_queutility24.Cells(r, c).DisplayText) Then MarkCellError(ws_queutility24, r, c, CstErr_AmountPaid_Negative)
+    End Sub
+
+    Private Sub CheckRefundAmount(ByVal r As Double, ByVal c As Double)
+        If Not IsAmount(ws_queutility24.Cells(r, c).DisplayText) Then MarkCellError(ws_queutility24, r, c, CstErr_RefundAmt_Negative)
+    End Sub
+
+    ''' <summary>A deductee code of the 24Q sheet: 1 (company) or 2 (other).</summary>
+    Private Function IsValidDeducteeCode(ByVal r As Double, ByVal c As Double) As Boolean
+        Dim code As String = Trim(ws_queutility24.Cells(r, c).DisplayText)
+        Return code = "1" OrElse code = "2"
+    End Function
+
+    Private Function IsStringWithoutSpecialChar(ByVal text As String) As Boolean
+        Return text.All(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = " "c)
+    End Function
+
+    Private Sub CheckTDSSection(ByVal r As Double, ByVal c As Double)
+        Dim section As String = Trim(worksheettds.Cells(r, c).DisplayText)
+        If Not (section <> "" AndAlso section.All(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = "("c OrElse ch = ")"c)) Then MarkCellError(worksheettds, r, c, "Section code is not valid.")
+    End Sub
+
+    Private Sub CheckInterestAmount(ByVal r As Double, ByVal c As Double)
+        If Not IsAmount(worksheettds.Cells(r, c).DisplayText) Then MarkCellError(worksheettds, r, c, "Interest should be an amount of 0 or more.")
+    End Sub
+
+    ''' <summary>The grossing-up flag: blank, Y or N.</summary>
+    Private Sub cellGradStatus(ByVal r As Double, ByVal c As Double)
+        Dim flag As String = UCase(Trim(worksheettds.Cells(r, c).DisplayText))
+        If flag <> "" AndAlso flag <> "Y" AndAlso flag <> "N" Then MarkCellError(worksheettds, r, c, "Grossing up should be Y or N.")
+    End Sub
+
+    ''' <summary>Takes a percent sign off a rate cell, so that the rate is read as a number.</summary>
+    Private Sub cellreplacetdsmismatch(ByVal r As Double, ByVal c As Double)
+        Dim text As String = Trim(worksheettds.Cells(r, c).DisplayText)
+        If text.EndsWith("%") Then worksheettds.Cells(r, c).SetValue(Trim(text.TrimEnd("%"c)))
+    End Sub
+
+    ''' <summary>A rate: a number from 0 to 100, or blank.</summary>
+    Private Function chkValidTDSRateAmountCheck(ByVal r As Double, ByVal c As Double) As Boolean
+        Dim text As String = Trim(worksheettds.Cells(r, c).DisplayText)
+        Return text = "" OrElse (IsNumeric(text) AndAlso Val(text) >= 0 AndAlso Val(text) <= 100)
+    End Function
+
+    ''' <summary>Writes the reason code of a row back trimmed and in capitals.</summary>
+    Private Sub ConcernedPerson(ByVal r As Double, ByVal c As Double)
+        worksheettds.Cells(r, c).SetValue(UCase(Trim(worksheettds.Cells(r, c).DisplayText)))
+    End Sub
+
+    ''' <summary>Empties a type-of-deductee cell, which the form's year does not have.</summary>
+    Private Sub RemoveWrongTypeofDeductee(ByVal r As Double, ByVal c As Double)
+        worksheettds.Cells(r, c).SetValue("")
+    End Sub
+
+    ''' <summary>The type of deductee a row's section calls for; no table of them is to be had here,
+    ''' so none, and the typed value stays.</summary>
+    Private Function GetSectionWiseTypeofDeductee(ByVal r As Double, ByVal c As Double, ByVal typeOfDeductee As String) As String
+        Return ""
+    End Function
+
+    Private Function chkValidDate(ByVal text As String) As Boolean
+        Return IsDate(text)
+    End Function
+
+    Private Function CheckTDSDefaultRate(ByVal section As String) As Double
+        Return getRateOfTDS(section)
+    End Function
+
+    ''' <summary>The rate check inside the date window of reduced rates.</summary>
+    Private Function IsTanNoCompany(ByVal section As String, ByVal rate As String) As Boolean
+        Return validRateOfTDS4(section, rate)
+    End Function
+
+    Private Function IsValidSectionRate(ByVal section As String, ByVal rate As String) As Boolean
+        Return validRateOfTDS5(section, rate)
+    End Function
+
+    ''' <summary>Ends the batch of changes the 24Q check began, and shows the sheet from its top.</summary>
+    Private Sub All_Decision_Ref()
+        SP_App.EndUpdate()
+        scrollTDSTextControlExcel()
+    End Sub
+
+    Private Sub scrollTDSTextControlExcel()
+        SpreadsheetControl1.ActiveWorksheet.ScrollTo(SpreadsheetControl1.ActiveWorksheet.Cells(0, 0))
+    End Sub
+
+    ''' <summary>Whether a return this large may be checked: no approval is to be had here.</summary>
+    Private Function CheckCScharpDT_Excel_25(ByVal assesseeName As String, ByVal quarterDigit As String, ByVal financialYear As String, ByVal rowCount As Integer) As Boolean
+        Return cls_Export_Data_To_Bulk.Fun_Check_V2_Data(assesseeName, quarterDigit, financialYear, rowCount)
     End Function
 #End Region
 
@@ -343,6 +458,18 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
+    Private ReadOnly Property SP_App As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
+    Private ReadOnly Property SSExcelUtility As IWorkbook
+        Get
+            Return SpreadsheetControl1.Document
+        End Get
+    End Property
+
     ''' <summary>Makes the workbook's first sheet the one shown (after the imprest upload).</summary>
     Private Sub ActivateSheetName9()
         SpreadsheetControl1.Document.Worksheets.ActiveWorksheet = SpreadsheetControl1.Document.Worksheets(0)
@@ -378,6 +505,10 @@ Partial Public Class Frm_ExcelUtility
     Private ExcelWS As Worksheet
     Private WorksheetTDS As Worksheet
     Private UseWorkSheet As Worksheet
+    Private ws_queutility24 As Worksheet
+    Private ws_Mapping As Worksheet
+    Private ws_MinorHead As Worksheet
+    Private worksheetchl As Worksheet
     Private cln As Worksheet
     Private _file_version As String = ""
 
@@ -521,6 +652,138 @@ Partial Public Class Frm_ExcelUtility
         Dim keys() As Integer = {39970, 39991, 40012, 40033}
         If index < 1 OrElse index > keys.Length Then Return ""
         Return StringDecoder.GetString(keys(index - 1))
+    End Function
+
+    ' The 24Q check (piece 26) and the deductee check (piece 37): their counts, totals and tables.
+    Private dt_24 As DataTable
+    Private dtDeducteeEx As DataTable
+    Private MappingDeducteeColumn As Dictionary(Of String, Integer)
+    Private dicTdsSection As Dictionary(Of String, Integer)
+    Private TransactionRowCount As Integer
+    Private TotalNoofTransRow As Integer
+    Private RowCountNumber As Integer
+    Private rowCountDeducteeEx As Integer
+    Private IsApplyValidation As Boolean
+    Private IsTanValidation_NeededFor27Asses As Boolean
+    Private blnQuarterData As Boolean
+    Private issplitfileProcess As Boolean
+    Private DHQ_24Q As Double
+    Private AssignedTotalTaxMonthly As Double
+    Private GrandTotalTDSSalary As Double
+    Private GrandTotalTDSnonSalary As Double
+    Private cellValueTDSonSal As Double
+    Private cellValueTDSnonSal As Double
+    Private countData As Double
+    Private intExSlNo As Double
+    Private StrCellValue As String = ""
+    Private StrQuarterlyStatement As String = ""
+    Private strConcernedPerson As String = ""
+    Private iCountPan As String = ""
+    Private iCountFy As String = ""
+    Private actiontype As String = ""
+    ' The sheets of the 24Q workbook, by position.
+    Private Const IndexAssesmentuntility As Integer = 0
+    Private Const IndexMapping As Integer = 1
+    Private Const IndexAssesmentMinorhead As Integer = 2
+
+    ''' <summary>The number of transaction rows, as the header line reports it.</summary>
+    Private ReadOnly Property TransactionRow As Integer
+        Get
+            Return TransactionRowCount
+        End Get
+    End Property
+
+    ''' <summary>The assessment year: ModGlobal's.</summary>
+    Private ReadOnly Property StrAssessmentYear As Double
+        Get
+            Return dblAssessmentYear
+        End Get
+    End Property
+
+    Private ReadOnly Property assessmentyear As Double
+        Get
+            Return dblAssessmentYear
+        End Get
+    End Property
+
+    Private ReadOnly Property strQuarter As String
+        Get
+            Return quarter
+        End Get
+    End Property
+
+    ' The 24Q table's columns.
+    Private Const conConstSerial As String = "Serial"
+    Private Const conConstDeducte As String = "Deductee"
+    Private Const conConstAmtPaid As String = "AmountPaid"
+    Private Const conConstTaxDeduct As String = "TaxDeducted"
+    Private Const conConstTaxDeposited As String = "TaxDeposited"
+    Private Const conConstSurcharge As String = "Surcharge"
+    Private Const conConstECESS As String = "EducationCess"
+    Private Const conConstTotalTaxDep As String = "TotalTaxDeposited"
+    Private Const ConstKeyRefundAmt As String = "RefundAmount"
+
+    ' The 24Q check's messages and labels.
+    Private Const CstErr_ProvideResaon_Color As String = "Provide reason"
+    Private Const CstErr_ProvideResaon_Color_Blank As String = "Value is blank."
+    Private Const CstErr_ProvideResaon_Color_SplChar_D_Name As String = "Deductee name has special characters."
+    Private Const DedNameMore10DigitsTDS24Excel As String = "Value is longer than 10 characters."
+    Private Const CstErr_SectionCode_Blank As String = "Section code is blank."
+    Private Const CstErr_AmountPaid_Negative As String = "Amount paid is negative."
+    Private Const CstErr_TotalTaxDeposit_Negative As String = "Total tax deposited is negative."
+    Private Const CstErr_RefundAmt_Negative As String = "Refund amount is negative."
+    Private Const CstErr_DeducteeCode_Invalid As String = "Deductee code is not valid."
+    Private Const CstErr_QTRDateDeductee_Invalid As String = "Date is not in the quarter."
+    Private Const CstErr_DeducteeAciveInActive_Blank As String = "Deductee active/inactive is blank."
+    Private Const CstErr_ReasonCode_Invalid As String = "Reason code is not valid."
+    Private Const CstErr_NatureofRem_NotApplicable As String = "Nature of remittance is not applicable."
+    Private Const StrConstDeductorDetailsMissing As String = "Deductor details missing"
+    Private Const StrConstAddtional As String = "Validating"
+    Private Const StrConstProcessend_lbl As String = "Process end"
+    Private Const StrConstProcessendAddtional As String = "Validated"
+    Private Const FileNameConstExcelUtilTDS24 As String = "ExcelUtilTDS24"
+    ''' <summary>The file, beside the program, that allows checking a very large return.</summary>
+    Private Const StrConStringForValidation As String = "\ValidationForHugeData.txt"
+    Private Const QuarterlyStatement As String = "Quarterly statement"
+    Private Const QuarterlyStatementAdvanceTax As String = "Quarterly statement of advance tax"
+    Private Const QuarterlyStatementTDSTCS As String = "Quarterly statement of TDS/TCS"
+    ' Minor heads and reason codes the 24Q check compares; their codes are not to be had here, so
+    ' each stands as its own name.
+    Private Const AdvanceTaxPayment As String = "AdvanceTaxPayment"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_24Q As String = "TDSTCSDeposited_Liable_234E_7_8_24Q"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_26Q As String = "TDSTCSDeposited_Liable_234E_7_8_26Q"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_26QB As String = "TDSTCSDeposited_Liable_234E_7_8_26QB"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_26QE As String = "TDSTCSDeposited_Liable_234E_7_8_26QE"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_27BQ As String = "TDSTCSDeposited_Liable_234E_7_8_27BQ"
+    Private Const TDSTCSDeposited_Liable_234E_7_8_15G_15H As String = "TDSTCSDeposited_Liable_234E_7_8_15G_15H"
+    Private Const TCSDeposited_Liable_234E_7_8_27EQ As String = "TCSDeposited_Liable_234E_7_8_27EQ"
+    Private Const ConstReasonCode2 As String = "ConstReasonCode2"
+    Private Const ConstReasonCode3 As String = "ConstReasonCode3"
+    Private Const ConstSectionReason1 As String = "ConstSectionReason1"
+    Private Const ConstSectionReason2 As String = "ConstSectionReason2"
+    Private Const ConstSectionReason3 As String = "ConstSectionReason3"
+
+    ''' <summary>A cell's text, trimmed.</summary>
+    Private Function TextPad(ByVal value As Object) As String
+        Return Trim(CellValueText(value))
+    End Function
+
+    Private Function ConvertToStringValue(ByVal value As Object) As String
+        Return CellValueText(value)
+    End Function
+
+    ''' <summary>A cell's text as an amount; 0 when it is empty or not a number.</summary>
+    Private Function ConvertToDecimalValue(ByVal value As Object) As Decimal
+        If value Is Nothing OrElse IsDBNull(value) OrElse Not IsNumeric(value) Then Return 0
+        Return CDec(value)
+    End Function
+
+    Private Function ValDecimal(ByVal value As Object) As Decimal
+        Return ConvertToDecimalValue(value)
+    End Function
+
+    Private Function ValDouble(ByVal value As Object) As Double
+        Return ConvertToDoubleValue(value)
     End Function
 
     Private Shared Function NewTable(ByVal ParamArray columns() As String) As DataTable
@@ -736,6 +999,20 @@ Partial Public Class Frm_ExcelUtility
 
     Private Sub AddNamedExpression(ByVal stepName As String, ByVal sheetName As String, ByVal fileName As String)
         NewPrintingIntegratedEXCEL1(stepName, sheetName, fileName)
+    End Sub
+
+    ''' <summary>The header line of the 24Q and deductee checks (pieces 26, 37): their start, end or
+    ''' failure, in the log.</summary>
+    Private Sub ExcelHeaderCommonFill(ByVal message As Object, ByVal source As Object, ByVal detail As String)
+        LogFile.ShowLog(message, source, detail)
+    End Sub
+
+    Private Sub SetCellProperties(ByVal message As Object, ByVal source As Object, ByVal detail As String)
+        ExcelHeaderCommonFill(message, source, detail)
+    End Sub
+
+    Private Sub TraceInnerCode(ByVal message As String)
+        TraceLogMessage(message)
     End Sub
 
     Private Sub LogError(ByVal ex As Object, ByVal formName As Object, ByVal procedure As Object)

@@ -357,3 +357,15 @@ Public NotInheritable Class PublicClass180
 End Class
 
 End Namespace
+
+Namespace ExcelTestVB
+
+''' <summary>Whether a return too large to check at once may be checked (pieces 26, 37): the
+''' approval comes from a service that is not to be had here, so it is not given.</summary>
+Public NotInheritable Class cls_Export_Data_To_Bulk
+    Public Shared Function Fun_Check_V2_Data(ByVal assesseeName As String, ByVal quarterDigit As String, ByVal financialYear As String, ByVal rowCount As Integer) As Boolean
+        Return False
+    End Function
+End Class
+
+End Namespace
