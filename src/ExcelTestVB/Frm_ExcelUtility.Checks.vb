@@ -42,14 +42,6 @@ Partial Public Class Frm_ExcelUtility
         End Set
     End Property
 
-    Private Property Spreadsheet As Worksheet
-        Get
-            Return verifySheet
-        End Get
-        Set(value As Worksheet)
-            verifySheet = value
-        End Set
-    End Property
 
     ''' <summary>The salary sheet whose PANs the higher-rate check reads.</summary>
     Private ReadOnly Property Range_Sheet1 As Worksheet
@@ -145,12 +137,6 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The form the host opened the window for.</summary>
-    Private ReadOnly Property FORMNAME As String
-        Get
-            Return CommonClass.FormName
-        End Get
-    End Property
 
     Private ReadOnly Property AxurepathXLSAD As String
         Get

@@ -310,7 +310,7 @@ Namespace DevExpress.Spreadsheet
         End Function
     End Class
 
-    Public Class RowCollection
+    Partial Public Class RowCollection
         Private ReadOnly owner As Worksheet
 
         Friend Sub New(owner As Worksheet)
