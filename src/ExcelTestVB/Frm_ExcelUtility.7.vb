@@ -25,8 +25,8 @@ Partial Public Class Frm_ExcelUtility
         ' whichever control has focus.
         SpreadsheetControl1.Focus()
 
-        ' For form 26Q, header errors are listed under "Bank Challan Details". Other forms use
-        ' "DeductorDetails". Both are reached through WSD.
+        ' For form 26Q, header errors are listed under "Bank Challan Details". Other forms list them
+        ' under the deductor details sheet, as the verification names it. Both are reached through WSD.
         If g_applicableforms = "26Q" Then
 
             If LVErrorList.FocusedItem.SubItems.Item(1).Text = "Bank Challan Details" Then
@@ -48,10 +48,10 @@ Partial Public Class Frm_ExcelUtility
             End If
 
         Else
-            If LVErrorList.FocusedItem.SubItems.Item(1).Text = "DeductorDetails" Then
+            If LVErrorList.FocusedItem.SubItems.Item(1).Text = Parameters_Sheet.Name Then
 
                 wb = SpreadsheetControl1.Document
-                wb.Worksheets.ActiveWorksheet = wb.Worksheets.Item("DeductorDetails")
+                wb.Worksheets.ActiveWorksheet = wb.Worksheets.Item(Parameters_Sheet.Name)
                 CellValue = LVErrorList.FocusedItem.SubItems.Item(5).Text
                 WSD.SelectedCell = WSD.Range(CellValue)
                 wb.Worksheets.ActiveWorksheet.SelectedCell = wb.Worksheets.ActiveWorksheet.Cells(CellValue)
@@ -67,12 +67,12 @@ Partial Public Class Frm_ExcelUtility
         End If
 
 
-        If LVErrorList.FocusedItem.SubItems.Item(1).Text = "DeducteeDetail1" Then
+        If LVErrorList.FocusedItem.SubItems.Item(1).Text = cDeductee Then
 
             SpreadsheetControl1.Focus()
 
             wb = SpreadsheetControl1.Document
-            wb.Worksheets.ActiveWorksheet = wb.Worksheets.Item("DeducteeDetail1")
+            wb.Worksheets.ActiveWorksheet = wb.Worksheets.Item(cDeductee)
             CellValue = LVErrorList.FocusedItem.SubItems.Item(5).Text
             WSD1.SelectedCell = WSD1.Range(CellValue)
             wb.Worksheets.ActiveWorksheet.SelectedCell = wb.Worksheets.ActiveWorksheet.Cells(CellValue)

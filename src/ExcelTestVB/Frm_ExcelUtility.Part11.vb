@@ -1125,12 +1125,6 @@ Partial Public Class Frm_ExcelUtility
     Private DeducteeCount As Double
     Private flgdch As Boolean
 
-    Private ReadOnly Property FinYear As String
-        Get
-            Return financialYear
-        End Get
-    End Property
-
     ' The fields of a zipped invoice line written outside zp (piece 76).
     Private HDBill As String = ""
     Private ZNarr As String = ""
