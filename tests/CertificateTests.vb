@@ -145,9 +145,19 @@ Public Class CertificateTests
     ' After an export the program opens the file with the program set for .xlsx; where there is none
     ' it says so in a message box, answered like any other.
     <Fact>
-    Public Sub LoginListsTheCertificatesPicksOneAndExportsThem()
+    Public Sub DownloadCertificateNoListsTheCertificatesPicksOneAndExportsThem()
         SetLedger("DELADMIN01", "Trace@2024")
-        FinYear = "2024" : FinQuarter = "Q1" : LoadEnabled = True
+        LoadEnabled = True
+        ' The sample with the year the certificates are asked for, in the cell the button reads it from.
+        Dim workbook = IO.Path.Combine(TempFolder(), "Return.xlsm")
+        Using book As New XLWorkbook(AppStart.SampleWorkbook)
+            book.Worksheet("26429").Cell("B29").Value = "2024-25"
+            book.SaveAs(workbook)
+        End Using
+        Dim main = AppStart.CreateMainForm()
+        main.SendOption(workbook, AppStart.FormType26Q)
+        main.Show()
+        AppStart.Pump(Function() Not main.Timer1.Enabled AndAlso main.btn_Save.Enabled)
         Dim file = IO.Path.Combine(TempFolder(), "Certificate.xlsx")
         Dim listed As New List(Of String)
         Using ui As New Answers()
@@ -162,11 +172,11 @@ Public Class CertificateTests
                                                                                f.lvCertificate.Items(1).Selected = True
                                                                                GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.lvCertificate, {EventArgs.Empty})
                                                                            End Sub)
-            Dim login As New frm_DepartmentLogin
-            login.ShowDialog()
+            main.BtnCertificateDetail.PerformClick()
             Assert.True(ui.Done, "steps left; answered: " & String.Join(" | ", ui.Messages) & "; unexpected: " & String.Join(" | ", ui.Unexpected))
-            Assert.True(login.IsLoggedIn)
+            Assert.True(GlobalVariables.frmObjDepartmentLogin.IsLoggedIn)
         End Using
+        main.Dispose()
 
         ' LDC2400104 is listed by the portal but its details are not published yet: it is left out.
         Assert.Equal({"LDC2400101", "LDC2400102", "LDC2400103"}, listed)
