@@ -16,15 +16,33 @@ Public Module AppStart
         Return DirectCast(appType.GetProperty("MainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(application), ExcelTestVB.Frm_ExcelUtility)
     End Function
 
-    ''' <summary>The main window with a copy of the sample workbook handed to it as the start does, shown and loaded.</summary>
-    Public Function OpenSample(ByRef workbookCopy As String) As ExcelTestVB.Frm_ExcelUtility
-        workbookCopy = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
-        IO.File.Copy(SampleWorkbook, workbookCopy)
+    ''' <summary>A copy of a workbook in the temporary folder, with a change made to it when one is given.</summary>
+    Public Function CopyOf(workbook As String, Optional change As Action(Of ClosedXML.Excel.XLWorkbook) = Nothing) As String
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
+        If change Is Nothing Then
+            IO.File.Copy(workbook, file)
+        Else
+            Using book As New ClosedXML.Excel.XLWorkbook(workbook)
+                change(book)
+                book.SaveAs(file)
+            End Using
+        End If
+        Return file
+    End Function
+
+    ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
+    Public Function OpenWorkbook(file As String) As ExcelTestVB.Frm_ExcelUtility
         Dim form = CreateMainForm()
-        form.SendOption(workbookCopy, FormType26Q)
+        form.SendOption(file, FormType26Q)
         form.Show()
         Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
         Return form
+    End Function
+
+    ''' <summary>The main window with a copy of the sample workbook.</summary>
+    Public Function OpenSample(ByRef workbookCopy As String) As ExcelTestVB.Frm_ExcelUtility
+        workbookCopy = CopyOf(SampleWorkbook)
+        Return OpenWorkbook(workbookCopy)
     End Function
 
     ''' <summary>Lets the message loop run until the condition holds (ten seconds at most).</summary>

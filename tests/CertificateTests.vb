@@ -149,15 +149,7 @@ Public Class CertificateTests
         SetLedger("DELADMIN01", "Trace@2024")
         LoadEnabled = True
         ' The sample with the year the certificates are asked for, in the cell the button reads it from.
-        Dim workbook = IO.Path.Combine(TempFolder(), "Return.xlsm")
-        Using book As New XLWorkbook(AppStart.SampleWorkbook)
-            book.Worksheet("26429").Cell("B29").Value = "2024-25"
-            book.SaveAs(workbook)
-        End Using
-        Dim main = AppStart.CreateMainForm()
-        main.SendOption(workbook, AppStart.FormType26Q)
-        main.Show()
-        AppStart.Pump(Function() Not main.Timer1.Enabled AndAlso main.btn_Save.Enabled)
+        Dim main = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.SampleWorkbook, Sub(book) book.Worksheet("26429").Cell("B29").Value = "2024-25"))
         Dim file = IO.Path.Combine(TempFolder(), "Certificate.xlsx")
         Dim listed As New List(Of String)
         Using ui As New Answers()

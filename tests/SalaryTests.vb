@@ -6,29 +6,25 @@ Public Class SalaryTests
     ''' <summary>The sample with the year put in the main sheet and a salary sheet: rows 3 and 4 are checked;
     ''' the last used row (5) bounds the loop and is not.</summary>
     Private Shared Function OpenWithSalarySheet(year As String, sheetName As String, ByRef file As String) As ExcelTestVB.Frm_ExcelUtility
-        file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
-        Using book As New XLWorkbook(AppStart.SampleWorkbook)
-            book.Worksheet("26429").Cell("B31").Value = year
-            Dim salary = book.AddWorksheet(sheetName)
-            salary.Cell("B3").Value = "BADPAN"
-            salary.Cell("C3").Value = "E001"
-            salary.Cell("D3").Value = "First Employee"
-            salary.Cell("P3").Value = 160000
-            salary.Cell("A4").Value = "2"
-            salary.Cell("B4").Value = "abcde1234f"
-            salary.Cell("D4").Value = "Second Employee"
-            salary.Cell("P4").Value = 120000
-            salary.Cell("A5").Value = "3"
-            ' The 194P check runs only on a workbook of ten sheets or more.
-            Do While book.Worksheets.Count < 10
-                book.AddWorksheet("Filler" & book.Worksheets.Count)
-            Loop
-            book.SaveAs(file)
-        End Using
-        Dim form = AppStart.CreateMainForm()
-        form.SendOption(file, AppStart.FormType26Q)
-        form.Show()
-        AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
+        file = AppStart.CopyOf(AppStart.SampleWorkbook,
+            Sub(book)
+                book.Worksheet("26429").Cell("B31").Value = year
+                Dim salary = book.AddWorksheet(sheetName)
+                salary.Cell("B3").Value = "BADPAN"
+                salary.Cell("C3").Value = "E001"
+                salary.Cell("D3").Value = "First Employee"
+                salary.Cell("P3").Value = 160000
+                salary.Cell("A4").Value = "2"
+                salary.Cell("B4").Value = "abcde1234f"
+                salary.Cell("D4").Value = "Second Employee"
+                salary.Cell("P4").Value = 120000
+                salary.Cell("A5").Value = "3"
+                ' The 194P check runs only on a workbook of ten sheets or more.
+                Do While book.Worksheets.Count < 10
+                    book.AddWorksheet("Filler" & book.Worksheets.Count)
+                Loop
+            End Sub)
+        Dim form = AppStart.OpenWorkbook(file)
         ' The verify job sets its main sheet and the year read from it before it calls the salary checks.
         ModGlobal.wsMain = form.SpreadsheetControl1.Document.Worksheets("26429")
         ModGlobal.financialYear = Left(year, 4)

@@ -22,27 +22,10 @@ End Class
 
 Public Class VerifyRulesTests
 
-    Private Shared Function Open(workbook As String, Optional buttonsYear As String = Nothing) As ExcelTestVB.Frm_ExcelUtility
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
-        If buttonsYear Is Nothing Then
-            IO.File.Copy(workbook, file)
-        Else
-            Using book As New ClosedXML.Excel.XLWorkbook(workbook)
-                book.Worksheet("Buttons").Cell("B29").Value = buttonsYear
-                book.SaveAs(file)
-            End Using
-        End If
-        Dim form = AppStart.CreateMainForm()
-        form.SendOption(file, AppStart.FormType26Q)
-        form.Show()
-        AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
-        Return form
-    End Function
-
     <Fact>
     Public Sub WithNoMistakeContinueSavesAndFromYear2020TheSubscriptionGateStops()
         Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "Return26QClean.xlsm"))
-        Dim form = Open(clean)
+        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean))
         Try
             Dim file = ExcelTestVB.CommonClass.Filename
             Dim written = IO.File.GetLastWriteTimeUtc(file)
@@ -55,7 +38,7 @@ Public Class VerifyRulesTests
         End Try
 
         ' A return of 2020 or later needs the e-TDS subscription, which nothing here confirms: no verification.
-        form = Open(AppStart.SampleWorkbook, "2020-21")
+        form = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.SampleWorkbook, Sub(book) book.Worksheet("Buttons").Cell("B29").Value = "2020-21"))
         Try
             Dim dialogs = AppStart.AnswerDialogs(Sub() form.BtnVerifyData.PerformClick(), DialogResult.OK, DialogResult.No)
             Assert.Equal(2, dialogs.Count)
