@@ -96,6 +96,7 @@ Partial Public Class Frm_ExcelUtility
 
         Try
             Dim iRows As Integer
+            Dim sheet As Worksheet = osheet
             iRows = sheet.GetDataRange.BottomRowIndex - 1
 
             If txtPayMode = "Book Entry" Then

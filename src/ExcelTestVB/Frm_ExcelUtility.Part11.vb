@@ -246,11 +246,6 @@ Partial Public Class Frm_ExcelUtility
         Return value
     End Function
 
-    ''' <summary>The section code of a section (the code table of piece 87).</summary>
-    Private Function getSectionCode(ByVal section As Object) As String
-        Return getSectionCodeFY2013(CStr(section))
-    End Function
-
     Private Function getSectionNo(ByVal section As Object) As String
         Return getSectionCodeFY2013(CStr(section))
     End Function
@@ -313,16 +308,6 @@ Partial Public Class Frm_ExcelUtility
 
     Private Function CalcTotalArrearandCurrentTaxAmount() As Double
         Return TotalArrrearandCurrentTaxAmount
-    End Function
-
-    ''' <summary>The challan's deposit: its arrear and current tax.</summary>
-    Private Function TotalChallanDepositAmount() As Double
-        Return TotalArrrearandCurrentTaxAmount
-    End Function
-
-    ''' <summary>The count of gross incomes of the C4 line; no file keeps one, so none.</summary>
-    Private Function CountofGrossIncomeForC4() As Double
-        Return 0
     End Function
 
     ''' <summary>The account type as the challan sheet writes it.</summary>
@@ -727,11 +712,6 @@ Partial Public Class Frm_ExcelUtility
         Return If(text, "")
     End Function
 
-    ''' <summary>The number of nil challans; nothing counts them yet.</summary>
-    Private Function TotalNochallan() As String
-        Return "0"
-    End Function
-
     ''' <summary>The closing DDO lines; their layout is in no file, so none are written.</summary>
     Private Function BuildDdoLines(ByVal serial As Double, ByVal recordType As Integer, ByVal lookup As String, ByVal summary As String, ByVal lineNo As Double, ByVal skip As Boolean, ByVal save As Boolean) As String
         Return ""
@@ -830,18 +810,13 @@ Partial Public Class Frm_ExcelUtility
     Private sBlank20 As String = ""
     Private sBlank21 As String = ""
 
-    ''' <summary>The value as text; Nothing and DBNull give an empty text.</summary>
-    Private Function NullCheckString(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return ""
-        Return CStr(value)
-    End Function
-
+    ''' <summary>The value as text, trimmed (piece 105's NullCheckString gives numbers a leading space).</summary>
     Private Function ObjToString(ByVal value As Object) As String
-        Return NullCheckString(value)
+        Return Trim(NullCheckString(value))
     End Function
 
     Private Function NullToString(ByVal value As Object) As String
-        Return NullCheckString(value)
+        Return Trim(NullCheckString(value))
     End Function
 
     Private Function AddLeadZero(ByVal text As Object, ByVal length As Integer) As String
