@@ -87,6 +87,7 @@ Partial Public Class Frm_ExcelUtility
         ' This flag is set before verification runs, so the verify handler sees an export request.
         BtnExportInPipeMode = True
 
+        VerifySuccess = False
         BtnVerify_Click(sender, e)
 
         ' Export proceeds only when verification has just set VerifySuccess to True.

@@ -140,9 +140,10 @@ Partial Public Class Frm_ExcelUtility
         SetDefaultForPrevQtrs()
     End Sub
 
-    ''' <summary>Saves the verified workbook to its file.</summary>
+    ''' <summary>Saves the verified workbook to its file; the text file may then be generated from it.</summary>
     Private Sub SaveVerifiedData(ByVal sender As Object, ByVal e As EventArgs)
         SpreadsheetControl1.Document.SaveDocument(gstrCurrentFileName, DocumentFormat.Xlsm)
+        VerifySuccess = True
     End Sub
 
 End Class

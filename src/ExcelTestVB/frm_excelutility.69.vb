@@ -7,8 +7,8 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "Function To Create Challan Details"
     ''' <summary>
-    ''' Builds one challan line per bank-book row and writes each to fwCBC as soon as it is
-    ''' complete. Returns Nothing if an exception occurs or a detail routine sets isAccNoEnter.
+    ''' Builds one challan line per bank-book row and writes each, with the deductee lines of its
+    ''' challan, to fwCBC. Returns Nothing if an exception occurs or a detail routine sets isAccNoEnter.
     ''' Lines already written stay in fwCBC in both cases.
     ''' </summary>
     Public Function CreateChallanDetails() As String
@@ -38,15 +38,14 @@ Partial Public Class Frm_ExcelUtility
             ' Distinct section codes in SECTION_CODE sort order. The last row is compared with the
             ' challan number to decide which challan gets the nil-record deductee count.
             Dim dtData As DataTable = dvData.ToTable(True, "SECTION_CODE")
-            ' Incremented once per call, not per row, so every challan line from this call carries
-            ' the same voucher number.
-            VouSrNo_cbc += 1
             If flagCreateFileCBC = "NoBookEntered" Then
                 ' ToTable(True) drops rows that are identical in every column. The remaining rows
                 ' are processed in "csr" order.
                 For Each dr As DataRow In dvChallanDtl.ToTable(True).Rows
                     ' Val yields 0 for a blank or non-numeric CHLN_SR_NO.
                     challanCountCBC = Val(dr("CHLN_SR_NO"))
+                    ' Each challan line takes the next line serial, after the lines written before it.
+                    VouSrNo_cbc += 1
                     StrLine.Append(VouSrNo_cbc & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("175" & vbTab)
@@ -142,13 +141,13 @@ Partial Public Class Frm_ExcelUtility
                     StrLine.Append(FormatNumber(Val(dr("tds_depo_tot")), 2, TriState.True, TriState.False, TriState.False) & vbTab)
                     StrLine.Append(FormatNumber(Val(dr("surcharge")), 2, TriState.True, TriState.False, TriState.False) & vbTab)
                     StrLine.Append("" & vbTab)
-                    StrLine.Append(FormatNumber(IIf(Val(dr("surcharge")) = 0, "", Val(dr("surcharge"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
+                    StrLine.Append(IIf(Val(dr("surcharge")) = 0, "", FormatNumber(Val(dr("surcharge")), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
                     ' A zero value is still written, as "0.00".
                     StrLine.Append(FormatNumber(IIf(Val(dr("edu_cess")) = 0, 0, Val(dr("edu_cess"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
                     StrLine.Append(FormatNumber(IIf(Val(dr("heredu_cess")) = 0, 0, Val(dr("heredu_cess"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf(Val(dr("tot_tds_depo")) = 0, "", Val(dr("tot_tds_depo"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf(Val(dr("tot_tds_depo")) = 0, "", Val(dr("tot_tds_depo"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf(Val(dr("sr271dc")) = 0, "", Val(dr("sr271dc"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
+                    StrLine.Append(IIf(Val(dr("tot_tds_depo")) = 0, "", FormatNumber(Val(dr("tot_tds_depo")), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf(Val(dr("tot_tds_depo")) = 0, "", FormatNumber(Val(dr("tot_tds_depo")), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf(Val(dr("sr271dc")) = 0, "", FormatNumber(Val(dr("sr271dc")), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
                     StrLine.Append(FormatNumber(IIf(Val(dr("penalty")) = 0, 0, Val(dr("penalty"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
 
                     ' A type "07" row with a blank section code clears column 8 of the voucher
@@ -195,12 +194,10 @@ Partial Public Class Frm_ExcelUtility
                             StrLine.Append(dr("consol_tax") & vbTab & Environment.NewLine)
                         End If
                     End If
-                    ' The challan line reaches fwCBC before the deductee-detail routine runs for
-                    ' this challan.
-                    fwCBC.Write(StrLine)
+                    ' The challan line goes to fwCBC with the deductee lines the detail routine
+                    ' appends after it; the detail routine leaves the line serial at its last line.
                     StrLine.Append(CreateTcsDetailsSeriof264(dr("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp, vouchername))
-                    ' Anything the detail call appended is cleared here, so it is not written by
-                    ' this method.
+                    fwCBC.Write(StrLine)
                     StrLine.Clear()
                     VouSrNo_cbc = VouSrNo_cbc
                     ' A detail routine that sets isAccNoEnter stops the whole run after this
@@ -220,6 +217,7 @@ Partial Public Class Frm_ExcelUtility
                     If challanCountCBC > ageny Then
                         Exit For
                     End If
+                    VouSrNo_cbc += 1
                     StrLine.Append(VouSrNo_cbc & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("175" & vbTab)
@@ -296,12 +294,12 @@ Partial Public Class Frm_ExcelUtility
                     StrLine.Append("" & vbTab)
                     ' These five amounts are read by challan count through GetChallanValue, not
                     ' from the current row.
-                    StrLine.Append(FormatNumber(IIf((Val(GetChallanValue("interest_late_compare", challanCountCBC)) <= 0), "", Val(GetChallanValue("interest_late_compare", challanCountCBC))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf((Val(GetChallanValue("penalty", challanCountCBC)) <= 0), "", Val(GetChallanValue("penalty", challanCountCBC))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf((Val(GetChallanValue("other", challanCountCBC)) <= 0), "", Val(GetChallanValue("other", challanCountCBC))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf((Val(GetChallanValue("tax_due_dater", challanCountCBC)) <= 0), "", Val(GetChallanValue("tax_due_dater", challanCountCBC))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf((Val(GetChallanValue("interest_late", challanCountCBC)) <= 0), "", Val(GetChallanValue("interest_late", challanCountCBC))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
-                    StrLine.Append(FormatNumber(IIf((Val(DR("sr271dc")) <= 0), "", Val(DR("sr271dc"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
+                    StrLine.Append(IIf((Val(GetChallanValue("interest_late_compare", challanCountCBC)) <= 0), "", FormatNumber(Val(GetChallanValue("interest_late_compare", challanCountCBC)), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf((Val(GetChallanValue("penalty", challanCountCBC)) <= 0), "", FormatNumber(Val(GetChallanValue("penalty", challanCountCBC)), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf((Val(GetChallanValue("other", challanCountCBC)) <= 0), "", FormatNumber(Val(GetChallanValue("other", challanCountCBC)), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf((Val(GetChallanValue("tax_due_dater", challanCountCBC)) <= 0), "", FormatNumber(Val(GetChallanValue("tax_due_dater", challanCountCBC)), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf((Val(GetChallanValue("interest_late", challanCountCBC)) <= 0), "", FormatNumber(Val(GetChallanValue("interest_late", challanCountCBC)), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
+                    StrLine.Append(IIf((Val(DR("sr271dc")) <= 0), "", FormatNumber(Val(DR("sr271dc")), 2, TriState.True, TriState.False, TriState.False)) & vbTab)
                     ' A negative or zero penalty is written as "0.00".
                     StrLine.Append(FormatNumber(IIf((Val(DR("penalty")) <= 0), 0, Val(DR("penalty"))), 2, TriState.True, TriState.False, TriState.False) & vbTab)
 
@@ -338,8 +336,6 @@ Partial Public Class Frm_ExcelUtility
                             StrLine.Append(DR("consol_tax") & vbTab & Environment.NewLine)
                         End If
                     End If
-                    fwCBC.Write(StrLine)
-
                     ' The detail routine depends on the flag value. Any other flag writes no
                     ' deductee details for the challan.
                     If flagCreateFileCBC = "ctd" Then
@@ -349,6 +345,7 @@ Partial Public Class Frm_ExcelUtility
                     ElseIf flagCreateFileCBC = "64a" Then
                         StrLine.Append(CreateTcsDetailsSeriof26qc_64a(DR("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp))
                     End If
+                    fwCBC.Write(StrLine)
                     StrLine.Clear()
                     VouSrNo_cbc = VouSrNo_cbc
                     If isAccNoEnter Then
