@@ -1,0 +1,189 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>J3 Generate Text File, from the main window's button: it verifies, then writes the return text file.</summary>
+Public Class GenerateTests
+
+    ' The sample without its planted mistake.
+    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "Return26QClean.xlsm"))
+
+    ' The challan sheet (29630) has no date of deposit; the copies put one in its free column J.
+    Private Shared ReadOnly DepositDates As New Dictionary(Of String, String) From {{"J4", "07-Oct-2019"}, {"J5", "05-Nov-2019"}}
+
+    Private Const VerifyFirst As String = "Please Verify the Data First"
+
+    <Fact>
+    Public Sub GenerateTextFileWritesTheHeadersChallansAndDeducteesOfTheWorkbook()
+        Dim workbook = CopyWorkbook(CleanWorkbook, DepositDates)
+        Dim textFile = Path.ChangeExtension(workbook, ".txt")
+        Dim form = Open(workbook)
+        Try
+            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            Assert.Single(messages)
+            Assert.True(File.Exists(textFile), String.Join(vbLf, messages))
+            Dim lines = File.ReadAllLines(textFile)
+            Dim fields = lines.Select(Function(l) l.Split("^"c, ControlChars.Tab)).ToList()
+
+            ' Every record starts with its line number.
+            Assert.Equal(Enumerable.Range(1, lines.Length).Select(Function(n) CStr(n)), fields.Select(Function(f) f(0)))
+            ' The batch header: form, assessment and financial year, quarter and deductor name of the
+            ' parameters sheet (26429), and the total deposited by the challans (I4 + I5).
+            Dim batch = fields(1)
+            Assert.Equal({"26Q", "202021", "201920", "JULY-SEPT", "Sample Traders Pvt Ltd"}, {batch(4), batch(15), batch(16), batch(17), batch(18)})
+            Assert.Equal("10900.00", batch(46))
+
+            ' Each challan line gives its number of deductee lines, which follow it.
+            Dim challans As New List(Of String), deductees As New List(Of String)
+            Dim i As Integer = 2
+            While i < fields.Count
+                Dim challan = fields(i)
+                Dim count = CInt(challan(4))
+                challans.Add(String.Join("|", challan(3), count, challan(11), challan(13), challan(17), challan(25)))
+                Dim tax As Double = 0
+                For Each deductee In fields.Skip(i + 1).Take(count)
+                    Assert.Equal(challan(3), deductee(3))
+                    deductees.Add(String.Join("|", deductee(4), deductee(5), deductee(6), deductee(7), deductee(8), deductee(9), deductee(10), deductee(11)))
+                    tax += Val(deductee(10))
+                Next
+                Assert.Equal(Val(challan(25)), tax)
+                i += count + 1
+            End While
+            ' The challan sheet's rows: serial, deductees, challan no (L), BSR code (K), date of deposit (J), total (I).
+            Assert.Equal({"1|2|00123|0510032|071019|8500.00", "2|1|00124|0510032|051119|2400.00"}, challans)
+            ' The deductee sheet's (29760) rows: serial in the challan, code (F), PAN (V), name (G), section (D),
+            ' amount paid (I), tax (J), date of payment (H).
+            Assert.Equal({"1|02|ABCPK1234F|Anil Kumar|194C|50000.00|500.00|100719",
+                          "2|02|BCDPS2345G|Bela Sharma|194J|80000.00|8000.00|050819",
+                          "1|01|CDEFC3456H|Chetan Builders|194C|120000.00|2400.00|120919"}, deductees)
+        Finally
+            form.Dispose()
+            File.Delete(workbook)
+            File.Delete(textFile)
+        End Try
+    End Sub
+
+    ' Refusals: without a verification that ends in CONTINUE, the code's own message and no file.
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub GenerateTextFileWritesNothingUnlessTheVerificationContinues(withMistake As Boolean)
+        ' The sample's payment date out of the quarter (29760!H8) stops the verification; on the clean
+        ' workbook the user declines CONTINUE.
+        Dim workbook = CopyWorkbook(If(withMistake, AppStart.SampleWorkbook, CleanWorkbook), DepositDates)
+        Dim textFile = Path.ChangeExtension(workbook, ".txt")
+        Dim form = Open(workbook)
+        Try
+            Dim answers = If(withMistake, {DialogResult.OK}, {DialogResult.No, DialogResult.OK})
+            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), answers)
+            Assert.Equal(VerifyFirst, messages.Last())
+            Assert.Equal(answers.Length, messages.Count)
+            Assert.False(File.Exists(textFile))
+        Finally
+            form.Dispose()
+            File.Delete(workbook)
+            File.Delete(textFile)
+        End Try
+    End Sub
+
+    ' The rules the records rest on.
+
+    <Fact>
+    Public Sub GeneratingAgainReplacesTheTextFile()
+        Dim workbook = CopyWorkbook(CleanWorkbook, DepositDates)
+        Dim textFile = Path.ChangeExtension(workbook, ".txt")
+        Dim form = Open(workbook)
+        Try
+            AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            Dim first = File.ReadAllLines(textFile)
+            AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            Assert.Equal(first.Skip(1), File.ReadAllLines(textFile).Skip(1))
+        Finally
+            form.Dispose()
+            File.Delete(workbook)
+            File.Delete(textFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AChallanWithoutADateOfDepositStopsTheChallanLinesWithTheBuildersMessage()
+        Dim workbook = CopyWorkbook(CleanWorkbook, New Dictionary(Of String, String))
+        Dim textFile = Path.ChangeExtension(workbook, ".txt")
+        Dim form = Open(workbook)
+        Try
+            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Assert.Equal(2, messages.Count)
+            Assert.Contains("Date", messages(1))
+            ' The headers were written before the challan lines; they stay.
+            Assert.Equal({"1", "2"}, File.ReadAllLines(textFile).Select(Function(l) l.Split("^"c)(0)))
+        Finally
+            form.Dispose()
+            File.Delete(workbook)
+            File.Delete(textFile)
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("194C", "194C")>
+    <InlineData(" 194j(a) ", "194J(A)")>
+    <InlineData("194H", "194H")>
+    <InlineData("194IA", "194I(A)")>
+    <InlineData("195IA", "195 IA")>
+    <InlineData("26QD", "26QD")>
+    <InlineData("26QE", "26QE")>
+    Public Sub TheDeducteeLinesWriteTheSectionCode(section As String, code As String)
+        Dim form = AppStart.CreateMainForm()
+        Try
+            Assert.Equal(code, form.getSectionCode(section))
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>A copy of the workbook with the given cells of the challan sheet set.</summary>
+    Private Shared Function CopyWorkbook(source As String, challanCells As Dictionary(Of String, String)) As String
+        Dim copy = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
+        ' ClosedXML, the spreadsheet stand-in's library, late-bound as the other tests use it.
+        Dim book As Object = Activator.CreateInstance(Type.GetType("ClosedXML.Excel.XLWorkbook, ClosedXML", True), source)
+        For Each cell In challanCells
+            book.Worksheet("29630").Cell(cell.Key).Value = cell.Value
+        Next
+        book.SaveAs(copy)
+        Return copy
+    End Function
+
+    ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
+    Private Shared Function Open(workbook As String) As ExcelTestVB.Frm_ExcelUtility
+        Dim form = AppStart.CreateMainForm()
+        form.SendOption(workbook, AppStart.FormType26Q)
+        form.Show()
+        AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
+        Return form
+    End Function
+
+    ''' <summary>Answers the message boxes the action shows, in turn, as a user would; returns their texts.</summary>
+    Private Shared Function AnswerMessages(action As Action, ParamArray answers As DialogResult()) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim queue As New Queue(Of DialogResult)(answers)
+        Dim timer As New Timer() With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If open.Modal AndAlso queue.Count > 0 Then
+                                           ' Mono's message box keeps its text in a field of its own.
+                                           Dim field = open.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                           texts.Add(If(field Is Nothing, open.Text, CStr(field.GetValue(open))))
+                                           open.DialogResult = queue.Dequeue()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+            AppStart.Pump(Function() queue.Count = 0)
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
+End Class
