@@ -22,8 +22,8 @@ Public Class ValidateAndAdpTests
             Assert.True(File.Exists(textFile))
             Dim shownName = AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile)
             Assert.Equal("TDS 26Q ADP", shownName)
-            AppStart.Pump(Function() File.Exists(result))
-            Dim lines = File.ReadAllLines(result)
+            AppStart.Pump(Function() ResultLines(result).Length >= 3)
+            Dim lines = ResultLines(result)
             Assert.StartsWith("Result,", lines(0))
             Assert.Equal({"File," & textFile, "Records," & File.ReadAllLines(textFile).Length}, lines.Skip(1).Take(2))
         Finally
@@ -101,6 +101,15 @@ Public Class ValidateAndAdpTests
         Directory.CreateDirectory(Path.GetDirectoryName(copy))
         File.Copy(AppStart.CopyOf(If(workbook, AppStart.SampleWorkbook), Sub(book) book.AddWorksheet(sheet).Cell(cell).Value = year), copy, True)
         Return AppStart.OpenWorkbook(copy)
+    End Function
+
+    ''' <summary>The validator's result file, once it is there and written.</summary>
+    Private Shared Function ResultLines(result As String) As String()
+        Try
+            Return If(File.Exists(result), File.ReadAllLines(result), {})
+        Catch ex As IOException
+            Return {}
+        End Try
     End Function
 
     ''' <summary>Answers the open-file dialog the action shows by typing the path into its name box and
