@@ -112,3 +112,11 @@ Namespace ExcelTestVB.Common
         End Function
     End Class
 End Namespace
+
+Namespace A
+    Public NotInheritable Class StringDecoder
+        Public Shared Function Decode(ByVal key As Object) As String
+            Return c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(key)
+        End Function
+    End Class
+End Namespace

@@ -396,7 +396,7 @@ Namespace ExcelTestVB.com.lansavia.www
 
         Public Overloads Sub setDNDSMSServiceAsync(ByVal CompanyID As Double, ByVal UserName As String, ByVal userState As Object)
             If (Me.setDNDSMSServiceOperationCompleted Is Nothing) Then
-                Me.setDNDSMSServiceOperationCompleted = AddressOf Me.OnsetDNDSMSServiceOperationCompleted
+                Me.setDNDSMSServiceOperationCompleted = AddressOf Me.OnsetDNDSMSServiceCompleted
             End If
             Me.InvokeAsync("setDNDSMSService", New Object() {CompanyID, UserName}, Me.setDNDSMSServiceOperationCompleted, userState)
         End Sub
