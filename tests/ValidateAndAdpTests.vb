@@ -94,12 +94,12 @@ Public Class ValidateAndAdpTests
     End Sub
 
     ''' <summary>
-    ''' Opens the main window on a copy of the sample workbook, written at that path with a sheet the
-    ''' sample lacks and the job reads by its literal name, holding the financial year in one cell.
+    ''' Opens the main window on a copy of the sample workbook, written at that path with the financial
+    ''' year in one cell of a sheet the job reads by its literal name.
     ''' </summary>
     Private Shared Function OpenReturn(copy As String, sheet As String, cell As String, year As String, Optional workbook As String = Nothing) As ExcelTestVB.Frm_ExcelUtility
         Directory.CreateDirectory(Path.GetDirectoryName(copy))
-        File.Copy(AppStart.CopyOf(If(workbook, AppStart.SampleWorkbook), Sub(book) book.AddWorksheet(sheet).Cell(cell).Value = year), copy, True)
+        File.Copy(AppStart.CopyOf(If(workbook, AppStart.SampleWorkbook), Sub(book) book.Worksheet(sheet).Cell(cell).Value = year), copy, True)
         Return AppStart.OpenWorkbook(copy)
     End Function
 
