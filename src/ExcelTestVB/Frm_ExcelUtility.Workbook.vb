@@ -56,6 +56,8 @@ Partial Public Class Frm_ExcelUtility
         SpreadsheetControl1.Refresh()
     End Sub
 
+    ''' <summary>The report shown as soon as a workbook is loaded; this program has no such report, so there
+    ''' is nothing to show.</summary>
     Private Sub CallInstandReport()
     End Sub
 
