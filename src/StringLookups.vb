@@ -7,6 +7,24 @@ Public Module StringDecoder
     End Function
 End Module
 
+Public NotInheritable Class StringCipher
+    Public Shared Function Dec(ByVal key As Object) As String
+        Return StringDecoder.GetString(key)
+    End Function
+End Class
+
+Public NotInheritable Class TextStore
+    Public Shared Function GetText(ByVal key As Object) As String
+        Return StringDecoder.GetString(key)
+    End Function
+End Class
+
+Public NotInheritable Class cStrings
+    Public Shared Function GetString(ByVal key As Object) As String
+        Return StringDecoder.GetString(key)
+    End Function
+End Class
+
 Public NotInheritable Class StringTable
     Public Shared Function GetString(ByVal key As Object) As String
         Return StringDecoder.GetString(key)

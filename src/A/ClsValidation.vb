@@ -179,10 +179,10 @@ ErrorExit:
         Else
             text = text & Month(value)
         End If
-        If Val(Day(value)) < 10 Then
-            text = text & StringCipher.Dec(17711) & Day(value)
+        If Val(DateAndTime.Day(value)) < 10 Then
+            text = text & StringCipher.Dec(17711) & DateAndTime.Day(value)
         Else
-            text = text & Day(value)
+            text = text & DateAndTime.Day(value)
         End If
         Return Val(text)
     End Function

@@ -126,13 +126,13 @@ ErrorHandler:
         ' two marker files. Either marker being present counts as blocked.
         If c984a342ad74c161fcf89225bd7ffe3a3() = False Then
             Try
-                If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
+                If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
                     Return True
                 End If
             Catch ex As Exception
             End Try
             Try
-                If IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
+                If System.IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
                     Return True
                 End If
             Catch ex As Exception
@@ -146,11 +146,11 @@ ErrorHandler:
             If IsCdKeyBlockedOnline(cdKey) = True Then
                 cbc0195c747bb2d6c47d38677c04b4a61.c8787a3e813c4aa5d8dd40ba5feace412(c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101298), c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101072), c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101115))
                 Try
-                    Dim markerStream As IO.FileStream = IO.File.Create(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138), 9999)
+                    Dim markerStream As System.IO.FileStream = System.IO.File.Create(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138), 9999)
                 Catch ex As Exception
                 End Try
                 Try
-                    IO.File.Create(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159), 9999)
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159), 9999)
                 Catch ex As Exception
                 End Try
                 Return True
@@ -189,14 +189,14 @@ ErrorHandler:
             ' so this deletion must run before that creation.
             Dim blocked As Boolean = CBool(service.CdkeyBlock(cdKey))
             Try
-                If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
-                    IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138))
+                If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
+                    System.IO.File.Delete(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138))
                 End If
             Catch ex As Exception
             End Try
             Try
-                If IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
-                    IO.File.Delete(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159))
+                If System.IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
+                    System.IO.File.Delete(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159))
                 End If
             Catch ex As Exception
             End Try
@@ -206,13 +206,13 @@ ErrorHandler:
         Catch ex As Exception
             cbc0195c747bb2d6c47d38677c04b4a61.c8787a3e813c4aa5d8dd40ba5feace412(c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(10745) & ex.Message, c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(29083), c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101409))
             Try
-                If IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
+                If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.System) & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101138)) Then
                     Return True
                 End If
             Catch ex1 As Exception
             End Try
             Try
-                If IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
+                If System.IO.File.Exists(My.Application.Info.DirectoryPath & c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(101159)) Then
                     Return True
                 End If
             Catch ex1 As Exception

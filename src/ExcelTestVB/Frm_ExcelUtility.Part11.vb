@@ -816,7 +816,7 @@ Partial Public Class Frm_ExcelUtility
     End Function
 
     Private Function NullToString(ByVal value As Object) As String
-        Return Trim(NullCheckString(value))
+        Return A.modSecundario.NullToString(value)
     End Function
 
     Private Function AddLeadZero(ByVal text As Object, ByVal length As Integer) As String
@@ -1084,7 +1084,7 @@ Partial Public Class Frm_ExcelUtility
     End Function
 
     Private Function ConvertCode(ByVal value As Object) As String
-        Return ExtractCode(NullCheckString(value))
+        Return A.ModuleGeneral.ConvertCode(NullToString(value))
     End Function
 
     ''' <summary>The PAN cut or padded to its length.</summary>

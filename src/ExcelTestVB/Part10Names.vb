@@ -212,9 +212,11 @@ End Class
 
 End Namespace
 
-''' <summary>The location screen the download timer (piece 5) reads its centre from; no window of it is made here.</summary>
+''' <summary>The location screen the download timer (piece 5) reads its centre from, and whose input button
+''' ES2013 (A/Module1) turns off; no window of it is made here.</summary>
 Partial Public NotInheritable Class Form1
     Public Shared ReadOnly cmbCenter As New ComboBox With {.Name = "cmbCenter"}
+    Public Shared ReadOnly InputData As New Button With {.Name = "InputData"}
 End Class
 
 Namespace ExcelTestVB

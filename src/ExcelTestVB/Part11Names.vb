@@ -964,11 +964,8 @@ Partial Public NotInheritable Class GlobalModule
         Return value.PadRight(length)
     End Function
 
-    ''' <summary>The code in a "name (code)" text, or the text itself when it has none.</summary>
     Public Shared Function ConvertCode(ByVal text As String) As String
-        Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(If(text, ""), "\(([^)]*)\)")
-        If m.Success Then Return m.Groups(1).Value
-        Return If(text, "")
+        Return A.ModuleGeneral.ConvertCode(text)
     End Function
 
     Public Shared Sub AddLog(ByVal text As String)

@@ -17,6 +17,11 @@ Namespace Scripting
         Public Overrides Function ToString() As String
             Return Path
         End Function
+
+        ''' <summary>Path is the Folder's default property, so a Folder reads as its path.</summary>
+        Public Shared Widening Operator CType(ByVal folder As Folder) As String
+            Return folder.Path
+        End Operator
     End Class
 
     Public Class FileSystemObject
