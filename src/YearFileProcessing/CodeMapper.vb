@@ -17,7 +17,7 @@ Partial Module CodeMapper
 
         ' The flags are cleared before any layout check, so each recognised layout starts from a
         ' known state and only turns on the years it covers.
-        IncludeYear2005 = False : IncludeYear2006 = False : IncludeYear2007 = False : IncludeYear2008 = False : IncludeYear2009 = False : IncludeYear2010 = False : IncludeYear2011 = False : IncludeYear2012 = False : IncludeYear2013 = False : IncludeYear2014 = False : IncludeYear2015 = False : IncludeYear2016 = False : IncludeYear2017 = False : IncludeYear2018 = False : IncludeYear2019 = False : IncludeYear2020 = False : IncludeYear2021 = False : IncludeYear2023 = False
+        IncludeYear2005 = False : IncludeYear2006 = False : IncludeYear2007 = False : IncludeYear2008 = False : IncludeYear2009 = False : IncludeYear2010 = False : IncludeYear2011 = False : IncludeYear2012 = False : IncludeYear2013 = False : IncludeYear2014 = False : IncludeYear2015 = False : IncludeYear2016 = False : IncludeYear2017 = False : IncludeYear2018 = False : IncludeYear2019 = False : IncludeYear2020 = False : IncludeYear2021 = False : IncludeYear2022 = False : IncludeYear2023 = False : IncludeYear2024 = False
 
         ' The year from the sheet decides which reference folder is used when ResolveYear settles
         ' no year. Any year other than 2020 to 2023 loads no reference file.

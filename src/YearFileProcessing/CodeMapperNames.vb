@@ -1,6 +1,3 @@
-Imports System.IO
-Imports DevExpress.Spreadsheet
-
 ' The names ProcessYearFromFiles (CodeMapper.vb) uses and no file declares.
 
 Namespace YearFileProcessing
@@ -18,7 +15,7 @@ Partial Module CodeMapper
     ''' <summary>The fields of the statement file's first line, split at the field separator: the statement
     ''' type, the layout's number, the bank name and the year.</summary>
     Private Function HeaderFields(ByVal filePath As String) As String()
-        Return Split(File.ReadLines(filePath).FirstOrDefault(), FieldSeparator())
+        Return Split(IO.File.ReadLines(filePath).FirstOrDefault(), FieldSeparator())
     End Function
 
     ''' <summary>The statement type the file's first line names.</summary>
@@ -28,7 +25,7 @@ Partial Module CodeMapper
 
     ''' <summary>The field after key on the file's first line that starts with key; "" when no line does.</summary>
     Public Function FindStatementType(ByVal key As String, ByVal filePath As String) As String
-        For Each line In File.ReadLines(filePath)
+        For Each line In IO.File.ReadLines(filePath)
             Dim fields() As String = Split(line, FieldSeparator())
             If fields(0) = key Then Return fields.ElementAtOrDefault(1)
         Next
@@ -152,7 +149,7 @@ Public NotInheritable Class ImportSession
     End Property
 
     ''' <summary>The open workbook's main sheet (ModGlobal.wsMain), which holds the year.</summary>
-    Public Shared ReadOnly Property Sheet As Worksheet
+    Public Shared ReadOnly Property Sheet As DevExpress.Spreadsheet.Worksheet
         Get
             Return ModGlobal.wsMain
         End Get
@@ -168,7 +165,7 @@ Public NotInheritable Class YearFileReader
 
     ''' <summary>True when the file was read and holds a line; a blank path (an empty folder) reads none.</summary>
     Public Shared Function ImportYearFile(ByVal path As String) As Boolean
-        Return File.Exists(path) AndAlso File.ReadAllLines(path).Length > 0
+        Return IO.File.Exists(path) AndAlso IO.File.ReadAllLines(path).Length > 0
     End Function
 End Class
 End Namespace
