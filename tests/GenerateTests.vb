@@ -14,7 +14,8 @@ Public Class GenerateTests
 
     <Fact>
     Public Sub GenerateTextFileWritesTheHeadersChallansAndDeducteesOfTheWorkbook()
-        Dim workbook = CopyWorkbook(CleanWorkbook, DepositDates)
+        ' The deductor's type (26429!B16) is written as its code converts (A/ModuleGeneral ConvertCode).
+        Dim workbook = AppStart.CopyOf(CleanWorkbook, Sub(book) book.Worksheet("26429").Cell("B16").Value = "79456")
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
         Dim form = Open(workbook)
         Try
@@ -31,6 +32,7 @@ Public Class GenerateTests
             Dim batch = fields(1)
             Assert.Equal({"26Q", "202021", "201920", "JULY-SEPT", "Sample Traders Pvt Ltd"}, {batch(4), batch(15), batch(16), batch(17), batch(18)})
             Assert.Equal("10900.00", batch(46))
+            Assert.Equal("17711", batch(31))
 
             ' Each challan line gives its number of deductee lines, which follow it.
             Dim challans As New List(Of String), deductees As New List(Of String)
