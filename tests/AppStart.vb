@@ -5,8 +5,8 @@ Imports System.Reflection
 ''' <summary>Starts the program's main window the way the program does, and answers its dialogs.</summary>
 Public Module AppStart
 
-    Public ReadOnly SampleWorkbook As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "samples", "Return26Q.xlsm"))
-    Public Const FormType26Q As String = "17675"
+    Public ReadOnly SampleWorkbook As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "samples", "Return.xlsm"))
+    Public Const FormKey As String = "17675"
 
     ''' <summary>My.MyApplication creates the main window.</summary>
     Public Function CreateMainForm() As ExcelTestVB.Frm_ExcelUtility
@@ -33,7 +33,7 @@ Public Module AppStart
     ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
     Public Function OpenWorkbook(file As String) As ExcelTestVB.Frm_ExcelUtility
         Dim form = CreateMainForm()
-        form.SendOption(file, FormType26Q)
+        form.SendOption(file, FormKey)
         form.Show()
         Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
         Return form

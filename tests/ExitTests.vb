@@ -24,7 +24,7 @@ Public Class ExitTests
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
         IO.File.Copy(AppStart.SampleWorkbook, file)
         Dim written = IO.File.GetLastWriteTimeUtc(file)
-        Dim info As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "App.exe") & """ """ & file & """ " & AppStart.FormType26Q) With {.UseShellExecute = False, .RedirectStandardError = True}
+        Dim info As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "App.exe") & """ """ & file & """ " & AppStart.FormKey) With {.UseShellExecute = False, .RedirectStandardError = True}
         Using program = Process.Start(info)
             Try
                 Dim until = Date.Now.AddSeconds(60)

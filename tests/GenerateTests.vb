@@ -5,7 +5,7 @@ Imports System.Reflection
 Public Class GenerateTests
 
     ' The sample without its planted mistake.
-    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "Return26QClean.xlsm"))
+    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
 
     ' The workbooks as shipped; the challans' dates of deposit are in the challan sheet's (29630) column J.
     Private Shared ReadOnly DepositDates As New Dictionary(Of String, String)
@@ -27,12 +27,13 @@ Public Class GenerateTests
 
             ' Every record starts with its line number.
             Assert.Equal(Enumerable.Range(1, lines.Length).Select(Function(n) CStr(n)), fields.Select(Function(f) f(0)))
-            ' The batch header: form, assessment and financial year, quarter and deductor name of the
-            ' parameters sheet (26429), and the total deposited by the challans (I4 + I5).
+            ' The batch header: assessment and financial year, quarter and deductor name of the
+            ' parameters sheet (26429), and the total deposited by the challans (I4 + I5). The form
+            ' type has no field, as no form name is known to the writer.
             Dim batch = fields(1)
-            Assert.Equal({"26Q", "202021", "201920", "JULY-SEPT", "Sample Traders Pvt Ltd"}, {batch(4), batch(15), batch(16), batch(17), batch(18)})
-            Assert.Equal("10900.00", batch(46))
-            Assert.Equal("17711", batch(31))
+            Assert.Equal({"202021", "201920", "JULY-SEPT", "Sample Traders Pvt Ltd"}, {batch(14), batch(15), batch(16), batch(17)})
+            Assert.Equal("10900.00", batch(45))
+            Assert.Equal("17711", batch(30))
 
             ' Each challan line gives its number of deductee lines, which follow it.
             Dim challans As New List(Of String), deductees As New List(Of String)
@@ -157,7 +158,7 @@ Public Class GenerateTests
     ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
     Private Shared Function Open(workbook As String) As ExcelTestVB.Frm_ExcelUtility
         Dim form = AppStart.CreateMainForm()
-        form.SendOption(workbook, AppStart.FormType26Q)
+        form.SendOption(workbook, AppStart.FormKey)
         form.Show()
         AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
         Return form

@@ -1,6 +1,6 @@
 Imports ClosedXML.Excel
 
-''' <summary>The salary (24Q) checks the verify job runs, on a salary sheet added to the sample.</summary>
+''' <summary>The salary checks the verify job runs, on a salary sheet added to the sample.</summary>
 Public Class SalaryTests
 
     ''' <summary>The sample with the year put in the main sheet and a salary sheet: rows 3 and 4 are checked;

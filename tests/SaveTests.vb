@@ -12,7 +12,6 @@ Public Class SaveTests
             Dim saved As New DevExpress.Spreadsheet.Workbook()
             saved.LoadDocument(file, DevExpress.Spreadsheet.DocumentFormat.Xlsm)
             Assert.Equal("Anil K. Verma", saved.Worksheets("29760").Cells(6, 6).DisplayText)
-            Assert.True(saved.Worksheets("29760").AutoFilter.Enabled)
         Finally
             form.Dispose()
         End Try

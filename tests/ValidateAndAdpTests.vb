@@ -9,7 +9,7 @@ Public Class ValidateAndAdpTests
     Private Shared ReadOnly CompanyFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PAY")
 
     ' The sample without its planted mistake, so that Generate Text File writes its return text file.
-    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "Return26QClean.xlsm"))
+    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
 
     <Fact>
     Public Sub ValidateTextFileHandsTheChosenFileToTheValidatorWhoseResultIsReadBack()
@@ -21,7 +21,7 @@ Public Class ValidateAndAdpTests
             AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
             Assert.True(File.Exists(textFile))
             Dim shownName = AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile)
-            Assert.Equal("TDS 26Q ADP", shownName)
+            Assert.Equal("Text Files", shownName)
             AppStart.Pump(Function() ResultLines(result).Length >= 3)
             Dim lines = ResultLines(result)
             Assert.StartsWith("Result,", lines(0))

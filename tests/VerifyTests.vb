@@ -24,7 +24,7 @@ Public Class VerifyRulesTests
 
     <Fact>
     Public Sub WithNoMistakeContinueSavesAndFromYear2020TheSubscriptionGateStops()
-        Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "Return26QClean.xlsm"))
+        Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
         Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean))
         Try
             Dim file = ExcelTestVB.CommonClass.Filename

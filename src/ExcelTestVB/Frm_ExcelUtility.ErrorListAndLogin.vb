@@ -40,18 +40,8 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    Private deducteeType As String
-
-    ''' <summary>Whom the return's deductions are from: TDS deductees, or collectees ("c") on a TCS return (form type 17699).</summary>
-    Private Property g_STaxDeductee As String
-        Get
-            If deducteeType IsNot Nothing Then Return deducteeType
-            Return If(ModGlobal.formType = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17699), "c", "TDS")
-        End Get
-        Set(value As String)
-            deducteeType = value
-        End Set
-    End Property
+    ''' <summary>Whom the return's deductions are from: TDS deductees unless the certificate download sets otherwise.</summary>
+    Private g_STaxDeductee As String = "TDS"
 
     Private Property FrmDepartmentLogin As frm_DepartmentLogin
         Get

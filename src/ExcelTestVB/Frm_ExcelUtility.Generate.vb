@@ -252,7 +252,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The form of the return (24Q, 26Q, 27Q, 27EQ).</summary>
+    ''' <summary>The form of the return, from the form type in the save and validate handlers' terms.</summary>
     Private ReadOnly Property formtypell As String
         Get
             Return Mid(ModGlobal.enumSheettype, 4)

@@ -468,12 +468,12 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 
     Private Const ImprestSheetName As String = "Imprest"
-    ' Sheet and form names of the deductor sheet's checks (piece 23); the forms by their keys.
+    ' Sheet and form names of the deductor sheet's checks; nothing in the program sets the form names.
     Private Const SheetName0910B As String = "0910B"
-    Private ReadOnly SheetName24Q As String = StringDecoder.GetString(17663)
-    Private ReadOnly SheetName26Q As String = StringDecoder.GetString(17675)
-    Private ReadOnly SheetName27Q As String = StringDecoder.GetString(17687)
-    Private ReadOnly SheetName27EQ As String = StringDecoder.GetString(17699)
+    Private SheetName24Q As String
+    Private SheetName26Q As String
+    Private SheetName27Q As String
+    Private SheetName27EQ As String
 
     ' Sheets the checks read and set; nothing in the program sets the ones that are only read.
     Private _worksheet As Worksheet

@@ -10,7 +10,7 @@ Partial Public Module ModGlobal
         End Get
     End Property
 
-    ''' <summary>The return's form type key (24Q, 26Q, 27Q, 27EQ): CommonClass.FormName, as SendOption hands it on.</summary>
+    ''' <summary>The return's form type key: CommonClass.FormName, as SendOption hands it on.</summary>
     Public ReadOnly Property formType As String
         Get
             Return ExcelTestVB.CommonClass.FormName
@@ -23,17 +23,8 @@ Partial Public Module ModGlobal
         End Get
     End Property
 
-    ''' <summary>The same form type in the save and validate handlers' terms.</summary>
-    Public ReadOnly Property enumSheettype As String
-        Get
-            Select Case formType
-                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17663) : Return "TDS24Q"
-                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17675) : Return "TDS26Q"
-                Case A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(17687) : Return "TDS27Q"
-                Case Else : Return "TDS27EQ"
-            End Select
-        End Get
-    End Property
+    ''' <summary>The form type in the save and validate handlers' terms; nothing in the program sets it.</summary>
+    Public enumSheettype As String
 
     Public workbook As IWorkbook
     Public wsMain As Worksheet
