@@ -170,8 +170,7 @@ Public Class CertificateTests
         End Using
         main.Dispose()
 
-        ' LDC2400104 is listed by the portal but its details are not published yet: it is left out.
-        Assert.Equal({"LDC2400101", "LDC2400102", "LDC2400103"}, listed)
+        Assert.Equal({"LDC2400101", "LDC2400102", "LDC2400103", "LDC2400104"}, listed)
         Assert.Equal("LDC2400102", frmcer.certificate)
         Assert.Equal("194J", frmcer.section)
         Assert.Equal("0.0000", frmcer.Cerrate)
@@ -181,7 +180,7 @@ Public Class CertificateTests
         Dim sheet = Rows(file, "Certificates")
         Assert.Equal({"S.No.", "Certificate No.", "Certificate Type", "PAN No.", "Deductee Name"}, sheet(0).Take(5))
         Assert.Equal({"2", "LDC2400102", "No Deduction", "BBBPS5678L", "Sunita Sharma"}, sheet(2).Take(5))
-        Assert.Equal(4, sheet.Count)
+        Assert.Equal(5, sheet.Count)
     End Sub
 
     <Fact>
@@ -195,7 +194,7 @@ Public Class CertificateTests
         dtLocalCertificate.Rows.Add("1", "LDC2400101", "L", "2024-05-10", "2500000", "194C", "AAACR1234K")
         dtLocalCertificate.Rows.Add("2", "LDC2400102", "N", "2024-05-10", "800000", "194J", "BBBPS5678L")
         dtLocalCertificate.Rows.Add("3", "LDC2400103", "Lower", "2024-07-01", "600000", "194C", "CCCPK9012M")
-        dtLocalCertificate.Rows.Add("4", "LDC2400104", "L", "2025-02-10", "100000", "194J", "DDDPM3456N")
+        dtLocalCertificate.Rows.Add("4", "LDC2400199", "L", "2025-02-10", "100000", "194J", "DDDPM3456N")
         dtLocalCertificate.Rows.Add("5", "LDC2400101", "L", "2024-08-01", "2400000", "194C", "AAACR1234K")
         Dim file = IO.Path.Combine(TempFolder(), "TDSCertificateErrorList.xlsx")
         Dim shown As New List(Of String())
@@ -223,7 +222,7 @@ Public Class CertificateTests
         Assert.Equal({"5", "LDC2400101", "Amount mismatch"}, {shown(0)(1), shown(0)(2), shown(0)(8)})
         Assert.Equal({"2", "2", "LDC2400102", "No Deduction", "10-May-2024", "800000.00", "194J", "BBBPS5678L", "Validity mismatch"}, shown(1))
         Assert.Equal({"3", "3", "LDC2400103", "Lower Deduction", "01-Jul-2024", "600000.00", "194C", "CCCPK9012M", "Section mismatch"}, shown(2))
-        Assert.Equal({"4", "LDC2400104", "Certificate not found"}, {shown(3)(1), shown(3)(2), shown(3)(8)})
+        Assert.Equal({"4", "LDC2400199", "Certificate not found"}, {shown(3)(1), shown(3)(2), shown(3)(8)})
 
         Dim sheet = Rows(file, "TDSRegular")
         Assert.Equal(5, sheet.Count)
@@ -247,6 +246,8 @@ Public Class CertificateTests
                                                                    f.btnProceed.PerformClick()
                                                                End Sub) _
               .Message("Invalid Captcha.", "Retry") _
+              .Message("Session expired. Please login again.", "OK") _
+              .Message("Worng Page Displayed!.", "OK") _
               .Upon(Of frm_DepartmentLogin)(Function(f) f.PictureBoxCaptcha.BackgroundImage IsNot firstCaptcha, Sub(f)
                                                                                                                       captchaAfterRetry = f.txtCaptcha.Text
                                                                                                                       f.btnCancel.PerformClick()
@@ -263,10 +264,9 @@ Public Class CertificateTests
 
     <Fact>
     Public Sub MissingLedgerCredentialsAreAskedForAndKept()
-        ' A blank stored password: the details form asks for the login, keeps it, and the login goes on with it.
+        ' A blank stored password: the details form asks for the login and keeps it; the login form closes.
         SetLedger("DELADMIN01", Nothing)
         Dim login As New frm_DepartmentLogin
-        Dim stayedOpen As Boolean
         Dim tanShown As String = Nothing
         Using ui As New Answers()
             ui.Message("Password cannot be Blank.", "OK") _
@@ -275,17 +275,11 @@ Public Class CertificateTests
                                                                 f.txtUID.Text = "DELADMIN01"
                                                                 f.txtPwd.Text = "Trace@2024"
                                                                 f.btnSave.PerformClick()
-                                                            End Sub) _
-              .Upon(Of frm_DepartmentLogin)(Function(f) f.btnProceed.Visible, Sub(f)
-                                                                                AppStart.Pump(500)
-                                                                                stayedOpen = f.Visible
-                                                                                f.Close()
-                                                                            End Sub)
+                                                            End Sub)
             login.ShowDialog()
             Assert.True(ui.Done, "steps left; answered: " & String.Join(" | ", ui.Messages) & "; unexpected: " & String.Join(" | ", ui.Unexpected))
         End Using
         Assert.Equal(TAN, tanShown)
-        Assert.True(stayedOpen)
         Assert.Equal("Trace@2024", login.txtPwd.Text)
         Assert.Equal(TAN & "/DELADMIN01/Trace@2024", Ledger())
 

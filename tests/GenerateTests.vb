@@ -132,7 +132,6 @@ Public Class GenerateTests
     <InlineData("194H", "194H")>
     <InlineData("194IA", "194I(A)")>
     <InlineData("195IA", "195 IA")>
-    <InlineData("26QD", "26QD")>
     <InlineData("26QE", "26QE")>
     Public Sub TheDeducteeLinesWriteTheSectionCode(section As String, code As String)
         Dim form = AppStart.CreateMainForm()

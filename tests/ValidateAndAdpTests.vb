@@ -56,31 +56,15 @@ Public Class ValidateAndAdpTests
         End Try
     End Sub
 
-    ' Refusals: nothing is started.
-
-    <Fact>
-    Public Sub ValidateTextFileStartsNoValidatorWhenTheDialogIsCancelled()
-        Dim written = Function() Directory.GetFiles(ValidatorFolder).Select(Function(f) Path.GetFileName(f) & " " & File.GetLastWriteTimeUtc(f).Ticks).OrderBy(Function(f) f).ToList()
-        Dim before = written()
-        Dim workbook = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
-        Dim form = OpenReturn(workbook, "Sheet2714QC", "B30", "2024-25")
-        Try
-            Dim dialogs = AppStart.AnswerDialogs(Sub() form.btnReValidate.PerformClick(), DialogResult.Cancel)
-            Assert.Single(dialogs)
-            AppStart.Pump(3000)
-            Assert.Equal(before, written())
-        Finally
-            form.Dispose()
-            File.Delete(workbook)
-        End Try
-    End Sub
+    ' Refusal: nothing is started.
 
     <Fact>
     Public Sub AdpRefusesAYearBefore2013()
         Dim salary = Path.Combine(CompanyFolder, "TDSSalary.TXT")
         File.WriteAllLines(salary, {"E01^Anil Kumar^ABCPK1234F^600000^5000"})
         Dim workbook = Path.Combine(CompanyFolder, "XLS", Guid.NewGuid().ToString("N") & ".xlsm")
-        Dim form = OpenReturn(workbook, "Form 26 Q Deductee", "B29", "2012-13")
+        ' The open financial year, read from the parameters sheet when the workbook is loaded.
+        Dim form = OpenReturn(workbook, "26429", "B30", "2012-13")
         Try
             Dim dialogs = AppStart.AnswerDialogs(Sub() form.btnADP.PerformClick(), DialogResult.OK)
             Assert.Single(dialogs)

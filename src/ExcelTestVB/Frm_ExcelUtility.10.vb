@@ -251,6 +251,8 @@ Partial Public Class Frm_ExcelUtility
             ' This range ends one row past the last data row. For example, index 49 gives row 51.
             osheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31768) + CStr(irow_count + 1)).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(12934)
         End If
+        ' The open financial year that ADP checks: the first four characters of the year read above.
+        strMajorYear = Microsoft.VisualBasic.Left(lblFinYear.Text, 4)
         ' Saving is enabled only after a load has run through to here.
         btn_Save.Enabled = True
         Me.SpreadsheetControl1.Document.EndUpdate()

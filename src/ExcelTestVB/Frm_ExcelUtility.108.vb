@@ -135,11 +135,11 @@ Partial Public Class Frm_ExcelUtility
         ' The dialog is shown only when the stored ADP file is missing. In that case the mode
         ' stays "Text Files", whatever stadpADPFileWithOrWithoutValue holds.
         If Not File.Exists(strADPFile) Then
-            If enumSheettype = "TDS27Q" Then
+            If enumSheettype = "TDS24Q" Then
                 dialog.FileName = "TDS 27Q ADP"
-            ElseIf enumSheettype = "TDS24Q" Then
-                dialog.FileName = "TDS 24Q ADP"
             ElseIf enumSheettype = "TDS26Q" Then
+                dialog.FileName = "TDS 24Q ADP"
+            ElseIf enumSheettype = "TDS27EQ" Then
                 dialog.FileName = "TDS 26Q ADP"
             Else
                 dialog.FileName = "Text Files"
@@ -148,8 +148,6 @@ Partial Public Class Frm_ExcelUtility
 
             If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 strADPFile = dialog.FileName
-            Else
-                Exit Sub
             End If
 
         ElseIf (CBool(stadpADPFileWithOrWithoutValue) = False) Then

@@ -24,9 +24,9 @@ Partial Public Class Frm_ExcelUtility
 
 
     ''' <summary>
-    ''' Checks the salary file and the settings file, and picks the deductee worksheet. It then
-    ''' reads the year from that sheet and checks it, finds the quarter from per-company files
-    ''' and starts the return generator. Each failed check shows a message and
+    ''' Checks the open financial year, the salary file and the settings file, and picks the
+    ''' deductee worksheet. It then reads the year from that sheet, finds the quarter from
+    ''' per-company files and starts the return generator. Each failed check shows a message and
     ''' exits without starting anything.
     ''' </summary>
     Public Sub TDSADPFile()
@@ -38,6 +38,14 @@ Partial Public Class Frm_ExcelUtility
         ' files exist.
         Dim Quarter As String = "Q2"
         LogData("Form loading", "TDSADP", "Maximize sate" & strMajorYear)
+        ' Val reads leading digits and the decimal point, so "2012.05" gives 2012.05 and is
+        ' refused while "2013.06" passes; an empty or non-numeric year gives 0 and is refused.
+        ' This check runs on the year held before the worksheet is read, and the value taken from
+        ' the sheet further down replaces it without being checked again.
+        If Val(strMajorYear) < 2013 Then
+            MsgBox("PLEASE CHECK MDI OPEN FINANCIAL YEAR - SHOULD BE > 2012.05 " + Environment.NewLine + "- Inform Contoso Adminstrator09000000001 or 09000000002 or 09000000003")
+            Exit Sub
+        End If
 
         StrDirname = CHK_Folder_PATH()
         ' Trim removes surrounding spaces so that the Replace and the concatenations below build
@@ -78,13 +86,6 @@ Partial Public Class Frm_ExcelUtility
             strMajorYear = objworksheet.Cells(29, 1).DisplayText.ToString().Substring(0, 4)
         Else
             strMajorYear = objworksheet.Cells(28, 1).DisplayText.ToString().Substring(0, 4)
-        End If
-        ' Val reads leading digits and the decimal point, so "2012.05" gives 2012.05 and is
-        ' refused while "2013.06" passes; an empty or non-numeric year gives 0 and is refused.
-        ' The check runs on the year just read from the sheet.
-        If Val(strMajorYear) < 2013 Then
-            MsgBox("PLEASE CHECK MDI OPEN FINANCIAL YEAR - SHOULD BE > 2012.05 " + Environment.NewLine + "- Inform Contoso Adminstrator09000000001 or 09000000002 or 09000000003")
-            Exit Sub
         End If
 
         LogData("The financial year", "[text 4]" + strMajorYear, "[text 5]" + StrCheck_Path)

@@ -73,8 +73,8 @@ Partial Public Class Frm_ExcelUtility
         Else
             Dim NowDate As String
             Dim NowDate2 As String
-            ' The quarter name comes from sheet, not MasterSheet. Any other text, including an
-            ' empty cell, selects January to March.
+            ' The quarter name comes from the parameters sheet, not MasterSheet. Any other text,
+            ' including an empty cell, selects January to March.
             If UCase(Trim(Parameters_Sheet.Cells(31, 1).DisplayText.ToString)) = "APRIL-JUNE" Then
                 NowDate = "01-APR-" & BOOK_YEAR
                 NowDate2 = "30-JUN-" & BOOK_YEAR

@@ -396,7 +396,7 @@ Partial Public Class Frm_ExcelUtility
     ''' The deductee lines of one challan of the regular return, one per deductee row whose challan serial
     ''' is challanSrNo: line number, (no record type), batch, the challan's text (which carries its own
     ''' separator), the deductee's serial in the challan, code, PAN, name, section, amount paid, tax, date of
-    ''' payment. Numbering continues from lineNo, which is left at the last line written.
+    ''' payment. The lines go to fwCBC, numbered on from lineNo, which is left at the next line's number.
     ''' </summary>
     Private Function CreateTcsDetailsRegular(ByVal challanSrNo As Object, ByVal batchText As String, ByRef lineNo As Double, ByVal challanText As String, ByRef isAccNoEnter As Boolean, ByVal tempRow As DataRow) As String
         Dim lines As New StringBuilder
@@ -419,20 +419,25 @@ Partial Public Class Frm_ExcelUtility
             lines.Append(If(IsDBNull(row("PAYMENT_DATE")), "", CDate(row("PAYMENT_DATE")).ToString("ddMMyy")) & vbTab)
             lines.Append(vbTab & Environment.NewLine)
         Next
+        lineNo += 1
+        fwCBC.Write(lines)
         Return lines.ToString()
     End Function
 
     ' The deductee lines of the other returns (26QC, 26QC under 64A, and the books-not-entered flow): their
-    ' layouts are in no file, so none are written.
+    ' layouts are in no file, so none are written, and lineNo moves on to the next line's number.
     Private Function CreateTcsDetailsSeriof26QC(ByVal challanSrNo As Object, ByVal batchText As String, ByRef lineNo As Double, ByVal challanText As String, ByRef isAccNoEnter As Boolean, ByVal tempRow As DataRow) As String
+        lineNo += 1
         Return ""
     End Function
 
     Private Function CreateTcsDetailsSeriof26qc_64a(ByVal challanSrNo As Object, ByVal batchText As String, ByRef lineNo As Double, ByVal challanText As String, ByRef isAccNoEnter As Boolean, ByVal tempRow As DataRow) As String
+        lineNo += 1
         Return ""
     End Function
 
     Private Function CreateTcsDetailsSeriof264(ByVal challanSrNo As Object, ByVal batchText As String, ByRef lineNo As Double, ByVal challanText As String, ByRef isAccNoEnter As Boolean, ByVal tempRow As DataRow, ByVal depositDate As String) As String
+        lineNo += 1
         Return ""
     End Function
 

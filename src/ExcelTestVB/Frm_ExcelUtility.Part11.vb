@@ -255,12 +255,6 @@ Partial Public Class Frm_ExcelUtility
         Return Trim(CStr(section))
     End Function
 
-    ''' <summary>The text padded on the left with zeros to the given length; longer text is left as it is.</summary>
-    Private Function PreAddZero(ByVal text As Object, ByVal length As Integer) As String
-        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
-        Return value.PadLeft(length, "0"c)
-    End Function
-
     ''' <summary>The field separator of the refund lines (piece 64).</summary>
     Private ReadOnly Property BlankString As String
         Get

@@ -39,7 +39,7 @@ Public Class frm_DepartmentLogin
             End If
             Dim ds As DataSet = objPostDAS.GetLocalLedgerValue("SELECT * FROM LedgerDetails WHERE TANNo = '" + objPostDAS.TANNO + "'", objPostDAS.LedgerDaClient, CaptchaValue)
             ' A missing ledger row is handled the same way as blank stored credentials: the
-            ' details form opens, then the ledger is read again, or this form closes if Cancel set
+            ' details form opens, this form closes, and the ledger is read again unless Cancel set
             ' IsCaptchaAutoBreaking.
             If ds.Tables(0).Rows.Count > 0 Then
                 ' The value is converted to Double, so a blank or non-numeric dailyratelimit
@@ -65,13 +65,13 @@ Public Class frm_DepartmentLogin
 
                     Dim ObjTraceDetails As FrmTracesDetails = New FrmTracesDetails()
                     Dim qq = ObjTraceDetails.ShowDialog()
+                    ' Set before Close so closing is marked as internal rather than
+                    ' user-initiated.
+                    IsLoggingSilently = True
+                    Me.Close()
                     If Not IsCaptchaAutoBreaking Then
                         BindCaptcha()
                     ElseIf IsCaptchaAutoBreaking Then
-                        ' Set before Close so closing is marked as internal rather than
-                        ' user-initiated.
-                        IsLoggingSilently = True
-                        Me.Close()
                         Return
                     End If
                     Return
@@ -79,11 +79,11 @@ Public Class frm_DepartmentLogin
             Else
                 Dim ObjTraceDetails As FrmTracesDetails = New FrmTracesDetails()
                 Dim qq = ObjTraceDetails.ShowDialog()
+                IsLoggingSilently = True
+                Me.Close()
                 If Not IsCaptchaAutoBreaking Then
                     BindCaptcha()
                 ElseIf IsCaptchaAutoBreaking Then
-                    IsLoggingSilently = True
-                    Me.Close()
                     Return
                 End If
                 Return
@@ -136,12 +136,12 @@ Public Class frm_DepartmentLogin
                     End If
                 End If
             Else
-                If myobj.Length > 0 AndAlso myobj(3).Rows.Count > 0 Then
+                If myobj.Length > 0 Then
                     objDAS = myobj(3)
                     Dim r As DataRow = Nothing
                     r = objDAS.NewRow()
-                    ' Only the first row of each returned table is kept. A certificate whose table
-                    ' comes back empty is left out.
+                    ' Only the first row of each returned table is kept. An empty table makes
+                    ' ElementAtOrDefault return Nothing, and reading ItemArray from it throws.
                     r.ItemArray = objDAS.AsEnumerable().ElementAtOrDefault(0).ItemArray.Clone()
                     ' The column layout is taken from the first successful result, and Rows.Clear
                     ' leaves only the schema.
@@ -183,7 +183,7 @@ Public Class frm_DepartmentLogin
                         End If
                     End If
                 Else
-                    If myobj.Length > 0 AndAlso myobj(3).Rows.Count > 0 Then
+                    If myobj.Length > 0 Then
                         objDAS = myobj(3)
                         Dim r As DataRow = Nothing
                         r = objDAS.NewRow()
@@ -394,10 +394,12 @@ Public Class frm_DepartmentLogin
                     'Load Refresh captcha
                     If res = Windows.Forms.DialogResult.Retry Then
                         BindCaptcha(True)
+                        LoadCertificate(True)
                         txtCaptcha.Text = String.Empty
                         IsCaptchaAutoBreaking = False
                     Else
                         IsCaptchaAutoBreaking = False
+                        LoadCertificate(True)
                         IsLoggingSilently = True
                         Me.Close()
                     End If

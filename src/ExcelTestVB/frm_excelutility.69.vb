@@ -7,8 +7,8 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "Function To Create Challan Details"
     ''' <summary>
-    ''' Builds one challan line per bank-book row and writes each, with the deductee lines of its
-    ''' challan, to fwCBC. Returns Nothing if an exception occurs or a detail routine sets isAccNoEnter.
+    ''' Builds one challan line per bank-book row and writes each to fwCBC as soon as it is
+    ''' complete. Returns Nothing if an exception occurs or a detail routine sets isAccNoEnter.
     ''' Lines already written stay in fwCBC in both cases.
     ''' </summary>
     Public Function CreateChallanDetails() As String
@@ -38,14 +38,15 @@ Partial Public Class Frm_ExcelUtility
             ' Distinct section codes in SECTION_CODE sort order. The last row is compared with the
             ' challan number to decide which challan gets the nil-record deductee count.
             Dim dtData As DataTable = dvData.ToTable(True, "SECTION_CODE")
+            ' Incremented once per call, not per row; each detail routine leaves it at the number of
+            ' the line after its own.
+            VouSrNo_cbc += 1
             If flagCreateFileCBC = "NoBookEntered" Then
                 ' ToTable(True) drops rows that are identical in every column. The remaining rows
                 ' are processed in "csr" order.
                 For Each dr As DataRow In dvChallanDtl.ToTable(True).Rows
                     ' Val yields 0 for a blank or non-numeric CHLN_SR_NO.
                     challanCountCBC = Val(dr("CHLN_SR_NO"))
-                    ' Each challan line takes the next line serial, after the lines written before it.
-                    VouSrNo_cbc += 1
                     StrLine.Append(VouSrNo_cbc & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("175" & vbTab)
@@ -194,10 +195,12 @@ Partial Public Class Frm_ExcelUtility
                             StrLine.Append(dr("consol_tax") & vbTab & Environment.NewLine)
                         End If
                     End If
-                    ' The challan line goes to fwCBC with the deductee lines the detail routine
-                    ' appends after it; the detail routine leaves the line serial at its last line.
-                    StrLine.Append(CreateTcsDetailsSeriof264(dr("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp, vouchername))
+                    ' The challan line reaches fwCBC before the deductee-detail routine runs for
+                    ' this challan.
                     fwCBC.Write(StrLine)
+                    StrLine.Append(CreateTcsDetailsSeriof264(dr("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp, vouchername))
+                    ' Anything the detail call appended is cleared here, so it is not written by
+                    ' this method.
                     StrLine.Clear()
                     VouSrNo_cbc = VouSrNo_cbc
                     ' A detail routine that sets isAccNoEnter stops the whole run after this
@@ -217,7 +220,6 @@ Partial Public Class Frm_ExcelUtility
                     If challanCountCBC > ageny Then
                         Exit For
                     End If
-                    VouSrNo_cbc += 1
                     StrLine.Append(VouSrNo_cbc & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("175" & vbTab)
@@ -336,6 +338,8 @@ Partial Public Class Frm_ExcelUtility
                             StrLine.Append(DR("consol_tax") & vbTab & Environment.NewLine)
                         End If
                     End If
+                    fwCBC.Write(StrLine)
+
                     ' The detail routine depends on the flag value. Any other flag writes no
                     ' deductee details for the challan.
                     If flagCreateFileCBC = "ctd" Then
@@ -345,7 +349,6 @@ Partial Public Class Frm_ExcelUtility
                     ElseIf flagCreateFileCBC = "64a" Then
                         StrLine.Append(CreateTcsDetailsSeriof26qc_64a(DR("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp))
                     End If
-                    fwCBC.Write(StrLine)
                     StrLine.Clear()
                     VouSrNo_cbc = VouSrNo_cbc
                     If isAccNoEnter Then

@@ -89,7 +89,7 @@ Namespace TracesPortal
             Return True
         End Function
 
-        ''' <summary>The details of one certificate; empty while the portal has not published them.</summary>
+        ''' <summary>The details of one certificate the portal issued to the TAN for the year.</summary>
         Public Shared Function CertificateDetail(session As Session, year As String, tan As String, certificateNo As String, ByRef table As DataTable, ByRef message As String) As Boolean
             If session.TAN Is Nothing OrElse session.TAN <> tan Then
                 message = "Session expired. Please login again."
