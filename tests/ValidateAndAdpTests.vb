@@ -12,20 +12,27 @@ Public Class ValidateAndAdpTests
     Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
 
     <Fact>
-    Public Sub ValidateTextFileHandsTheChosenFileToTheValidatorWhoseResultIsReadBack()
+    Public Sub ValidateTextFileFindsTheGeneratedFileValidAndAFileWithADeducteeLineRemovedInvalid()
         Dim workbook = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
         Dim result = Path.Combine(ValidatorFolder, Path.GetFileNameWithoutExtension(textFile) & ".csv")
         Dim form = OpenReturn(workbook, "Sheet2714QC", "B30", "2024-25", CleanWorkbook)
         Try
             AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
-            Assert.True(File.Exists(textFile))
-            Dim shownName = AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile)
-            Assert.Equal("Text Files", shownName)
-            AppStart.Pump(Function() ResultLines(result).Length >= 3)
+            Assert.Equal("Text Files", AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile))
+            AppStart.Pump(Function() ResultLines(result).Length >= 5)
+            Assert.Equal({"Result,Valid", "File," & textFile, "Records,7", "Challans,2", "Deductees,3"}, ResultLines(result))
+
+            ' The first challan's second deductee line (line 5) taken out.
+            File.WriteAllLines(textFile, File.ReadAllLines(textFile).Where(Function(l, i) i <> 4))
+            File.Delete(result)
+            AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile)
+            AppStart.Pump(Function() ResultLines(result).Length >= 5)
             Dim lines = ResultLines(result)
-            Assert.StartsWith("Result,", lines(0))
-            Assert.Equal({"File," & textFile, "Records," & File.ReadAllLines(textFile).Length}, lines.Skip(1).Take(2))
+            Assert.Equal("Result,Invalid", lines(0))
+            Assert.Contains("Error,5,Line number is 6", lines)
+            Assert.Contains("Error,3,Challan declares 2 deductee lines; 1 follow", lines)
+            Assert.Contains("Error,3,Challan amount 8500.00 is not the deductees' tax 500.00", lines)
         Finally
             form.Dispose()
             File.Delete(workbook)

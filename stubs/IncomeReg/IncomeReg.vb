@@ -1,9 +1,19 @@
 ' Stands in for Income_Reg.exe, the return validator the main window's "Validate Text File" starts
-' (btnReValidate_Click). It checks the return text file at the level of its records: their line
-' numbers and types, their field counts, and the counts the headers give of the records below them.
-' It writes its result as a CSV file into the verify folder it is given.
+' (btnReValidate_Click). It checks the return text file in the layout Generate Text File writes: the
+' file and batch headers ("^" between fields), then each challan line followed by its deductee lines
+' (Tab between fields). It writes its result as a CSV file into the verify folder it is given.
 
 Module IncomeReg
+
+    ' The deductee line (CreateTcsDetailsRegular): line, record type, batch, challan, serial, code, PAN,
+    ' name, section, amount paid, tax, date of payment and two empty fields.
+    Private Const DeducteeFieldCount As Integer = 14
+    Private Const DeducteeTaxField As Integer = 10
+    ' The challan line (CreateChallanDetails): its number of deductee lines, and its amount.
+    Private Const ChallanDeducteeCountField As Integer = 4
+    Private Const ChallanAmountField As Integer = 25
+    ' The batch header (CreateBatchHeader): the total the challans deposited.
+    Private Const BatchTotalField As Integer = 45
 
     ''' <summary>The caller joins its arguments with commas and quotes none: mode, year, 0, text file,
     ''' report folder, text file, verify folder, kind of file.</summary>
@@ -21,70 +31,73 @@ Module IncomeReg
             Return 2
         End If
 
-        Dim result As New List(Of String)
         Dim errors As New List(Of String)
-        Dim counts As New Dictionary(Of String, Integer) From {{"FH", 0}, {"BH", 0}, {"CD", 0}, {"DD", 0}}
-        Dim fieldCounts As New Dictionary(Of String, Integer)
         Dim lines As String() = File.ReadAllLines(textFile).Where(Function(l) l.Trim() <> "").ToArray()
-        ' The count the last header gave of the records below it, and how many came.
-        Dim expected As New Dictionary(Of String, Integer)
-        Dim found As New Dictionary(Of String, Integer)
-        Dim closeCount = Sub(kind As String, lineNo As Integer)
-                             If expected.ContainsKey(kind) AndAlso expected(kind) <> found(kind) Then
-                                 errors.Add(lineNo & ",Header gives " & expected(kind) & " " & kind & " records; " & found(kind) & " follow")
-                             End If
-                             expected.Remove(kind)
-                         End Sub
+        Dim challans As Integer = 0, deductees As Integer = 0
+        Dim challansTotal As Decimal = 0
+        ' The challan line being read: its line, the deductee lines it declares, those that came and their tax.
+        Dim challanLine As Integer = 0, declared As Integer = 0, came As Integer = 0
+        Dim challanAmount As Decimal = 0, tax As Decimal = 0
+        Dim closeChallan = Sub()
+                               If challanLine = 0 Then Return
+                               If came <> declared Then errors.Add(challanLine & ",Challan declares " & declared & " deductee lines; " & came & " follow")
+                               If tax <> challanAmount Then errors.Add(challanLine & ",Challan amount " & challanAmount.ToString("0.00") & " is not the deductees' tax " & tax.ToString("0.00"))
+                           End Sub
 
         For i As Integer = 0 To lines.Length - 1
-            Dim fields As String() = lines(i).Split("^"c)
             Dim lineNo As Integer = i + 1
-            Dim kind As String = If(fields.Length > 1, fields(1), "")
+            Dim isHeader As Boolean = lineNo <= 2
+            Dim fields As String() = lines(i).Split(If(isHeader, "^"c, ControlChars.Tab))
             If fields(0) <> CStr(lineNo) Then errors.Add(lineNo & ",Line number is " & fields(0))
-            If Not counts.ContainsKey(kind) Then
-                errors.Add(lineNo & ",Unknown record type " & kind)
-                Continue For
-            End If
-            If (lineNo = 1) <> (kind = "FH") Then errors.Add(lineNo & ",The file header must be the first record and only it")
-            counts(kind) += 1
-            If Not fieldCounts.ContainsKey(kind) Then fieldCounts(kind) = fields.Length
-            If fields.Length <> fieldCounts(kind) Then errors.Add(lineNo & "," & kind & " record has " & fields.Length & " fields; the first had " & fieldCounts(kind))
-
-            ' Which record type each header counts, and the field that holds the count.
-            Dim counted As String = Nothing, countField As Integer
-            Select Case kind
-                Case "FH" : counted = "BH" : countField = 8
-                Case "BH" : counted = "CD" : countField = 3
-                Case "CD" : counted = "DD" : countField = 4
-            End Select
-            If found.ContainsKey(kind) Then found(kind) += 1
-            If counted IsNot Nothing Then
-                For Each below In {"DD", "CD"}
-                    closeCount(below, lineNo)
-                    If below = counted Then Exit For
-                Next
-                Dim count As Integer
-                If fields.Length > countField AndAlso Integer.TryParse(fields(countField), count) Then
-                    expected(counted) = count
+            If isHeader Then
+                If fields.Length < 2 OrElse lines(i).Contains(ControlChars.Tab) Then errors.Add(lineNo & ",Not a header line")
+            ElseIf fields.Length = DeducteeFieldCount Then
+                deductees += 1
+                If challanLine = 0 Then
+                    errors.Add(lineNo & ",Deductee line before any challan line")
                 Else
-                    errors.Add(lineNo & "," & kind & " record gives no count of " & counted & " records")
+                    came += 1
+                    tax += Amount(fields(DeducteeTaxField), lineNo, errors)
                 End If
-                found(counted) = 0
+            ElseIf fields.Length > ChallanAmountField Then
+                closeChallan()
+                challans += 1
+                challanLine = lineNo
+                came = 0
+                tax = 0
+                If Not Integer.TryParse(fields(ChallanDeducteeCountField), declared) Then errors.Add(lineNo & ",Challan gives no count of deductee lines")
+                challanAmount = Amount(fields(ChallanAmountField), lineNo, errors)
+                challansTotal += challanAmount
+            Else
+                errors.Add(lineNo & ",Neither a challan nor a deductee line: " & fields.Length & " fields")
             End If
         Next
-        For Each kind In {"DD", "CD", "BH"}
-            closeCount(kind, lines.Length)
-        Next
+        closeChallan()
+        If lines.Length < 2 Then
+            errors.Add(lines.Length & ",No batch header")
+        Else
+            Dim batch As String() = lines(1).Split("^"c)
+            Dim total As Decimal = If(batch.Length > BatchTotalField, Amount(batch(BatchTotalField), 2, errors), 0)
+            If total <> challansTotal Then errors.Add("2,Batch total " & total.ToString("0.00") & " is not the challans' sum " & challansTotal.ToString("0.00"))
+        End If
 
-        result.Add("Result," & If(errors.Count = 0, "Valid", "Invalid"))
-        result.Add("File," & textFile)
-        result.Add("Records," & lines.Length)
-        result.Add("Batches," & counts("BH"))
-        result.Add("Challans," & counts("CD"))
-        result.Add("Deductees," & counts("DD"))
+        Dim result As New List(Of String) From {
+            "Result," & If(errors.Count = 0, "Valid", "Invalid"),
+            "File," & textFile,
+            "Records," & lines.Length,
+            "Challans," & challans,
+            "Deductees," & deductees}
         result.AddRange(errors.Select(Function(e) "Error," & e))
         File.WriteAllLines(Path.Combine(verifyFolder, Path.GetFileNameWithoutExtension(textFile) & ".csv"), result)
         Return If(errors.Count = 0, 0, 3)
+    End Function
+
+    ''' <summary>An amount as the writers format it ("1234.50"); an empty field is 0.</summary>
+    Private Function Amount(text As String, lineNo As Integer, errors As List(Of String)) As Decimal
+        Dim value As Decimal
+        If text.Trim() = "" Then Return 0
+        If Not Decimal.TryParse(text, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, value) Then errors.Add(lineNo & ",Not an amount: " & text)
+        Return value
     End Function
 
 End Module
