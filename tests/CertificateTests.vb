@@ -101,7 +101,7 @@ Public Class CertificateTests
     End Class
 
     ''' <summary>The ledger row the local database keeps for the TAN (none when uid is Nothing).</summary>
-    Private Shared Sub SetLedger(uid As String, pwd As String)
+    Private Shared Sub SetLedger(uid As String, pwd As String, Optional tan As String = TAN)
         Using cn As New MySqlConnection(My.MySettings.Default.LedgerConnectionString)
             cn.Open()
             Using del As New MySqlCommand("DELETE FROM LedgerDetails", cn)
@@ -109,7 +109,7 @@ Public Class CertificateTests
             End Using
             If uid Is Nothing Then Return
             Using ins As New MySqlCommand("INSERT INTO LedgerDetails (TANNo, AppType, KManUID, KManPwd) VALUES (@tan, 'DLD', @uid, @pwd)", cn)
-                ins.Parameters.AddWithValue("@tan", TAN)
+                ins.Parameters.AddWithValue("@tan", tan)
                 ins.Parameters.AddWithValue("@uid", uid)
                 ins.Parameters.AddWithValue("@pwd", pwd)
                 ins.ExecuteNonQuery()
@@ -146,16 +146,18 @@ Public Class CertificateTests
     ' it says so in a message box, answered like any other.
     <Fact>
     Public Sub DownloadCertificateNoListsTheCertificatesPicksOneAndExportsThem()
-        SetLedger("DELADMIN01", "Trace@2024")
+        ' The sample's login as src/Database/schema.sql keeps it.
+        SetLedger("MUMTDS01", "Sample@2019", "MUMS12345B")
         LoadEnabled = True
-        ' The sample with the year the certificates are asked for, in the cell the button reads it from.
-        Dim main = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.SampleWorkbook, Sub(book) book.Worksheet("26429").Cell("B29").Value = "2024-25"))
+        Dim main = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.SampleWorkbook))
         Dim file = IO.Path.Combine(TempFolder(), "Certificate.xlsx")
         Dim listed As New List(Of String)
+        Dim heading As String = Nothing
         Using ui As New Answers()
             ui.Upon(Of frm_DepartmentLogin)(Function(f) f.btnProceed.Visible, AddressOf TypeCaptchaAndProceed) _
               .Upon(Of FrmCertification)(Function(f) True, Sub(f)
                                                                  listed.AddRange(f.lvCertificate.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
+                                                                 heading = f.Label2.Text
                                                                  f.Button1.PerformClick()
                                                              End Sub) _
               .SaveAs(file) _
@@ -170,17 +172,19 @@ Public Class CertificateTests
         End Using
         main.Dispose()
 
-        Assert.Equal({"LDC2400101", "LDC2400102", "LDC2400103", "LDC2400104"}, listed)
-        Assert.Equal("LDC2400102", frmcer.certificate)
+        ' The sample's year (26429!B29) and TAN.
+        Assert.Equal({"LDC1900201", "LDC1900202", "LDC1900203"}, listed)
+        Assert.Equal("List of Certificate Numbers (Total: 3)", heading)
+        Assert.Equal("LDC1900202", frmcer.certificate)
         Assert.Equal("194J", frmcer.section)
-        Assert.Equal("0.0000", frmcer.Cerrate)
-        Assert.Equal("800000.00", frmcer.CertificateLimit)
-        Assert.Equal(CStr(CDate("2024-06-15")), frmcer.dtefrm)
+        Assert.Equal("5.0000", frmcer.Cerrate)
+        Assert.Equal("300000.00", frmcer.CertificateLimit)
+        Assert.Equal(CStr(CDate("2019-07-01")), frmcer.dtefrm)
 
         Dim sheet = Rows(file, "Certificates")
         Assert.Equal({"S.No.", "Certificate No.", "Certificate Type", "PAN No.", "Deductee Name"}, sheet(0).Take(5))
-        Assert.Equal({"2", "LDC2400102", "No Deduction", "BBBPS5678L", "Sunita Sharma"}, sheet(2).Take(5))
-        Assert.Equal(5, sheet.Count)
+        Assert.Equal({"2", "LDC1900202", "Lower Deduction", "BCDPS2345G", "Bela Sharma"}, sheet(2).Take(5))
+        Assert.Equal(4, sheet.Count)
     End Sub
 
     <Fact>

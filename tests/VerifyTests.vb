@@ -23,6 +23,21 @@ End Class
 Public Class VerifyRulesTests
 
     <Fact>
+    Public Sub ABsrCodeOfSixDigitsInTheChallanSheetIsListedAndTurnsRed()
+        Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
+        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean, Sub(book) book.Worksheet("29630").Cell("K4").Value = "051003"))
+        Try
+            form.BtnVerifyData.PerformClick()
+            AppStart.Pump(300)
+            Dim rows = form.LVErrorList.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+            Assert.Equal({"1|29630|4|051003|BSR code must be 7 digits|K4|"}, rows)
+            Assert.Equal(Drawing.Color.Red.ToArgb(), form.SpreadsheetControl1.Document.Worksheets("29630").Cells("K4").FillColor.ToArgb())
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithNoMistakeContinueSavesAndFromYear2020TheSubscriptionGateStops()
         Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
         Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean))

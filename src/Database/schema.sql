@@ -16,3 +16,6 @@ CREATE TABLE IF NOT EXISTS LedgerDetails (
     KManPwd VARCHAR(50) NULL,
     dailyratelimit DOUBLE NOT NULL DEFAULT 0
 );
+
+-- The portal login kept for the sample workbook's TAN (samples/Return.xlsm), a user of the portal stand-in.
+INSERT IGNORE INTO LedgerDetails (TANNo, AppType, KManUID, KManPwd) VALUES ('MUMS12345B', 'DLD', 'MUMTDS01', 'Sample@2019');

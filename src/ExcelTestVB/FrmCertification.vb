@@ -155,6 +155,7 @@ Public Class FrmCertification
                         lvCertificate.Columns(13).Text = "Certificate Amt. (As Per Books Qtr-wise - " & Qtr & ")"
                     End If
 
+                    strTotal = lvCertificate.Items.Count & ")"
                     Label2.Text = "List of Certificate Numbers (Total: " & strTotal
                 End If
             End If
