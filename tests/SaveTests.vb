@@ -16,4 +16,30 @@ Public Class SaveTests
             form.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub SaveAfterFilterKeepsTheEditAndTheFilterAndAfterClearFilterTheEditAlone()
+        Dim file As String = Nothing
+        Dim form = AppStart.OpenSample(file)
+        Try
+            Dim deductees = form.SpreadsheetControl1.Document.Worksheets("29760")
+            deductees.Cells(6, 6).SetValue("Anil K. Verma")
+            form.FilterMenuItem1.PerformClick()
+            Assert.Equal(2, AppStart.AnswerDialogs(Sub() form.btn_Save.PerformClick(), DialogResult.Yes, DialogResult.OK).Count)
+            Using saved As New ClosedXML.Excel.XLWorkbook(file)
+                Assert.Equal("Anil K. Verma", saved.Worksheet("29760").Cell("G7").GetString())
+                Assert.Equal("C1:U8", saved.Worksheet("29760").AutoFilter.Range.RangeAddress.ToStringRelative())
+            End Using
+
+            form.ClearFilterMenuItem.PerformClick()
+            deductees.Cells(7, 6).SetValue("Chetan Builders Ltd")
+            Assert.Equal(2, AppStart.AnswerDialogs(Sub() form.btn_Save.PerformClick(), DialogResult.Yes, DialogResult.OK).Count)
+            Using saved As New ClosedXML.Excel.XLWorkbook(file)
+                Assert.Equal("Chetan Builders Ltd", saved.Worksheet("29760").Cell("G8").GetString())
+                Assert.False(saved.Worksheet("29760").AutoFilter.IsEnabled)
+            End Using
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
 End Class

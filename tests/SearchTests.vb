@@ -10,13 +10,19 @@ Public Class SearchTests
         Dim file As String = Nothing
         Dim form = AppStart.OpenSample(file)
         Try
+            ' The first name of the list, picked right after the start.
             form.rdoNameofParty.Checked = True
-            form.cboDeductee.Text = "Bela Sharma"
+            form.cboDeductee.SelectedIndex = 0
             form.BtnSearch.PerformClick()
             AppStart.Pump(200)
             Assert.Equal("29760", form.SpreadsheetControl1.ActiveWorksheet.Name)
-            Assert.Equal({"Bela Sharma"}, VisibleDeductees(form))
+            Assert.Equal({"Anil Kumar"}, VisibleDeductees(form))
             Assert.Equal("", form.cboDeductee.Text)
+
+            ' After the search has gone to its cell, a click on another cell makes that one the current cell.
+            Dim grid = form.SpreadsheetControl1.Controls.OfType(Of DataGridView)().Single()
+            GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellEventArgs(9, 5)})
+            Assert.Equal(New Drawing.Point(9, 5), grid.CurrentCellAddress)
 
             form.BtnClearSearch.PerformClick()
             AppStart.Pump(200)
@@ -38,7 +44,7 @@ Public Class SearchTests
             Assert.Equal({"Chetan Builders"}, VisibleDeductees(form))
 
             form.rbochallanno.Checked = True
-            form.cboChallanNo.Text = "1"
+            form.cboChallanNo.SelectedIndex = 0
             form.BtnSearch.PerformClick()
             AppStart.Pump(200)
             Assert.Equal({"Anil Kumar", "Bela Sharma"}, VisibleDeductees(form))

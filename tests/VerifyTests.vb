@@ -11,6 +11,7 @@ Public Class VerifyTests
             Assert.True(rows.Count = 1, String.Join(vbLf, rows))
             Dim item = form.LVErrorList.Items(0)
             Assert.Equal("29760", item.SubItems(1).Text)
+            Assert.Equal("*Invalid Date", item.SubItems(4).Text)
             Assert.Equal("H8", item.SubItems(5).Text)
             Assert.Equal(Drawing.Color.Red.ToArgb(), form.SpreadsheetControl1.Document.Worksheets("29760").Cells("H8").FillColor.ToArgb())
             Assert.True(form.pnlErrorList.Visible)

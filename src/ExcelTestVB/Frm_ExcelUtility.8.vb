@@ -280,6 +280,8 @@ Partial Public Class Frm_ExcelUtility
 
             Dim dateList = dtCmbDeductee.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
             cboDeductee.DataSource = dateList
+            ' No entry stays selected, so that picking the first one selects it.
+            cboDeductee.SelectedIndex = -1
             ' Set after binding so the box shows "Select" without a matching list entry.
             cboDeductee.Text = "Select"
 

@@ -107,6 +107,7 @@ Partial Public Class Frm_ExcelUtility
             ' Distinct keeps first-seen order, so challans appear in sheet order, not sorted.
             cboDataSource = (From row In dt Select row.Field(Of Int32)(itm_RowIndex)).Distinct.ToList()
             cboChallanNo.DataSource() = cboDataSource
+            cboChallanNo.SelectedIndex = -1
             ' Binding selects the first item; this leaves the box blank instead.
             cboChallanNo.Text() = ""
 

@@ -184,8 +184,9 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(CStr(sheetName), CInt(rowNo), CStr(text), CStr(message), CStr(cell), CStr(remark))
     End Sub
 
-    Private Sub INVOKE_CELL_TEXT(ByVal sheetName As Object, ByVal rowNo As Object, ByVal text As Object, ByVal message As Object, ByVal cell As Object, ByVal remark As Object)
-        AddError(sheetName, rowNo, text, message, cell, remark)
+    ''' <summary>The date checks' adder: its caller has marked the cell already and says how (marking); the message comes last.</summary>
+    Private Sub INVOKE_CELL_TEXT(ByVal sheetName As Object, ByVal rowNo As Object, ByVal text As Object, ByVal marking As Object, ByVal cell As Object, ByVal message As Object)
+        AddError(sheetName, rowNo, text, message, cell, "")
     End Sub
 
     Private Sub VerifiedFillField(ByVal sheetName As Object, ByVal rowNo As Object, ByVal text As Object, ByVal message As Object, ByVal cell As Object, ByVal remark As Object)

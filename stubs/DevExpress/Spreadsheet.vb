@@ -268,7 +268,7 @@ Namespace DevExpress.Spreadsheet
             End Set
         End Property
 
-        ''' <summary>Where the control scrolls to when it next shows this sheet.</summary>
+        ''' <summary>Where the control scrolls to when it next shows this sheet (once).</summary>
         Public Property ScrollTarget As Global.DevExpress.Spreadsheet.Range
 
         Public Sub ScrollTo(target As Global.DevExpress.Spreadsheet.Range)
@@ -609,7 +609,7 @@ Namespace DevExpress.Spreadsheet
 
         Public ReadOnly Property SortState As AutoFilterSortState
 
-        ''' <summary>Turns the filter on over the range (whole columns stop at the last used row).</summary>
+        ''' <summary>Puts a new filter over the range, in place of any other (whole columns stop at the last used row).</summary>
         Public Sub Apply(target As Global.DevExpress.Spreadsheet.Range)
             Dim r = target.XLRange
             If r Is Nothing Then Return
@@ -618,16 +618,28 @@ Namespace DevExpress.Spreadsheet
                 r = owner.Sheet.Range(r.RangeAddress.FirstAddress.RowNumber, r.RangeAddress.FirstAddress.ColumnNumber,
                                       last.RowNumber(), r.RangeAddress.LastAddress.ColumnNumber)
             End If
+            RemoveFilter()
             r.SetAutoFilter(True)
             owner.Workbook.OnChanged()
         End Sub
 
         Public Sub Disable()
+            RemoveFilter()
+            owner.Workbook.OnChanged()
+        End Sub
+
+        ''' <summary>
+        ''' Takes the sheet's filter off and shows its rows. ClosedXML's Clear keeps the column filters and
+        ''' the sort of the old range, which a filter set later would carry over, so the sheet gets a new,
+        ''' empty filter of ClosedXML's (its type and setter are not public).
+        ''' </summary>
+        Private Sub RemoveFilter()
             If owner.Sheet.AutoFilter.IsEnabled Then
                 owner.Sheet.AutoFilter.Clear()
                 owner.Sheet.Rows().Unhide()
             End If
-            owner.Workbook.OnChanged()
+            Dim slot = owner.Sheet.GetType().GetProperty("AutoFilter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+            slot.SetValue(owner.Sheet, Activator.CreateInstance(slot.PropertyType, True))
         End Sub
 
         Default Public ReadOnly Property Columns(index As Integer) As AutoFilterColumn

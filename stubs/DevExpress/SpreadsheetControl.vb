@@ -133,6 +133,8 @@ Namespace DevExpress.XtraSpreadsheet
             Next
             grid.Invalidate()
             Dim target = If(sheet.ScrollTarget, sheet.SelectedCell)
+            ' A scroll happens once; then the cell the user picks is the current one.
+            sheet.ScrollTarget = Nothing
             If target.TopRowIndex >= 0 AndAlso target.LeftColumnIndex >= 0 AndAlso target.TopRowIndex < rows AndAlso target.LeftColumnIndex < columns AndAlso grid.Rows(target.TopRowIndex).Visible Then
                 grid.CurrentCell = grid(target.LeftColumnIndex, target.TopRowIndex)
             End If
