@@ -6,6 +6,8 @@ Imports System.Reflection
 Public Module AppStart
 
     Public ReadOnly SampleWorkbook As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "samples", "Return.xlsm"))
+    ''' <summary>The sample without its planted mistake (29760!H8).</summary>
+    Public ReadOnly CleanWorkbook As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data", "ReturnClean.xlsm"))
     Public Const FormKey As String = "17675"
 
     ''' <summary>My.MyApplication creates the main window.</summary>
@@ -31,9 +33,9 @@ Public Module AppStart
     End Function
 
     ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
-    Public Function OpenWorkbook(file As String) As ExcelTestVB.Frm_ExcelUtility
+    Public Function OpenWorkbook(file As String, Optional formType As String = FormKey) As ExcelTestVB.Frm_ExcelUtility
         Dim form = CreateMainForm()
-        form.SendOption(file, FormKey)
+        form.SendOption(file, formType)
         form.Show()
         Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
         Return form
@@ -59,7 +61,7 @@ Public Module AppStart
         Pump(Function() Date.Now > until)
     End Sub
 
-    ''' <summary>Answers the next modal dialogs in turn, as a user would; returns their texts.</summary>
+    ''' <summary>Answers the next modal dialogs in turn, as a user would; returns their texts (a message box's message).</summary>
     Public Function AnswerDialogs(action As Action, ParamArray answers As DialogResult()) As List(Of String)
         Dim texts As New List(Of String)
         Dim queue As New Queue(Of DialogResult)(answers)
@@ -67,7 +69,9 @@ Public Module AppStart
         AddHandler timer.Tick, Sub()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If open.Modal AndAlso queue.Count > 0 Then
-                                           texts.Add(open.Text & ": " & String.Join(" ", open.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                           ' Mono's message box keeps its text in a field of its own.
+                                           Dim message = open.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+                                           texts.Add(If(message Is Nothing, open.Text & ": " & String.Join(" ", open.Controls.Cast(Of Control)().Select(Function(c) c.Text)), CStr(message.GetValue(open))))
                                            open.DialogResult = queue.Dequeue()
                                        End If
                                    Next

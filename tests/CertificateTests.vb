@@ -4,7 +4,7 @@ Imports MySql.Data.MySqlClient
 Imports ExcelTestVB
 
 ''' <summary>
-''' Download Certificate No (J11), from the portal login to the certificate list and the mismatch list.
+''' Download Certificate No, from the portal login to the certificate list and the mismatch list.
 ''' Needs the local database (src/Database/schema.sql) running; the portal is the in-process stand-in
 ''' with its own data (stubs/TracesPortal/TracesPortal.xml).
 ''' </summary>
@@ -125,7 +125,7 @@ Public Class CertificateTests
     End Function
 
     Private Shared Function TempFolder() As String
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "j11-" & Guid.NewGuid().ToString("N"))
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "certificates-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(path)
         Return path
     End Function

@@ -1,25 +1,18 @@
 Imports System.IO
-Imports System.Reflection
 
-''' <summary>J3 Generate Text File, from the main window's button: it verifies, then writes the return text file.</summary>
+''' <summary>Generate Text File, from the main window's button: it verifies, then writes the return text file.</summary>
 Public Class GenerateTests
-
-    ' The sample without its planted mistake.
-    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
-
-    ' The workbooks as shipped; the challans' dates of deposit are in the challan sheet's (29630) column J.
-    Private Shared ReadOnly DepositDates As New Dictionary(Of String, String)
 
     Private Const VerifyFirst As String = "Please Verify the Data First"
 
     <Fact>
     Public Sub GenerateTextFileWritesTheHeadersChallansAndDeducteesOfTheWorkbook()
         ' The deductor's type (26429!B16) is written as its code converts (A/ModuleGeneral ConvertCode).
-        Dim workbook = AppStart.CopyOf(CleanWorkbook, Sub(book) book.Worksheet("26429").Cell("B16").Value = "79456")
+        Dim workbook = AppStart.CopyOf(AppStart.CleanWorkbook, Sub(book) book.Worksheet("26429").Cell("B16").Value = "79456")
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
-        Dim form = Open(workbook)
+        Dim form = AppStart.OpenWorkbook(workbook)
         Try
-            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            Dim messages = AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
             Assert.Single(messages)
             Assert.True(File.Exists(textFile), String.Join(vbLf, messages))
             Dim lines = File.ReadAllLines(textFile)
@@ -73,12 +66,12 @@ Public Class GenerateTests
     Public Sub GenerateTextFileWritesNothingUnlessTheVerificationContinues(withMistake As Boolean)
         ' The sample's payment date out of the quarter (29760!H8) stops the verification; on the clean
         ' workbook the user declines CONTINUE.
-        Dim workbook = CopyWorkbook(If(withMistake, AppStart.SampleWorkbook, CleanWorkbook), DepositDates)
+        Dim workbook = AppStart.CopyOf(If(withMistake, AppStart.SampleWorkbook, AppStart.CleanWorkbook))
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
-        Dim form = Open(workbook)
+        Dim form = AppStart.OpenWorkbook(workbook)
         Try
             Dim answers = If(withMistake, {DialogResult.OK}, {DialogResult.No, DialogResult.OK})
-            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), answers)
+            Dim messages = AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), answers)
             Assert.Equal(VerifyFirst, messages.Last())
             Assert.Equal(answers.Length, messages.Count)
             Assert.False(File.Exists(textFile))
@@ -93,13 +86,13 @@ Public Class GenerateTests
 
     <Fact>
     Public Sub GeneratingAgainReplacesTheTextFile()
-        Dim workbook = CopyWorkbook(CleanWorkbook, DepositDates)
+        Dim workbook = AppStart.CopyOf(AppStart.CleanWorkbook)
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
-        Dim form = Open(workbook)
+        Dim form = AppStart.OpenWorkbook(workbook)
         Try
-            AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
             Dim first = File.ReadAllLines(textFile)
-            AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
+            AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
             Assert.Equal(first.Skip(1), File.ReadAllLines(textFile).Skip(1))
         Finally
             form.Dispose()
@@ -110,11 +103,12 @@ Public Class GenerateTests
 
     <Fact>
     Public Sub AChallanWithoutADateOfDepositStopsTheChallanLinesWithTheBuildersMessage()
-        Dim workbook = CopyWorkbook(CleanWorkbook, New Dictionary(Of String, String) From {{"J4", ""}, {"J5", ""}})
+        ' The challan sheet's (29630) dates of deposit, in its column J, taken out.
+        Dim workbook = AppStart.CopyOf(AppStart.CleanWorkbook, Sub(book) book.Worksheet("29630").Range("J4:J5").Clear())
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
-        Dim form = Open(workbook)
+        Dim form = AppStart.OpenWorkbook(workbook)
         Try
-            Dim messages = AnswerMessages(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes, DialogResult.OK)
+            Dim messages = AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes, DialogResult.OK)
             Assert.Equal(2, messages.Count)
             Assert.Contains("Date", messages(1))
             ' The headers were written before the challan lines; they stay.
@@ -141,51 +135,4 @@ Public Class GenerateTests
             form.Dispose()
         End Try
     End Sub
-
-    ''' <summary>A copy of the workbook with the given cells of the challan sheet set.</summary>
-    Private Shared Function CopyWorkbook(source As String, challanCells As Dictionary(Of String, String)) As String
-        Dim copy = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
-        ' ClosedXML, the spreadsheet stand-in's library, late-bound as the other tests use it.
-        Dim book As Object = Activator.CreateInstance(Type.GetType("ClosedXML.Excel.XLWorkbook, ClosedXML", True), source)
-        For Each cell In challanCells
-            book.Worksheet("29630").Cell(cell.Key).Value = cell.Value
-        Next
-        book.SaveAs(copy)
-        Return copy
-    End Function
-
-    ''' <summary>The main window with the workbook handed to it as the start does, shown and loaded.</summary>
-    Private Shared Function Open(workbook As String) As ExcelTestVB.Frm_ExcelUtility
-        Dim form = AppStart.CreateMainForm()
-        form.SendOption(workbook, AppStart.FormKey)
-        form.Show()
-        AppStart.Pump(Function() Not form.Timer1.Enabled AndAlso form.btn_Save.Enabled)
-        Return form
-    End Function
-
-    ''' <summary>Answers the message boxes the action shows, in turn, as a user would; returns their texts.</summary>
-    Private Shared Function AnswerMessages(action As Action, ParamArray answers As DialogResult()) As List(Of String)
-        Dim texts As New List(Of String)
-        Dim queue As New Queue(Of DialogResult)(answers)
-        Dim timer As New Timer() With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If open.Modal AndAlso queue.Count > 0 Then
-                                           ' Mono's message box keeps its text in a field of its own.
-                                           Dim field = open.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                                           texts.Add(If(field Is Nothing, open.Text, CStr(field.GetValue(open))))
-                                           open.DialogResult = queue.Dequeue()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            action()
-            AppStart.Pump(Function() queue.Count = 0)
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-        Return texts
-    End Function
 End Class

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>J4 Validate Text File and J5 ADP, from the main window's buttons, with the host programs' stand-ins.</summary>
+''' <summary>Validate Text File and ADP, from the main window's buttons, with the host programs' stand-ins.</summary>
 Public Class ValidateAndAdpTests
 
     ' The validator's folder, where it writes its results: the one the shipped FilePath.ini names.
@@ -8,15 +8,12 @@ Public Class ValidateAndAdpTests
     ' The shipped company folder: the ADP generator and TDSSalary.TXT in it, the workbooks in its XLS folder.
     Private Shared ReadOnly CompanyFolder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PAY")
 
-    ' The sample without its planted mistake, so that Generate Text File writes its return text file.
-    Private Shared ReadOnly CleanWorkbook As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
-
     <Fact>
     Public Sub ValidateTextFileFindsTheGeneratedFileValidAndAFileWithADeducteeLineRemovedInvalid()
         Dim workbook = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
         Dim textFile = Path.ChangeExtension(workbook, ".txt")
         Dim result = Path.Combine(ValidatorFolder, Path.GetFileNameWithoutExtension(textFile) & ".csv")
-        Dim form = OpenReturn(workbook, "Sheet2714QC", "B30", "2024-25", CleanWorkbook)
+        Dim form = OpenReturn(workbook, "Sheet2714QC", "B30", "2024-25", AppStart.CleanWorkbook)
         Try
             AppStart.AnswerDialogs(Sub() form.btn_GenerateText.PerformClick(), DialogResult.Yes)
             Assert.Equal("Text Files", AnswerFileDialog(Sub() form.btnReValidate.PerformClick(), textFile))

@@ -25,8 +25,7 @@ Public Class VerifyRulesTests
 
     <Fact>
     Public Sub ABsrCodeOfSixDigitsInTheChallanSheetIsListedAndTurnsRed()
-        Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
-        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean, Sub(book) book.Worksheet("29630").Cell("K4").Value = "051003"))
+        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.CleanWorkbook, Sub(book) book.Worksheet("29630").Cell("K4").Value = "051003"))
         Try
             form.BtnVerifyData.PerformClick()
             AppStart.Pump(300)
@@ -40,8 +39,7 @@ Public Class VerifyRulesTests
 
     <Fact>
     Public Sub WithNoMistakeContinueSavesAndFromYear2020TheSubscriptionGateStops()
-        Dim clean = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(AppStart.SampleWorkbook), "..", "tests", "data", "ReturnClean.xlsm"))
-        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(clean))
+        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.CleanWorkbook))
         Try
             Dim file = ExcelTestVB.CommonClass.Filename
             Dim written = IO.File.GetLastWriteTimeUtc(file)
