@@ -9,13 +9,13 @@ Module AdpGenerator
     ''' <summary>The caller puts its own placeholder values "[text N]" between its arguments: 0, year, 0,
     ''' 0, quarter, settings file, salary file.</summary>
     Function Main(args As String()) As Integer
-        Dim parts As String() = Regex.Split(String.Join(" ", args), "\[text \d+\]")
-        If parts.Length < 7 Then
-            Console.Error.WriteLine("AdpGenerator: expected 7 arguments, got " & parts.Length)
+        Dim arguments As String() = Regex.Split(String.Join(" ", args), "\[text \d+\]")
+        If arguments.Length < 7 Then
+            Console.Error.WriteLine("AdpGenerator: expected 7 arguments, got " & arguments.Length)
             Return 1
         End If
-        Dim year As String = parts(1), quarter As String = parts(4)
-        Dim settings As String = parts(5), salaryFile As String = parts(6)
+        Dim year As String = arguments(1), quarter As String = arguments(4)
+        Dim settings As String = arguments(5), salaryFile As String = arguments(6)
         For Each needed In {settings, salaryFile}
             If Not File.Exists(needed) Then
                 Console.Error.WriteLine("AdpGenerator: no file " & needed)

@@ -20,9 +20,5 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
                 text = If(value, "").PadRight(length).Substring(0, length)
             End Set
         End Property
-
-        Public Overrides Function ToString() As String
-            Return text
-        End Function
     End Class
 End Namespace

@@ -9,10 +9,6 @@ Namespace DevExpress.Spreadsheet.Export
     Public Class CellValueConversionErrorEventArgs
         Inherits EventArgs
 
-        Public Sub New(cell As Cell)
-            Me.Cell = cell
-        End Sub
-
         Public ReadOnly Property Cell As Cell
         Public Property DataTableValue As Object
         Public Property Action As DataTableExporterAction = DataTableExporterAction.Stop

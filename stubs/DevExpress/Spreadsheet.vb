@@ -6,15 +6,11 @@ Imports ClosedXML.Excel
 Namespace DevExpress.Spreadsheet
 
     Public Enum DocumentFormat
-        Undefined
-        Xlsx
         Xlsm
     End Enum
 
     Public Enum WorksheetVisibilityType
         Visible
-        Hidden
-        VeryHidden
     End Enum
 
     Public Enum SpreadsheetHorizontalAlignment
@@ -57,18 +53,12 @@ Namespace DevExpress.Spreadsheet
 
     Public Class ActiveSheetChangedEventArgs
         Inherits EventArgs
-
-        Public Sub New(oldName As String, newName As String)
-            Me.OldActiveSheetName = oldName
-            Me.NewActiveSheetName = newName
-        End Sub
-
-        Public ReadOnly Property OldActiveSheetName As String
-        Public ReadOnly Property NewActiveSheetName As String
     End Class
 
     Public Interface IWorkbook
         ReadOnly Property Worksheets As WorksheetCollection
+        ''' <summary>All sheets of the workbook; the stand-in has worksheets only.</summary>
+        ReadOnly Property Sheets As WorksheetCollection
         Sub BeginUpdate()
         Sub EndUpdate()
         Function LoadDocument(fileName As String, format As DocumentFormat) As Boolean
@@ -77,6 +67,7 @@ Namespace DevExpress.Spreadsheet
 
     Public Class Workbook
         Implements IWorkbook
+        Implements DevExpress.Utils.IBatchUpdateable
 
         Friend Book As XLWorkbook
         Private sheets As WorksheetCollection
@@ -94,17 +85,17 @@ Namespace DevExpress.Spreadsheet
             sheets = New WorksheetCollection(Me)
         End Sub
 
-        Public ReadOnly Property Worksheets As WorksheetCollection Implements IWorkbook.Worksheets
+        Public ReadOnly Property Worksheets As WorksheetCollection Implements IWorkbook.Worksheets, IWorkbook.Sheets
             Get
                 Return sheets
             End Get
         End Property
 
-        Public Sub BeginUpdate() Implements IWorkbook.BeginUpdate
+        Public Sub BeginUpdate() Implements IWorkbook.BeginUpdate, DevExpress.Utils.IBatchUpdateable.BeginUpdate
             updateLevel += 1
         End Sub
 
-        Public Sub EndUpdate() Implements IWorkbook.EndUpdate
+        Public Sub EndUpdate() Implements IWorkbook.EndUpdate, DevExpress.Utils.IBatchUpdateable.EndUpdate
             If updateLevel > 0 Then updateLevel -= 1
             If updateLevel = 0 Then OnChanged()
         End Sub
@@ -117,10 +108,6 @@ Namespace DevExpress.Spreadsheet
             SetBook(New XLWorkbook(fileName))
             RaiseEvent Loaded(Me, EventArgs.Empty)
             Return True
-        End Function
-
-        Public Function LoadDocument(fileName As String) As Boolean
-            Return LoadDocument(fileName, DocumentFormat.Undefined)
         End Function
 
         Public Sub SaveDocument(fileName As String, format As DocumentFormat) Implements IWorkbook.SaveDocument
@@ -189,7 +176,7 @@ Namespace DevExpress.Spreadsheet
                     s.TabActive = (s Is value.Sheet)
                     s.TabSelected = s.TabActive
                 Next
-                If old <> value.Name Then RaiseEvent ActiveChanged(Me, New ActiveSheetChangedEventArgs(old, value.Name))
+                If old <> value.Name Then RaiseEvent ActiveChanged(Me, New ActiveSheetChangedEventArgs())
             End Set
         End Property
 
@@ -281,12 +268,6 @@ Namespace DevExpress.Spreadsheet
             If Not Sheet.IsProtected Then Sheet.Protect(password)
         End Sub
 
-        Public ReadOnly Property IsProtected As Boolean
-            Get
-                Return Sheet.IsProtected
-            End Get
-        End Property
-
         Public ReadOnly Property Rows As RowCollection
             Get
                 Return New RowCollection(Me)
@@ -310,12 +291,19 @@ Namespace DevExpress.Spreadsheet
         End Function
     End Class
 
-    Partial Public Class RowCollection
+    Public Class RowCollection
         Private ReadOnly owner As Worksheet
 
         Friend Sub New(owner As Worksheet)
             Me.owner = owner
         End Sub
+
+        ''' <summary>A row of the sheet, by zero-based index.</summary>
+        Default Public ReadOnly Property Item(index As Integer) As Row
+            Get
+                Return New Row(owner, index)
+            End Get
+        End Property
 
         ''' <summary>The index of the last row that holds anything; -1 on an empty sheet.</summary>
         Public ReadOnly Property LastUsedIndex As Integer
@@ -323,6 +311,26 @@ Namespace DevExpress.Spreadsheet
                 Dim last = owner.Sheet.LastRowUsed()
                 Return If(last Is Nothing, -1, last.RowNumber() - 1)
             End Get
+        End Property
+    End Class
+
+    Public Class Row
+        Private ReadOnly owner As Worksheet
+        Private ReadOnly index As Integer
+
+        Friend Sub New(owner As Worksheet, index As Integer)
+            Me.owner = owner
+            Me.index = index
+        End Sub
+
+        Public Property Visible As Boolean
+            Get
+                Return Not owner.Sheet.Row(index + 1).IsHidden
+            End Get
+            Set(value As Boolean)
+                If value Then owner.Sheet.Row(index + 1).Unhide() Else owner.Sheet.Row(index + 1).Hide()
+                owner.Workbook.OnChanged()
+            End Set
         End Property
     End Class
 
@@ -354,12 +362,6 @@ Namespace DevExpress.Spreadsheet
             Me.Owner = owner
             Me.XLRange = range
         End Sub
-
-        Public ReadOnly Property Worksheet As Worksheet
-            Get
-                Return Owner
-            End Get
-        End Property
 
         ''' <summary>The first cell; for a range of no cells, a blank cell of no sheet.</summary>
         Friend ReadOnly Property Cell As IXLCell
@@ -402,18 +404,6 @@ Namespace DevExpress.Spreadsheet
             Get
                 If XLRange Is Nothing Then Return -1
                 Return XLRange.RangeAddress.LastAddress.ColumnNumber - 1
-            End Get
-        End Property
-
-        Public ReadOnly Property RowIndex As Integer
-            Get
-                Return TopRowIndex
-            End Get
-        End Property
-
-        Public ReadOnly Property ColumnIndex As Integer
-            Get
-                Return LeftColumnIndex
             End Get
         End Property
 
@@ -481,9 +471,20 @@ Namespace DevExpress.Spreadsheet
             End Set
         End Property
 
-        Public Overrides Function ToString() As String
-            Return GetReferenceA1()
-        End Function
+        ''' <summary>The width of the range's columns, in characters.</summary>
+        Public Property ColumnWidthInCharacters As Double
+            Get
+                If XLRange Is Nothing Then Return 0
+                Return XLRange.FirstColumn().WorksheetColumn().Width
+            End Get
+            Set(value As Double)
+                If XLRange Is Nothing Then Return
+                For Each column In XLRange.Columns()
+                    column.WorksheetColumn().Width = value
+                Next
+                Owner.Workbook.OnChanged()
+            End Set
+        End Property
     End Class
 
     Public Class Cell
@@ -523,41 +524,9 @@ Namespace DevExpress.Spreadsheet
             Return v.ToString()
         End Function
 
-        Public ReadOnly Property IsEmpty As Boolean
+        Public ReadOnly Property IsDateTime As Boolean
             Get
-                Return Raw Is Nothing OrElse (TypeOf Raw Is String AndAlso CStr(Raw) = "")
-            End Get
-        End Property
-
-        Public ReadOnly Property IsText As Boolean
-            Get
-                Return TypeOf Raw Is String
-            End Get
-        End Property
-
-        Public ReadOnly Property IsNumeric As Boolean
-            Get
-                Return TypeOf Raw Is Double
-            End Get
-        End Property
-
-        Public ReadOnly Property TextValue As String
-            Get
-                Return If(TypeOf Raw Is String, CStr(Raw), Nothing)
-            End Get
-        End Property
-
-        Public ReadOnly Property NumericValue As Double
-            Get
-                Return If(TypeOf Raw Is Double, CDbl(Raw), 0)
-            End Get
-        End Property
-
-        Public ReadOnly Property DateTimeValue As Date
-            Get
-                If TypeOf Raw Is Date Then Return CDate(Raw)
-                If TypeOf Raw Is Double Then Return Date.FromOADate(CDbl(Raw))
-                Return Date.MinValue
+                Return TypeOf Raw Is Date
             End Get
         End Property
 
@@ -571,14 +540,6 @@ Namespace DevExpress.Spreadsheet
         End Operator
 
         Public Shared Widening Operator CType(v As Double) As CellValue
-            Return New CellValue(v)
-        End Operator
-
-        Public Shared Widening Operator CType(v As Date) As CellValue
-            Return New CellValue(v)
-        End Operator
-
-        Public Shared Widening Operator CType(v As Boolean) As CellValue
             Return New CellValue(v)
         End Operator
 

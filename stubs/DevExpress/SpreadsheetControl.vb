@@ -5,9 +5,7 @@ Imports DevExpress.Spreadsheet
 Namespace DevExpress.XtraSpreadsheet
 
     Public Enum SpreadsheetScrollbarVisibility
-        Auto
         Visible
-        Hidden
     End Enum
 
     Public Enum CellEditorEnterValueMode

@@ -18,13 +18,13 @@ Module IncomeReg
     ''' <summary>The caller joins its arguments with commas and quotes none: mode, year, 0, text file,
     ''' report folder, text file, verify folder, kind of file.</summary>
     Function Main(args As String()) As Integer
-        Dim parts As String() = String.Join(" ", args).Split(","c)
-        If parts.Length < 8 Then
-            Console.Error.WriteLine("Income_Reg: expected 8 arguments separated by commas, got " & parts.Length)
+        Dim arguments As String() = String.Join(" ", args).Split(","c)
+        If arguments.Length < 8 Then
+            Console.Error.WriteLine("Income_Reg: expected 8 arguments separated by commas, got " & arguments.Length)
             Return 1
         End If
-        Dim textFile As String = parts(3).Trim()
-        Dim verifyFolder As String = parts(6).Trim()
+        Dim textFile As String = arguments(3).Trim()
+        Dim verifyFolder As String = arguments(6).Trim()
         Directory.CreateDirectory(verifyFolder)
         If textFile = "" OrElse Not File.Exists(textFile) Then
             File.WriteAllText(Path.Combine(verifyFolder, "Income_Reg.err"), "Text file not found: " & textFile & Environment.NewLine)

@@ -4,7 +4,6 @@ Namespace Scripting
     Public Enum SpecialFolderConst
         WindowsFolder = 0
         SystemFolder = 1
-        TemporaryFolder = 2
     End Enum
 
     Public Class Folder
@@ -13,10 +12,6 @@ Namespace Scripting
         End Sub
 
         Public ReadOnly Property Path As String
-
-        Public Overrides Function ToString() As String
-            Return Path
-        End Function
 
         ''' <summary>Path is the Folder's default property, so a Folder reads as its path.</summary>
         Public Shared Widening Operator CType(ByVal folder As Folder) As String
