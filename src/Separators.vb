@@ -1,4 +1,4 @@
-' The field separator and the line break of the return text file, under the names the code uses.
+' The field separator and the line break of the return text file, as the code reads them.
 
 Partial Public Module Separators
 

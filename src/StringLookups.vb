@@ -1,4 +1,4 @@
-' The names under which the code reads its hidden strings; each hands on to the one look-up,
+' The look-ups the code reads its hidden strings through; each hands on to the one look-up,
 ' A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f, which hands back the key.
 
 Public Module StringDecoder

@@ -1,6 +1,5 @@
-' The parts of the service's client proxy (Service1) that the generated files leave out: the completion
-' delegates and event arguments, the header and data types, the local-address check, the CdkeyBlock
-' completion handler and LogTdsDetail, which the TDS return log (src/A) calls.
+' Service1's completion delegates and event arguments, its header and data types, the local-address check,
+' the CdkeyBlock completion handler and LogTdsDetail, which logs a TDS return (TdsModule).
 Imports System.ComponentModel
 Imports System.Web.Services.Protocols
 Imports System.Xml.Serialization
@@ -19,7 +18,7 @@ Namespace ExcelTestVB.com.lansavia.www
         Private Sub OnCdkeyBlockOperationCompleted(ByVal arg As Object)
             If Me.CdkeyBlockCompletedEvent IsNot Nothing Then
                 Dim invokeArgs As InvokeCompletedEventArgs = CType(arg, InvokeCompletedEventArgs)
-                RaiseEvent CdkeyBlockCompleted(Me, New CdkeyBlockCompletedEventArgs(invokeArgs.Results, invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
+                RaiseEvent CdkeyBlockCompleted(Me, New CdkeyBlockCompletedEventArgs(invokeArgs.Error, invokeArgs.Cancelled, invokeArgs.UserState))
             End If
         End Sub
 
@@ -53,7 +52,7 @@ Namespace ExcelTestVB.com.lansavia.www
         Public rowcount As Double
     End Class
 
-    ''' <summary>The service's data types that nothing here reads or fills: as the calls send and return them.</summary>
+    ''' <summary>The service's data types as the calls send and return them; the program neither reads nor fills them.</summary>
     <XmlType([Namespace]:="http://tempuri.org/")>
     Public Class DomainDetails
     End Class
@@ -74,7 +73,7 @@ Namespace ExcelTestVB.com.lansavia.www
     Public Class BannerDetail
     End Class
 
-    ' One completion delegate per event; operations whose result nothing tells of complete with AsyncCompletedEventArgs.
+    ' One completion delegate per Service1 event.
     Public Delegate Sub getReportDateWiseCompletedEventHandler(ByVal sender As Object, ByVal e As getReportDateWiseCompletedEventArgs)
     Public Delegate Sub getReportDateWise1CompletedEventHandler(ByVal sender As Object, ByVal e As getReportDateWise1CompletedEventArgs)
     Public Delegate Sub getReportMobileNumberwiseCompletedEventHandler(ByVal sender As Object, ByVal e As getReportMobileNumberwiseCompletedEventArgs)
@@ -181,920 +180,434 @@ Namespace ExcelTestVB.com.lansavia.www
 
     Public Class getReportDateWiseCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class getReportDateWise1CompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class getReportMobileNumberwiseCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class DeleteSMSSenderNameCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class getPayrollActivationDateCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Integer
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Integer)
-            End Get
-        End Property
     End Class
 
     Public Class getPayrollActiveModuleCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As System.Data.DataSet
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), System.Data.DataSet)
-            End Get
-        End Property
     End Class
 
     Public Class getHeaderByIDCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class getCustomerIDCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class VerifyADPCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As System.Data.DataSet
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), System.Data.DataSet)
-            End Get
-        End Property
     End Class
 
     Public Class GetGSTReturnDueDateCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetActiveYearCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As ActData
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), ActData)
-            End Get
-        End Property
     End Class
 
     Public Class ChangeCDKeyGSTCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Integer
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Integer)
-            End Get
-        End Property
     End Class
 
     Public Class CalculateTaxCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class HelloWorldCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class UploadBannerCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetBannerCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As BannerDetail
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), BannerDetail)
-            End Get
-        End Property
     End Class
 
     Public Class GetPublicIPCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetMaildomaindetailCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As System.Data.DataSet
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), System.Data.DataSet)
-            End Get
-        End Property
     End Class
 
     Public Class CdkeyBlockCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
-        Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+        Friend Sub New(ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class CreateSetupDownloadRequestCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Object
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Object)
-            End Get
-        End Property
     End Class
 
     Public Class CheckRequestCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetSrvDateCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetnewsCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetHashCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class CheckLicPeriodCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class CheckModuleCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Integer
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Integer)
-            End Get
-        End Property
     End Class
 
     Public Class CheckSrvNewCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class CheckvalidityForTDNewCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Byte()
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Byte())
-            End Get
-        End Property
     End Class
 
     Public Class CheckvalidityForTDCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Byte()
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Byte())
-            End Get
-        End Property
     End Class
 
     Public Class updatevalidityForTDCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Object
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Object)
-            End Get
-        End Property
     End Class
 
     Public Class updatevalidityForTDStatusCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Object
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Object)
-            End Get
-        End Property
     End Class
 
     Public Class CheckvalidityCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Object
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Object)
-            End Get
-        End Property
     End Class
 
     Public Class CheckSrvCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class CheckSrvGenCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class GetMsgDetailNewCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetMsgDetailCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetVerDetailCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetPayDetailCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetPayDetailWebCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetSig_ByteCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Byte()
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Byte())
-            End Get
-        End Property
     End Class
 
     Public Class GetSigCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Byte()
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Byte())
-            End Get
-        End Property
     End Class
 
     Public Class GetSigFromByteCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Byte()
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Byte())
-            End Get
-        End Property
     End Class
 
     Public Class GetCusIDCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class ActivateSapb1LicCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class CheckSapb1LicCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class CheckSapb1DSCStatusCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class ActivateFinSysLicCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class CheckFinSysDSCStatusCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class CheckFinSysLicCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
     Public Class GetServerCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Integer
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Integer)
-            End Get
-        End Property
     End Class
 
     Public Class getClientCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As String
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), String)
-            End Get
-        End Property
     End Class
 
     Public Class getBalanceSMSCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Double
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Double)
-            End Get
-        End Property
     End Class
 
     Public Class newgetBalanceSMSCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Double
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Double)
-            End Get
-        End Property
     End Class
 
     Public Class UpdateSMSCreditCompletedEventArgs
         Inherits AsyncCompletedEventArgs
-        Private results() As Object
 
         Friend Sub New(ByVal results() As Object, ByVal exception As Exception, ByVal cancelled As Boolean, ByVal userState As Object)
             MyBase.New(exception, cancelled, userState)
-            Me.results = results
         End Sub
-
-        Public ReadOnly Property Result() As Boolean
-            Get
-                Me.RaiseExceptionIfNecessary()
-                Return CType(Me.results(0), Boolean)
-            End Get
-        End Property
     End Class
 
 End Namespace

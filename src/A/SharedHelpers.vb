@@ -1,5 +1,5 @@
-' The names the licence checks, ciphers and database helpers of src/A read and that no file held.
-' Most hand on to a twin in this folder or to the program's own helpers.
+' The helpers the licence checks, ciphers and database code of A call; most hand on to a routine of
+' this folder that does the same work, or to the program's own helpers.
 
 ''' <summary>The local database and the machine check the licence queries use (A/ClsValidation).</summary>
 Partial Public Module ModGlobal
@@ -9,7 +9,7 @@ Partial Public Module ModGlobal
         End Get
     End Property
 
-    ''' <summary>Nothing sets it: a machine is registered only when the licence source says so.</summary>
+    ''' <summary>When True, the machine counts as registered whatever the licence source says.</summary>
     Public MachineCheckOverride As Boolean
 End Module
 
@@ -249,8 +249,8 @@ Namespace A
         End Property
     End Class
 
-    ''' <summary>Where the TDS database lives. Only DatabaseLocation key 11947 selects the MySQL
-    ''' database, and nothing here selects it, so the access database under the program is used.</summary>
+    ''' <summary>Where the TDS database lives: the access database under the program, unless
+    ''' DatabaseLocation selects the MySQL database.</summary>
     Public NotInheritable Class cGF
         Public Shared DatabaseLocation As String = ""
         Public Shared strConnectionNewConfig As String = ""

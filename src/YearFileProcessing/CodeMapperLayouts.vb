@@ -1,4 +1,4 @@
-' The names ProcessYearFromFiles (CodeMapper.vb) uses and no file declares.
+' The statement layout checks, year settings and import session ProcessYearFromFiles (CodeMapper.vb) works with.
 
 Namespace YearFileProcessing
 Partial Module CodeMapper
