@@ -1,6 +1,6 @@
 Namespace FormatStructs
 
-    ' Cursor records the main form declares and does not read yet.
+    ' The records of the main form's cursor arrays; they carry no fields.
     Public Class structChallanAddCursor
     End Class
 

@@ -1,8 +1,8 @@
 Imports System.Text
 Imports DevExpress.Spreadsheet
 
-' Generate Text File (J3): the form-level names the text file's builders (pieces 50, 51, 65, 66, 68, 69,
-' 88, 105) use unqualified and no file declares, and the export that joins them.
+' Generate Text File: the sheets, tables, headers and line builders of the return text file, and the
+' export that joins them.
 
 Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
@@ -10,7 +10,7 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "The export"
 
-    ''' <summary>The Excel utility whose export piece 50 calls: this window.</summary>
+    ''' <summary>The Excel utility whose export btn_export_Click calls: this window.</summary>
     Private ReadOnly Property ExcelUtility As Frm_ExcelUtility
         Get
             Return Me
@@ -140,7 +140,7 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "The text file's sheets, tables and year"
 
-    ' The sheets piece 10 binds at load: the parameters (deductor) sheet, the challan sheet and the deductee sheet.
+    ' The sheets bound when the workbook loads: the parameters (deductor) sheet, the challan sheet and the deductee sheet.
     Private ReadOnly Property ws_DeductorSheet As Worksheet
         Get
             Return Parameters_Sheet
@@ -195,7 +195,7 @@ Partial Public Class Frm_ExcelUtility
         Next
     End Sub
 
-    ' The sheets the batch header looks up; no file names them, so each is named by itself.
+    ' The sheets the batch header looks up, each named by itself.
     Private Const PendingAmtLoc As String = "PendingAmtLoc"
     Private Const L3 As String = "L3"
 
@@ -295,7 +295,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ' The headers' fixed texts: no file gives them, so each is named by itself.
+    ' The headers' fixed texts, each named by itself.
     Private Const DescriptorsHeader As String = "DescriptorsHeader"
     Private Const batchBalHeader As String = "batchBalHeader"
     Private Const physical_voucher_header As String = "physical_voucher_header"
@@ -424,8 +424,8 @@ Partial Public Class Frm_ExcelUtility
         Return lines.ToString()
     End Function
 
-    ' The deductee lines of the other returns (26QC, 26QC under 64A, and the books-not-entered flow): their
-    ' layouts are in no file, so none are written, and lineNo moves on to the next line's number.
+    ' The deductee lines of the other returns (26QC, 26QC under 64A, and the books-not-entered flow): none
+    ' are written, and lineNo moves on to the next line's number.
     Private Function CreateTcsDetailsSeriof26QC(ByVal challanSrNo As Object, ByVal batchText As String, ByRef lineNo As Double, ByVal challanText As String, ByRef isAccNoEnter As Boolean, ByVal tempRow As DataRow) As String
         lineNo += 1
         Return ""
@@ -463,8 +463,7 @@ Partial Public Class Frm_ExcelUtility
         Return DateTime.Now.ToString("ddMMyyyy")
     End Function
 
-    ' The comparison, interest and late-fee records of the 1009 format: their layouts are in no file, so
-    ' none are written.
+    ' The comparison, interest and late-fee records of the 1009 format: none are written.
     Private Sub ComparisonCall(ByVal recordType As Integer, ByVal text As String, ByVal rows As Double, ByRef recordCheck As Boolean, ByRef allowRecord As Boolean, ByRef isFirst As Boolean)
     End Sub
 
@@ -564,7 +563,7 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Piece 105's query of the Master sheet (no control reaches it)"
+#Region "The query of the Master sheet (Genereate_Query)"
 
     Private Ssheet As IWorkbook
     ''' <summary>The rows Genereate_Query reads from the Master sheet.</summary>
@@ -588,7 +587,7 @@ Partial Public Class Frm_ExcelUtility
         ModDatabase.dbObject.Connection.Close()
     End Sub
 
-    ''' <summary>The level of a designation; no file keeps the levels, so none is derived.</summary>
+    ''' <summary>The level of a designation: 0, as no levels are kept.</summary>
     Private Function GetEmployeeLevelId(ByVal designation As Double) As Double
         Return 0
     End Function

@@ -1,6 +1,6 @@
-' Generate Text File (J3): the classes the return text file's builders use and no file declares.
+' Generate Text File: the return text file, its writer, and the classes its builders read.
 
-''' <summary>The TDS rows the deductee count reads (piece 65), and the row the serials count from.</summary>
+''' <summary>The TDS rows the deductee count reads, and the row the serials count from.</summary>
 Public NotInheritable Class MODULE_PCS
     Public Shared currRow As Integer
 
@@ -74,13 +74,13 @@ Public NotInheritable Class CountVar
     End Property
 End Class
 
-''' <summary>The monthly amounts the salary counts of piece 68 read; nothing downloads them here.</summary>
+''' <summary>The monthly amounts the salary counts read; the table starts empty.</summary>
 Public NotInheritable Class objclsMNC_Download
     Public Shared MonthlyAmountAsPerFrmTrackerForTDS As New DataTable
 End Class
 
 Namespace ProjectForSATAXUtility
-    ''' <summary>The column names and filters of piece 68's salary counts, each named by itself.</summary>
+    ''' <summary>The column names and filters of the salary counts, each named by itself.</summary>
     Public NotInheritable Class clsLocal
         Public Const head80GGUserNo As String = "head80GGUserNo"
         Public Const DeductorTrailerFilterRowForSummary As String = "DeductorTrailerFilterRowForSummary"

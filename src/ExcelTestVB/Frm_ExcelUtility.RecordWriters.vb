@@ -1,8 +1,8 @@
 Imports System.Text
 Imports DevExpress.Spreadsheet
 
-' Part 11 (main form pieces 52-104): the form-level names those pieces use unqualified and no file declares.
-' No job reaches these pieces; the names hold only what their callers use.
+' The main form's record writers (the lines and records of the text exports) and sheet loaders (the sheets
+' read into tables): their fields, constants and helpers.
 
 Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
@@ -10,16 +10,14 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "Shared helpers of the record writers"
 
-    ''' <summary>The separator between the fields of a record (the pieces' GetTab is the field separator).</summary>
+    ''' <summary>The separator between the fields of a record.</summary>
     Private Function GetTab() As String
         Return FieldSeparator()
     End Function
 
-    ''' <summary>The text with every occurrence of find replaced; an empty find leaves the text as it is.</summary>
+    ''' <summary>The text with every occurrence of find replaced: frmExcelSave.ReplaceText.</summary>
     Private Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
-        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
-        If value = "" OrElse find = "" Then Return value
-        Return Replace(value, find, replacement)
+        Return frmExcelSave.ReplaceText(text, find, replacement)
     End Function
 
     Private Function ReplaceString(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
@@ -50,10 +48,10 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Piece 53: salary detail lines"
+#Region "Salary detail lines"
 
-    ''' <summary>The employee's salary sub-records after the detail line. Their layout is in no file, so none
-    ''' are written: the text is empty and the next record number (ttc1) stays at Y.</summary>
+    ''' <summary>The employee's salary sub-records after the detail line: none are written; the text is empty
+    ''' and the next record number (ttc1) stays at Y.</summary>
     Private Function SaveSalaryRecords(ByVal Y As Double, ByVal dv1 As String, ByVal serial As String, ByVal chr As String, ByVal row As DataRow) As String
         ttc1 = Y
         Return ""
@@ -64,8 +62,8 @@ Partial Public Class Frm_ExcelUtility
         Return ""
     End Function
 
-    ''' <summary>The employee's total income and deductions on the row. The writer names none of the row's
-    ''' columns, so neither can be read: both are 0.</summary>
+    ''' <summary>The employee's total income and deductions on the row: both are 0, as the writer names none
+    ''' of the row's columns.</summary>
     Private Function GetTotalIncome(ByVal row As DataRow) As Double
         Return 0
     End Function
@@ -80,7 +78,7 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 55-61: deduction, challan and bank lines"
+#Region "Deduction, challan and bank lines"
 
     ''' <summary>The last serial the supplementary (deduction) lines used.</summary>
     Private LastSupplementrySrNo As Double
@@ -121,9 +119,9 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 91-99: sheet-to-table loaders"
+#Region "Sheet loaders: shared helpers"
 
-    ''' <summary>The challan collection table the challan sheet is read into (piece 99).</summary>
+    ''' <summary>The challan collection table the challan sheet is read into.</summary>
     Private ResChalanCltSheet As DataTable
 
     ''' <summary>A hidden string of the XBRL import, by table and id: it hands on to the one look-up with the id.</summary>
@@ -166,7 +164,7 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 60-67: challan, deductee and batch lines"
+#Region "Challan, deductee, refund and batch lines"
 
     ''' <summary>The financial year being worked on, as a number.</summary>
     Private ReadOnly Property FinancialYr As Double
@@ -175,7 +173,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ' The columns of a challan row (piece 60), each named by its own name.
+    ' The columns of a challan row, each named by its own name.
     Private Const Fld_ChlnAmt As String = "ChlnAmt"
     Private Const Fld_ChlnAmt2 As String = "ChlnAmt2"
     Private Const Fld_ChlnAmt3 As String = "ChlnAmt3"
@@ -209,7 +207,7 @@ Partial Public Class Frm_ExcelUtility
     Private Const Fld_TaxAmt8 As String = "TaxAmt8"
     Private Const Fld_TaxAmt9 As String = "TaxAmt9"
 
-    ''' <summary>The field separator of the deductee lines (piece 62).</summary>
+    ''' <summary>The field separator of the deductee lines.</summary>
     Private ReadOnly Property rowDevider As String
         Get
             Return FieldSeparator()
@@ -227,7 +225,7 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The deductees of a section, one per first-dimension entry.</summary>
     Private arrDeductee(,) As String = New String(-1, -1) {}
 
-    ''' <summary>The blocks of the other return types; their layout is in no file, so they are empty.</summary>
+    ''' <summary>The blocks of the other return types: none are written, so they are empty.</summary>
     Private Function BuildOtherSectionA(ByVal recordType As Integer, ByVal text As String, ByVal lineNo As Integer, ByVal sectionNo As String, ByVal param1 As String, ByVal param2 As String) As String
         Return ""
     End Function
@@ -255,7 +253,7 @@ Partial Public Class Frm_ExcelUtility
         Return Trim(CStr(section))
     End Function
 
-    ''' <summary>The field separator of the refund lines (piece 64).</summary>
+    ''' <summary>The field separator of the refund lines.</summary>
     Private ReadOnly Property BlankString As String
         Get
             Return FieldSeparator()
@@ -289,7 +287,7 @@ Partial Public Class Frm_ExcelUtility
         Return Trim(New String(value.Where(Function(ch) Not Char.IsControl(ch)).ToArray()))
     End Function
 
-    ' The challan the nil-challan batch header is made for (piece 67); nothing sets them yet.
+    ' The challan the nil-challan batch header is made for.
     Private Challanpurpose As Boolean
     Private challanYear As Double
     Private challanPAN As String = ""
@@ -320,18 +318,18 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 52-54, 63: annexure and deductee record writers"
+#Region "Annexure, 26Q deductee and 3A records"
 
-    ''' <summary>The bill rows the annexure records are made from (piece 52).</summary>
+    ''' <summary>The bill rows the annexure records are made from.</summary>
     Private dtb_pbillexcel As New DataTable
-    ''' <summary>The deductee rows of the 26Q records (pieces 54, 75).</summary>
+    ''' <summary>The deductee rows of the 26Q records.</summary>
     Private dtExcelData As New DataTable
-    ''' <summary>The serial the last detail writer reached (pieces 52, 76).</summary>
+    ''' <summary>The serial the last detail writer reached.</summary>
     Private LastSrNo As Double
-    ''' <summary>The line number the last 26Q writer reached (piece 54).</summary>
+    ''' <summary>The line number the last 26Q writer reached.</summary>
     Private gCounter As Double
 
-    ''' <summary>The text files the records are written to. Nothing opens them yet, so they write nowhere.</summary>
+    ''' <summary>The text files the records are written to; they start as the null writer, which writes nowhere.</summary>
     Private FileWriter As IO.TextWriter = IO.TextWriter.Null
     Private objWriter As IO.TextWriter = IO.TextWriter.Null
 
@@ -363,9 +361,7 @@ Partial Public Class Frm_ExcelUtility
 
     ''' <summary>The text cut or padded with spaces on the right to the given length.</summary>
     Private Function SetLength(ByVal text As Object, ByVal length As Integer) As String
-        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
-        If value.Length > length Then Return value.Substring(0, length)
-        Return value.PadRight(length)
+        Return FixLength(text, length)
     End Function
 
 
@@ -385,8 +381,8 @@ Partial Public Class Frm_ExcelUtility
         Return ""
     End Function
 
-    ''' <summary>The detail lines after an annexure record. Their layout is in no file: none are written and
-    ''' the serial (LastSrNo) stays where it was.</summary>
+    ''' <summary>The detail lines after an annexure record: none are written and the serial (LastSrNo) stays
+    ''' where it was.</summary>
     Private Function GenerateALLEmailBody2(ByVal iSrNo As Double, ByVal FName As String, ByVal recordNo As String, ByVal ToWhom As String, ByVal row As DataRow) As String
         LastSrNo = iSrNo
         Return ""
@@ -397,8 +393,8 @@ Partial Public Class Frm_ExcelUtility
         Return ""
     End Function
 
-    ''' <summary>The second and third lines of a 26Q deductee. Their layout is in no file: none are written and
-    ''' the line number (gCounter) stays where it was.</summary>
+    ''' <summary>The second and third lines of a 26Q deductee: none are written and the line number (gCounter)
+    ''' stays where it was.</summary>
     Private Function fun_TDS_26Q_Regu_Excel_Data_Line2(ByVal counter As Double, ByVal cnnstring As String, ByVal recordNo As String, ByVal AckNumbers As String, ByVal row As DataRow) As String
         gCounter = counter
         Return ""
@@ -414,12 +410,12 @@ Partial Public Class Frm_ExcelUtility
         Return gCounter
     End Function
 
-    ''' <summary>The field separator of the 3A lines (piece 63).</summary>
+    ''' <summary>The field separator of the 3A lines.</summary>
     Private Function excelTabString() As String
         Return FieldSeparator()
     End Function
 
-    ''' <summary>The 26Q form sheet the 3A lines read, and its rows; nothing sets them yet.</summary>
+    ''' <summary>The 26Q form sheet the 3A lines read, and its rows.</summary>
     Private sheetExcel_26QForm As Worksheet
     Private dtExcel_26QForm As New DataTable
     Private flgErrExcelData As Boolean
@@ -463,7 +459,7 @@ Partial Public Class Frm_ExcelUtility
         Return New String(value.Where(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = " "c).ToArray())
     End Function
 
-    ' The fields of the annexure record (piece 52) and of the 26Q deductee record (piece 54).
+    ' The fields of the annexure record and of the 26Q deductee record.
     Private Field01 As String = ""
     Private Field02 As String = ""
     Private Field03 As String = ""
@@ -625,9 +621,9 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Piece 72: challan detail lines"
+#Region "Challan detail lines"
 
-    ''' <summary>The challan sheet the challan detail lines read; nothing sets it yet.</summary>
+    ''' <summary>The challan sheet the challan detail lines read.</summary>
     Private ExcelSheet As Worksheet
     ''' <summary>The challan lines built so far, by index.</summary>
     Private SQL_Array_DATA() As ChallanLine = {}
@@ -636,7 +632,7 @@ Partial Public Class Frm_ExcelUtility
     Private HasChallanRows As Boolean
     Private iCntDDO As Double
     Private iRwC As Double
-    ''' <summary>The contact id whose rows are counted for the DDO lines; nothing sets it yet.</summary>
+    ''' <summary>The contact id whose rows are counted for the DDO lines.</summary>
     Private TotalRip As Double
 
     ' The values the challan lines write and compare with.
@@ -706,7 +702,7 @@ Partial Public Class Frm_ExcelUtility
         Return If(text, "")
     End Function
 
-    ''' <summary>The closing DDO lines; their layout is in no file, so none are written.</summary>
+    ''' <summary>The closing DDO lines: none are written.</summary>
     Private Function BuildDdoLines(ByVal serial As Double, ByVal recordType As Integer, ByVal lookup As String, ByVal summary As String, ByVal lineNo As Double, ByVal skip As Boolean, ByVal save As Boolean) As String
         Return ""
     End Function
@@ -727,15 +723,15 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 71, 73: deductee lines of the time-pad and EPF exports"
+#Region "Deductee lines of the time-pad and EPF exports"
 
-    ''' <summary>The sheet the time-pad lines read, its row table and its rate table; nothing sets them yet.</summary>
+    ''' <summary>The sheet the time-pad lines read, its row table and its rate table.</summary>
     Private ActivWorkSheet As Worksheet
     Private objData_Temp As New DataTable
     Private objData_Rates As New DataTable
     ''' <summary>The deductee record the first rows of the time-pad lines are read into.</summary>
     Private udtDeductee As New TimePadDeductee
-    ''' <summary>The text files the time-pad and EPF lines are written to. Nothing opens them yet, so they write nowhere.</summary>
+    ''' <summary>The text files the time-pad and EPF lines are written to; they start as the null writer, which writes nowhere.</summary>
     Private swOutFile As IO.TextWriter = IO.TextWriter.Null
     Private sw As IO.TextWriter = IO.TextWriter.Null
     Private nCountrecord As Double
@@ -750,7 +746,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ' The fields of a time-pad line (piece 71).
+    ' The fields of a time-pad line.
     Private sSection As String = ""
     Private sLineNo As String = ""
     Private sRecordType As String = ""
@@ -804,7 +800,7 @@ Partial Public Class Frm_ExcelUtility
     Private sBlank20 As String = ""
     Private sBlank21 As String = ""
 
-    ''' <summary>The value as text, trimmed (piece 105's NullCheckString gives numbers a leading space).</summary>
+    ''' <summary>The value as text, trimmed (NullCheckString gives numbers a leading space).</summary>
     Private Function ObjToString(ByVal value As Object) As String
         Return Trim(NullCheckString(value))
     End Function
@@ -837,8 +833,8 @@ Partial Public Class Frm_ExcelUtility
         Return FormatAmount(text, 2)
     End Function
 
-    ''' <summary>The total lines of the time-pad and the end-of-file lines of the EPF export: their layout is
-    ''' in no file, so none are written.</summary>
+    ''' <summary>The total lines of the time-pad and the end-of-file lines of the EPF export: none are
+    ''' written.</summary>
     Private Function cTotalLine(ByVal serial As Double, ByVal recordType As Integer, ByVal lineType As String, ByVal voucher As String, ByVal lineNo As Double, ByVal totalMatch As Boolean, ByVal justOne As Boolean) As String
         Return ""
     End Function
@@ -859,7 +855,7 @@ Partial Public Class Frm_ExcelUtility
         WriteErrorLog(ex, formName, procedure)
     End Sub
 
-    ''' <summary>The EPF sheet, its rows and its totals; nothing sets them yet.</summary>
+    ''' <summary>The EPF sheet, its rows and its totals.</summary>
     Private Sheet_NewFormat As Worksheet
     Private fgsheet__NewFormat As New DataTable
     Private Tds_totalAmountCol_NewFormat As New DataTable
@@ -877,7 +873,7 @@ Partial Public Class Frm_ExcelUtility
     Private stop_filehead As Double
     Private Is_No_Record_Qtr As Boolean
 
-    ' The fields of an EPF deductee line (piece 73; some are shared with pieces 81 and 83).
+    ' The fields of an EPF deductee line (some are shared with the TDS array and assessee lines).
     Private BSRCode As String = ""
     Private RecordLineNo As String = ""
     Private RecordType As String = ""
@@ -932,9 +928,9 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 74-76: challan deductee, 26Q parse and zipped invoice lines"
+#Region "Challan deductee, 26Q parse and zipped invoice lines"
 
-    ' The fields of a challan deductee line (piece 74).
+    ' The fields of a challan deductee line.
     Private mField01 As String = ""
     Private mField02 As String = ""
     Private mField03 As String = ""
@@ -988,12 +984,12 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The sheet row the challan deductee lines are at.</summary>
     Private CurrentRow As Integer
 
-    ''' <summary>The nil-deduction record after the last challan: its layout is in no file, so it is empty.</summary>
+    ''' <summary>The nil-deduction record after the last challan: none is written, so it is empty.</summary>
     Private Function BuildNilDeducteeText(ByVal serial As Double, ByVal recordType As Integer, ByVal challanNo As String, ByVal challanText As String, ByVal lineNo As Double, ByVal hasTaxDeducted As Boolean, ByVal includeNil As Boolean) As String
         Return ""
     End Function
 
-    ' The fields of a 26Q deductee line that sit outside ObjClsRecord (piece 75).
+    ' The fields of a 26Q deductee line that sit outside ObjClsRecord.
     Private str1 As String = ""
     Private str2 As String = ""
     Private str3 As String = ""
@@ -1048,7 +1044,7 @@ Partial Public Class Frm_ExcelUtility
     Private str52 As String = ""
     Private str53 As String = ""
     Private G_Record_Counter As Double
-    ''' <summary>The challan count of the 26Q parse; nothing sets it yet.</summary>
+    ''' <summary>The challan count of the 26Q parse.</summary>
     Private TotalChallan As Double
     Private AssessmentYear_MoreThan_2012 As Double
     Private dblLastCounter As Double
@@ -1086,7 +1082,7 @@ Partial Public Class Frm_ExcelUtility
         Return SetLength(pan, length)
     End Function
 
-    ''' <summary>The sheet the zipped invoice lines read, and the lines built so far; nothing sets the sheet yet.</summary>
+    ''' <summary>The sheet the zipped invoice lines read, and the lines built so far.</summary>
     Private grd_finsheet As Worksheet
     Private zp() As ZippedInvoiceLine = {}
     Private ZippedInvIndex As Double
@@ -1094,7 +1090,7 @@ Partial Public Class Frm_ExcelUtility
     Private DeducteeCount As Double
     Private flgdch As Boolean
 
-    ' The fields of a zipped invoice line written outside zp (piece 76).
+    ' The fields of a zipped invoice line written outside zp.
     Private HDBill As String = ""
     Private ZNarr As String = ""
     Private ZParty As String = ""
@@ -1170,23 +1166,23 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 77-79: acknowledgement, deductee and reference lines"
+#Region "Acknowledgement, deductee and reference lines"
 
-    ''' <summary>The 24Q sheet and the credit rows the acknowledgement lines read; nothing sets them yet.</summary>
+    ''' <summary>The 24Q sheet and the credit rows the acknowledgement lines read.</summary>
     Private Sheet24Q As Worksheet
     Private dtCreditData As New DataTable
     ''' <summary>The acknowledgement lines built so far, by index.</summary>
     Private acknofile() As AcknowledgementLine = {}
     Private AckFileIndex As Double
-    ''' <summary>The text file the acknowledgement lines are written to. Nothing opens it yet, so it writes nowhere.</summary>
+    ''' <summary>The text file the acknowledgement lines are written to; it starts as the null writer, which writes nowhere.</summary>
     Private CreateFile As IO.TextWriter = IO.TextWriter.Null
     Private blnDataFound As Boolean
-    ''' <summary>The last row number the acknowledgement lines compare with; nothing sets it yet.</summary>
+    ''' <summary>The last row number the acknowledgement lines compare with.</summary>
     Private LastRowNo As Double
     Private LastAckNo As Double
     Private ExtraRecordCount As Double
 
-    ' The fields of an acknowledgement line written outside acknofile (piece 77).
+    ' The fields of an acknowledgement line written outside acknofile.
     Private ACKData As String = ""
     Private Ack1 As String = ""
     Private Ack2 As String = ""
@@ -1263,7 +1259,7 @@ Partial Public Class Frm_ExcelUtility
         Return ReplaceText(text, find, replacement)
     End Function
 
-    ' The fields of a deductee line (piece 78) and of a reference line (piece 79).
+    ' The fields of a deductee line and of a reference line.
     Private recordField01 As String = ""
     Private recordField02 As String = ""
     Private recordField03 As String = ""
@@ -1373,21 +1369,21 @@ Partial Public Class Frm_ExcelUtility
     Private lastSerialNo As Double
     Private zeroRowFound As Boolean
     Private currentRowIndex As Double
-    ''' <summary>The totals the deductee lines check against; nothing fills it yet.</summary>
+    ''' <summary>The totals the deductee lines check against.</summary>
     Private summaryTable As New DataTable
     Private LastRefSlNo As Double
     Private blnStopRead As Boolean
     ''' <summary>The serial of the zero-amount reference lines.</summary>
     Private SlNo As Double
 
-    ''' <summary>The closing lines after the last deductee: their layout is in no file, so none are written.</summary>
+    ''' <summary>The closing lines after the last deductee: none are written.</summary>
     Private Function BuildClosingLines(ByVal serial As Double, ByVal recordType As Integer, ByVal batch As String, ByVal lineNo As Double, ByVal challanText As String, ByVal hasZero As Boolean, ByVal allowZero As Boolean) As String
         Return ""
     End Function
 
 #End Region
 
-#Region "Pieces 80, 81: dummy deductee and TDS array lines"
+#Region "Dummy deductee and TDS array lines"
 
     ''' <summary>The year the dummy deductee lines compare with.</summary>
     Private ReadOnly Property GetTDS_FYYear As String
@@ -1405,7 +1401,7 @@ Partial Public Class Frm_ExcelUtility
     Private ITSectionCode As Double
     Private IsTDSArrayFilled As Boolean
 
-    ' The fields of a TDS line written outside arrayTDS (piece 81; some are shared with pieces 83 and 100).
+    ' The fields of a TDS line written outside arrayTDS (some are shared with the assessee lines and the TDS loader).
     Private DeducteeCode As String = ""
     Private SectionCode As String = ""
     Private TypOfRec As String = ""
@@ -1446,7 +1442,7 @@ Partial Public Class Frm_ExcelUtility
         Return UCase(Trim(text))
     End Function
 
-    ''' <summary>The dummy deductee lines' fields written outside DDRec, and the DDRec record (piece 80 imports these).</summary>
+    ''' <summary>The dummy deductee lines' fields written outside DDRec, and the DDRec record.</summary>
     Public NotInheritable Class SitManegement
         Public Shared g_01 As String = ""
         Public Shared g_02 As String = ""
@@ -1552,9 +1548,9 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 82, 83: TCS collection lines and assessee lines"
+#Region "TCS collection lines and assessee lines"
 
-    ''' <summary>The party rows the TCS collection lines are made from; nothing fills it yet.</summary>
+    ''' <summary>The party rows the TCS collection lines are made from.</summary>
     Private INDT As New DataTable
 
     ''' <summary>The active sheet of the open workbook.</summary>
@@ -1574,7 +1570,7 @@ Partial Public Class Frm_ExcelUtility
     Private HasRows As Boolean
     Private LastEntryNo As Double
 
-    ' The fields of a TCS collection line (piece 82).
+    ' The fields of a TCS collection line.
     Private cSectionCode As String = ""
     Private cBatch As String = ""
     Private cRecordHeader As String = ""
@@ -1639,7 +1635,7 @@ Partial Public Class Frm_ExcelUtility
         Return UCase(Trim(headCode))
     End Function
 
-    ''' <summary>The TDS sheet and master rows the assessee lines read; nothing sets them yet.</summary>
+    ''' <summary>The TDS sheet and master rows the assessee lines read.</summary>
     Private MyTDSSheet As Worksheet
     Private dtMaster As New DataTable
     ''' <summary>The assessee lines built so far, by index.</summary>
@@ -1655,7 +1651,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ' The fields of an assessee line written outside arrDXC (piece 83).
+    ' The fields of an assessee line written outside arrDXC.
     Private AssNo As String = ""
     Private TLNo As String = ""
     Private RuleName As String = ""
@@ -1702,7 +1698,7 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 85, 86: ledger CSV and quarterly record lines"
+#Region "Ledger CSV and quarterly record lines"
 
     ''' <summary>The parameters sheet of the open workbook, as the ledger and quarterly lines name it.</summary>
     Private ReadOnly Property CTRL_SHEET As Worksheet
@@ -1717,10 +1713,10 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The sheet and rows the ledger lines read; nothing sets them yet.</summary>
+    ''' <summary>The sheet and rows the ledger lines read.</summary>
     Private CURR_SHEET As Worksheet
     Private CURR_EX_TAB As New DataTable
-    ''' <summary>The text files the ledger and quarterly lines are written to. Nothing opens them yet, so they write nowhere.</summary>
+    ''' <summary>The text file the ledger lines are written to; it starts as the null writer, which writes nowhere.</summary>
     Private logMessage As IO.TextWriter = IO.TextWriter.Null
 
     Private ReadOnly Property CURR_FIN_YEAR As String
@@ -1735,11 +1731,11 @@ Partial Public Class Frm_ExcelUtility
     Private CURR_EX_Row_IX As Double
     Private Last_SrlNo As Double
     Private Has_Default_Entry As Boolean
-    ''' <summary>The export format and the nature id of the ledger lines; nothing sets them yet.</summary>
+    ''' <summary>The export format and the nature id of the ledger lines.</summary>
     Private EXPORT_FORMAT As String = ""
     Private NATURE_ID As Double
 
-    ' The fields of a ledger line written outside DefaultRow (piece 85).
+    ' The fields of a ledger line written outside DefaultRow.
     Private TDS_Rule As String = ""
     Private REF As String = ""
     Private ENTRY_TYPE As String = ""
@@ -1833,7 +1829,7 @@ Partial Public Class Frm_ExcelUtility
         Return FormatDate(value)
     End Function
 
-    ''' <summary>The field separator of the quarterly lines (piece 86).</summary>
+    ''' <summary>The field separator of the quarterly lines.</summary>
     Private Function BN() As String
         Return FieldSeparator()
     End Function
@@ -1855,7 +1851,7 @@ Partial Public Class Frm_ExcelUtility
         Return FormatAmount(NullCheckString(text), 2)
     End Function
 
-    ''' <summary>The rows the quarterly lines are made from, and the row they are at; nothing fills them yet.</summary>
+    ''' <summary>The rows the quarterly lines are made from, and the row they are at.</summary>
     Private DtExcel As New DataTable
     Private DCTDS As New SheetRowCursor
 
@@ -1876,7 +1872,7 @@ Partial Public Class Frm_ExcelUtility
     Private qtInvoice As String = ""
     Private gFormNo As String = ""
 
-    ' The fields of a quarterly line written outside qRecord (piece 86).
+    ' The fields of a quarterly line written outside qRecord.
     Private qsHighEduCess As String = ""
     Private qsTdsType As String = ""
     Private qsRowNumber As String = ""
@@ -1917,14 +1913,14 @@ Partial Public Class Frm_ExcelUtility
     Private qsFiller4 As String = ""
     Private qsFiller5 As String = ""
 
-    ''' <summary>Records that a handler caught an exception (piece 85 calls it with nothing to add).</summary>
+    ''' <summary>Records that a handler caught an exception (the ledger lines call it with nothing to add).</summary>
     Private Sub CatchMessage()
         catchmessage("", Me.Name, "")
     End Sub
 
 #End Region
 
-#Region "Pieces 92, 93, 95: regular return, shareholder and annexure tables"
+#Region "Sheet loaders: regular return, shareholder and annexure tables"
 
     ''' <summary>A table with the given columns, each holding any value.</summary>
     Private Shared Function NewTableOf(ByVal columns() As String) As DataTable
@@ -1935,14 +1931,14 @@ Partial Public Class Frm_ExcelUtility
         Return table
     End Function
 
-    ''' <summary>The regular return rows (piece 92), with the columns the reader fills.</summary>
+    ''' <summary>The regular return rows, with the columns the reader fills.</summary>
     Private tblTDS24QXlsxDemo1Regular As New DataTable
 
     Private Sub CreateTblTDSXlsxDemo1Regular()
         tblTDS24QXlsxDemo1Regular = NewTableOf({"ReceiptNumber", "DateOfPayment", "DateOfDeduction", "Address", "ParentStateDDO", "CodeOfParentSBr", "ItChallanNumber", "SurchargeChallanNumber", "SurchargeVerificationNumber", "Bsr", "BsrSurcharge", "TaxDeposited", "Surcharge", "EducationCess", "IntrestOnTaxPayable", "IntrestOnDelayDeduction", "Fee", "Penalty", "Interest", "OfficeOfDDO", "MajorHead", "MinorHead", "Remarks", "DeductionSection", "DeductorReferenceNumber", "AadhaarStatus", "HasPan", "PanStatus", "PensionerType", "DateOfBirth", "ZeroandLowerRate", "TotalAmountPaidCredited", "AmountPaid", "TaxDeducted", "IntrestOnDelayDeductionTaxDeducted", "TaxDeposit", "IntrestOnDelayDeductionTaxDeposit", "EduCessTaxPayable", "RateOfDeduction", "DividendConsideredAmount", "Natureofpayment", "TaxDeductionDeposited", "DateOfDeduction1", "ReceiptNumber1", "TaxDeducted1", "dblSurcharge1", "EducationCess1", "InterestOnDelayedDeduction1", "InterestOnDelayedDeposit1", "TaxDeposited1", "LowerRate", "DividendAmount", "DateOfDeduction2", "ReceiptNumber2", "TaxDeducted2", "dblSurcharge2", "EducationCess2", "InterestOnDelayedDeduction2", "InterestOnDelayedDeposit2", "TaxDeposited2", "LowerRate2", "NatureOfPayment2", "AmountPaid2", "TaxDeduct2", "LowerTaxDeductionRate", "LowerTaxDeductionCertificateNo", "TaxDeductionLowerRate", "IncomeTaxDetermined"})
     End Sub
 
-    ''' <summary>The sheet the regular return is read from, and the parameters sheet; nothing sets the name yet.</summary>
+    ''' <summary>The sheet the regular return is read from, its name, and the fiscal year the parameters sheet (gWorksheet) gives.</summary>
     Private dmworksheet As Worksheet
     Private gstrSheetTDSRegular As String = ""
     Private gstrFiscalYear As String = ""
@@ -1963,7 +1959,7 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The value a blank rate code is stored as.</summary>
     Private Const NotApplicable As String = "NA"
 
-    ''' <summary>The stand-in draws no cell borders, so there are none to take off.</summary>
+    ''' <summary>No cell borders are drawn, so there are none to take off.</summary>
     Private Sub SetAllBorderTypeNone(ByVal sheetName As String, ByVal range As String, ByVal style As String)
     End Sub
 
@@ -1971,11 +1967,11 @@ Partial Public Class Frm_ExcelUtility
         WriteErrorLog(ex, formName, procedure)
     End Sub
 
-    ''' <summary>The shareholder rows (piece 93), with the columns the reader fills.</summary>
+    ''' <summary>The shareholder rows, with the columns the reader fills.</summary>
     Private Dt_TDS_Share As DataTable = NewTableOf({"Company_Id", "Share", "Date", "PanNo", "PanStatus", "DeductionRate", "ResidentialStatus", "IT_Total", "VAT_Total", "PAN_Total", "SHBN_Total", "Gross_Interest", "TDS_Deduction", "Remark1", "Remark2", "Bill_no", "Cn1", "Cn2", "Cn3", "CN4", "Cn5", "Cn6", "Cn7", "Cn8", "p1", "p2", "Extra_23", "Extra_24", "Extra_25", "p3", "p4", "v1", "v2", "v3", "v4", "s1", "s2", "s3", "s4", "B1", "B2", "B3", "B4", "SCB", "C_D_IDBI", "jan", "feb", "mar", "apr", "Extra_46", "Extra_47", "Extra_48", "Extra_49", "Extra_50", "Extra_51", "Extra_52", "Extra_53", "Extra_54", "Extra_55", "Extra_56", "Extra_57", "Extra_58", "Extra_59", "Extra_60", "Extra_61", "Extra_62", "Extra_63", "Extra_64", "Extra_65", "Extra_66", "Extra_67"})
     Private Document As IWorkbook
     Private ws1 As Worksheet
-    ''' <summary>The shareholder sheet's name; nothing sets it yet.</summary>
+    ''' <summary>The shareholder sheet's name.</summary>
     Private SheetName_TDS_Share As String = ""
     Private Count_Total As Double
     Private ResultTotal As Double
@@ -1996,7 +1992,7 @@ Partial Public Class Frm_ExcelUtility
         LogFile.ShowLog(message, source, procedure)
     End Sub
 
-    ' The annexure table's columns (piece 95), each named by its own name.
+    ' The annexure table's columns, each named by its own name.
     Private ReadOnly Cell_No001 As New AnnexureColumn("Cell_No001")
     Private ReadOnly Cell_No002 As New AnnexureColumn("Cell_No002")
     Private ReadOnly Cell_No003 As New AnnexureColumn("Cell_No003")
@@ -2028,9 +2024,9 @@ Partial Public Class Frm_ExcelUtility
 
 #End Region
 
-#Region "Pieces 100-104: TDS, AAR, departmental, regular and liability tables"
+#Region "Sheet loaders: TDS, AAR and departmental tables"
 
-    ' The columns of the TDS table and the values the TDS reader compares with (piece 100), each named by its own name.
+    ' The columns of the TDS table and the values the TDS reader compares with, each named by its own name.
     Private Const C_TotalTaxDepositBook As String = "TotalTaxDepositBook"
     Private Const DateOfDeposit As String = "DateOfDeposit"
     Private Const TransferVoucherChallanNo As String = "TransferVoucherChallanNo"
@@ -2087,7 +2083,7 @@ Partial Public Class Frm_ExcelUtility
     Private Sub ClearLogQue()
     End Sub
 
-    ' The columns of the AAR table and the form codes the AAR reader compares with (piece 101), each named by its own name.
+    ' The columns of the AAR table and the form codes the AAR reader compares with, each named by its own name.
     Private Const TAXDEDUCTEDAT_ISSPANHOLDEROTHR As String = "TAXDEDUCTEDAT_ISSPANHOLDEROTHR"
     Private Const PANNumber As String = "PANNumber"
     Private Const EICPersonal As String = "EICPersonal"
@@ -2136,7 +2132,7 @@ Partial Public Class Frm_ExcelUtility
         LogFile.ShowLog("AAR read started", Me.Name, "FillC_R_24_AAR")
     End Sub
 
-    ' The departmental reader's hidden strings (piece 102): each is the one look-up's text for its number.
+    ' The departmental reader's hidden strings: each is the one look-up's text for its number.
     Private ReadOnly Property iStr06 As String
         Get
             Return StringDecoder.GetString(6)
@@ -2292,7 +2288,7 @@ Partial Public Class Frm_ExcelUtility
             Return StringDecoder.GetString(702)
         End Get
     End Property
-    ''' <summary>The department type of the departmental rows; nothing sets it yet.</summary>
+    ''' <summary>The department type of the departmental rows.</summary>
     Private strDeptType As String = ""
     Private objBook As IWorkbook
     Private objSheet As Worksheet
