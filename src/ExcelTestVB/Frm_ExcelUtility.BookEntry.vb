@@ -4,11 +4,11 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    ' The book-entry (AIN) and challan number checks of piece 25.
+    ' The book-entry (AIN) and challan number checks (CheckBookEntryForAIN, ValidateChallanNo).
     Private SplShhet As Worksheet
-    ''' <summary>The sheet of the book entries; nothing names it yet.</summary>
+    ''' <summary>The sheet of the book entries; nothing names it.</summary>
     Private sSheet16 As String = ""
-    ''' <summary>The document format that marks a book entry; nothing sets it yet.</summary>
+    ''' <summary>The document format that marks a book entry; nothing sets it.</summary>
     Private sTofill As String = ""
     Private Const sChallNoFromat As String = "sChallNoFromat"
 

@@ -17,7 +17,8 @@ Partial Public Class Frm_ExcelUtility
     Private Const cUsed_Range_VendorWorksheet As String = "C:Q"
     Private Const cUsed_Range_VendorWorksheet_NRI As String = "C:S"
 
-    ''' <summary>The deductee layout in use; nothing sets it, so the standard layout applies.</summary>
+    ''' <summary>The deductee layout the search compares with cDeductee, cITDeductee and cNRIDeductee;
+    ''' the text-file generation writes it too.</summary>
     Private DeducteeName As String
 
     Private ReadOnly Property DeducteeWorksheet As Worksheet

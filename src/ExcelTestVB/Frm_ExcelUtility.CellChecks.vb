@@ -1,4 +1,5 @@
-' Form members the main form's pieces 5-48 (part 10) use that no file defined, written from their callers.
+' The main form's error-list adders, cell and row checks, the sheets and values they read, and its
+' log steps.
 Imports DevExpress.Spreadsheet
 Imports DevExpress.XtraSpreadsheet
 
@@ -7,18 +8,8 @@ Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
 #Region "Error list"
-    ''' <summary>
-    ''' Adds a row to the error list (LVErrorList): sheet, row, value, error, cell, kind. The rows are
-    ''' added by piece 12's AddtoListError; until that piece is built, a call adds nothing.
-    ''' </summary>
-    Partial Private Sub AddtoListError(ByVal lstrCheck As String, ByVal lintSrNo As Integer, ByVal lstrSeqNo As String, ByVal lstrDeducteeName As String, ByVal lstrDeductee As String, ByVal lstrValue As String)
-    End Sub
-
-    ' The checks' names for it: sheet, row, value, error, cell, kind.
-    Private Sub mRecordNotSaved(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
-        AddtoListError(sheetName, rowNo, value, message, cell, kind)
-    End Sub
-
+    ' The checks' names for AddtoListError, which adds a row to the error list: sheet, row, value,
+    ' error, cell, kind.
     Private Sub HighlightTaxAuditCells(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -51,10 +42,6 @@ Partial Public Class Frm_ExcelUtility
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
 
-    Private Sub ShowFailMessageNew(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
-        AddtoListError(sheetName, rowNo, value, message, cell, kind)
-    End Sub
-
     Private Sub WriteExceptionLog(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
@@ -62,17 +49,9 @@ Partial Public Class Frm_ExcelUtility
     Private Sub tabling_Usage_Error_sheet(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
         AddtoListError(sheetName, rowNo, value, message, cell, kind)
     End Sub
-
-    Private Sub Add_LogDetail_To_Grid(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
-        AddtoListError(sheetName, rowNo, value, message, cell, kind)
-    End Sub
-
-    Private Sub InsertRemarks(ByVal sheetName As String, ByVal rowNo As Integer, ByVal value As String, ByVal message As String, ByVal cell As String, ByVal kind As String)
-        AddtoListError(sheetName, rowNo, value, message, cell, kind)
-    End Sub
 #End Region
 
-#Region "Cell checks of the uploads and header sheets (pieces 13, 14, 22, 23, 24)"
+#Region "Cell checks of the uploads and header sheets"
     ' Each check reads the cell at zero-based (r, c) of the sheet shown; a cell that fails is coloured
     ' red and gets a row in the error list.
 
@@ -158,9 +137,10 @@ Partial Public Class Frm_ExcelUtility
         Return fnBlankOrAllNumericChallanINIntSafe180(text)
     End Function
 
-    ' The deductor sheets of the three header checks (pieces 22, 23, 24) are checked row by row
-    ' alike: rows 9 and 23 hold PIN codes, row 18 column C a text whose runs of spaces are closed up,
-    ' row 13 a blank or numeric code. Each check has its own name for these.
+    ' The deductor sheets of the three header checks (the challan 281 check, FormatSheet0910 and
+    ' ITCommonDataValidation) are checked row by row alike: rows 9 and 23 hold PIN codes, row 18
+    ' column C a text whose runs of spaces are closed up, row 13 a blank or numeric code. Each check
+    ' has its own name for these.
 
     ''' <summary>Colours a cell red unless it holds a PIN code: six digits, not starting with 0.</summary>
     Private Shared Sub MarkIfNotPinCode(ByVal sheet As Worksheet, ByVal r As Integer, ByVal c As Integer)
@@ -245,7 +225,7 @@ Partial Public Class Frm_ExcelUtility
     End Function
 #End Region
 
-#Region "Row checks of the 24Q and deductee sheets (pieces 26, 37)"
+#Region "Row checks of the 24Q and deductee sheets"
     Private Shared Function IsAmount(ByVal text As String) As Boolean
         Return Trim(text) = "" OrElse (IsNumeric(Trim(text)) AndAlso Val(Trim(text)) >= 0)
     End Function
@@ -305,8 +285,7 @@ Partial Public Class Frm_ExcelUtility
         worksheettds.Cells(r, c).SetValue("")
     End Sub
 
-    ''' <summary>The type of deductee a row's section calls for; no table of them is to be had here,
-    ''' so none, and the typed value stays.</summary>
+    ''' <summary>The type of deductee a row's section calls for: none, so the typed value stays.</summary>
     Private Function GetSectionWiseTypeofDeductee(ByVal r As Double, ByVal c As Double, ByVal typeOfDeductee As String) As String
         Return ""
     End Function
@@ -338,21 +317,21 @@ Partial Public Class Frm_ExcelUtility
         SpreadsheetControl1.ActiveWorksheet.ScrollTo(SpreadsheetControl1.ActiveWorksheet.Cells(0, 0))
     End Sub
 
-    ''' <summary>Whether a return this large may be checked: no approval is to be had here.</summary>
+    ''' <summary>Whether a return this large may be checked: cls_Export_Data_To_Bulk's approval.</summary>
     Private Function CheckCScharpDT_Excel_25(ByVal assesseeName As String, ByVal quarterDigit As String, ByVal financialYear As String, ByVal rowCount As Integer) As Boolean
         Return cls_Export_Data_To_Bulk.Fun_Check_V2_Data(assesseeName, quarterDigit, financialYear, rowCount)
     End Function
 #End Region
 
 #Region "Sheets the checks read"
-    ''' <summary>The spreadsheet the purpose-code check reads (piece 48).</summary>
+    ''' <summary>The spreadsheet the purpose-code check reads.</summary>
     Private ReadOnly Property Spreadsheet As Object
         Get
             Return SpreadsheetControl1
         End Get
     End Property
 
-    ''' <summary>The spreadsheet control of the cash-book checks (piece 47).</summary>
+    ''' <summary>The spreadsheet control of the cash-book checks.</summary>
     Private ReadOnly Property objSpreadSheet As SpreadsheetControl
         Get
             Return SpreadsheetControl1
@@ -378,7 +357,7 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The name of a sheet of the annexure workbook (piece 28): the kind's name.</summary>
+    ''' <summary>The name of a sheet of the annexure workbook: the kind's name.</summary>
     Private Function Get_Excel_Sheet_Name(ByVal kind As clsExcel.enumExcelSheetName) As String
         Return kind.ToString()
     End Function
@@ -388,7 +367,7 @@ Partial Public Class Frm_ExcelUtility
         SpreadsheetControl1.Document.Worksheets(sheetName).Range(reference).ColumnWidthInCharacters = Val(width)
     End Sub
 
-    ''' <summary>The spreadsheet as the imprest upload (piece 13) works on it.</summary>
+    ''' <summary>The spreadsheet as the imprest upload works on it.</summary>
     Private ReadOnly Property spd As SpreadsheetView
         Get
             Return New SpreadsheetView(SpreadsheetControl1)
@@ -401,14 +380,14 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The challan sheet of the narration check (piece 14), which it reports from as well.</summary>
+    ''' <summary>The challan sheet of the narration check, which it reports from as well.</summary>
     Private ReadOnly Property ExcelWS2 As Worksheet
         Get
             Return ExcelWS
         End Get
     End Property
 
-    ''' <summary>The deductor sheet of FormatSheet0910 (piece 23), whose cells it reports.</summary>
+    ''' <summary>The deductor sheet of FormatSheet0910, whose cells it reports.</summary>
     Private ReadOnly Property xlErrSheet As Worksheet
         Get
             Return xlSheet
@@ -427,14 +406,14 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>The header sheet of the challan 281 check (piece 22), whose cells it reports.</summary>
+    ''' <summary>The header sheet of the challan 281 check, whose cells it reports.</summary>
     Private ReadOnly Property SourceWorksheet As Worksheet
         Get
             Return WorksheetTDS
         End Get
     End Property
 
-    ''' <summary>The header sheet of ITCommonDataValidation (piece 24), whose cells it reports.</summary>
+    ''' <summary>The header sheet of ITCommonDataValidation, whose cells it reports.</summary>
     Private ReadOnly Property ErrLogDataSheet As Worksheet
         Get
             Return UseWorkSheet
@@ -494,7 +473,7 @@ Partial Public Class Frm_ExcelUtility
     Private cln As Worksheet
     Private _file_version As String = ""
 
-    ''' <summary>The sheet of salary heads InitlizeSalaryTDS reads (piece 27).</summary>
+    ''' <summary>The sheet of salary heads InitlizeSalaryTDS reads.</summary>
     Private Const sheetSalaryHeadName As String = "SalaryHead"
 
     ''' <summary>Hides rows of the sheet InitlizeSalaryTDS reads, by their one-based numbers.</summary>
@@ -504,7 +483,7 @@ Partial Public Class Frm_ExcelUtility
         Next
     End Sub
 
-    ''' <summary>Clears the rows of the 28A sheet below the records read (piece 29).</summary>
+    ''' <summary>Clears the rows of the 28A sheet below the records read.</summary>
     Private Sub DeleteUnUsedRowsDevExpXL()
         Dim first As Integer = FinalBspLine + 2
         Dim last As Integer = CompleteRangeSalType.GetDataRange().BottomRowIndex
@@ -531,7 +510,7 @@ Partial Public Class Frm_ExcelUtility
 #End Region
 
 #Region "Values"
-    ''' <summary>The return's form type, as the repayment checks compare it (piece 45).</summary>
+    ''' <summary>The return's form type, as the repayment checks compare it.</summary>
     Private ReadOnly Property gProcess_Type As String
         Get
             Return formType
@@ -544,13 +523,13 @@ Partial Public Class Frm_ExcelUtility
         End Get
     End Property
 
-    ''' <summary>Whether the workbook is a salary one ("Salary") or not (piece 16); nothing sets it.</summary>
+    ''' <summary>Whether the workbook is a salary one ("Salary") or not; nothing sets it.</summary>
     Private gblExcelType As String = ""
     Private g_process_Type As String = ""
     ''' <summary>The form of the wizard (FORM16, FORMCD, ...); nothing sets it.</summary>
     Private FormWizMode As String = ""
 
-    ''' <summary>The deductor type and form code the tax-audit check compares (piece 19); nothing sets them.</summary>
+    ''' <summary>The deductor type and form code the tax-audit check compares; nothing sets them.</summary>
     Private DeductorType As String = ""
     Private Form_Code As String = ""
     ''' <summary>The certificate numbers the tax-audit check looks rows up in; nothing fills it.</summary>
@@ -558,10 +537,10 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>What an Annexure V field holds when its cell is blank.</summary>
     Private Const NA As String = "NA"
     Private mLastSrno As Double
-    ''' <summary>The month (year) of the values the download tool takes (piece 5); the configuration sets it, which is not here.</summary>
+    ''' <summary>The month (year) of the values the download timer takes, read from the sheet.</summary>
     Private g_val_month As String = ""
 
-    ' The imprest upload (piece 13): its rows, counts and the activation year it compares.
+    ' The imprest upload: its rows, counts and the activation year it compares.
     Private dtImprestTemplate As New DataTable
     Private TotalRow_Import As Integer
     Private itemfctrs As String = ""
@@ -573,7 +552,7 @@ Partial Public Class Frm_ExcelUtility
     ''' <summary>The natures of payment the imprest upload looks up; nothing fills it.</summary>
     Private ReadOnly cmb_Month13 As DataTable = NewTable("NatureName")
 
-    ' The narration check (piece 14): its totals, the tax type (year) and the rows it collects.
+    ' The narration check: its totals, the tax type (year) and the rows it collects.
     Private lblamt As Double
     Private lblcount As Integer
     Private taxtype As String = ""
@@ -582,7 +561,7 @@ Partial Public Class Frm_ExcelUtility
     Private ilr As Double
     Private ReadOnly dtData As DataTable = NewTable(Enumerable.Range(0, 25).Select(Function(i) "Col" & i).ToArray())
 
-    ' The deductor sheet's reference amounts and year (piece 23); nothing sets them.
+    ' The deductor sheet's reference amounts and year (FormatSheet0910); nothing sets them.
     Private BlnRefetherspend As Double
     Private BlnRefpaytodirectors As Double
     Private BlnRefpayotherthanBSD As Double
@@ -590,8 +569,9 @@ Partial Public Class Frm_ExcelUtility
     Private BlnRefpayog As Double
     Private Const Year2000 As String = "2000"
 
-    ' The header checks of pieces 22 and 24: the status codes (by their keys, as piece 24 and the
-    ' tax-audit check compare them), the counts written into rows 32 to 36, and the values kept.
+    ' The challan 281 check and ITCommonDataValidation: the status codes (by their keys, as
+    ' ITCommonDataValidation and the tax-audit check compare them), the counts written into rows 32
+    ' to 36, and the values kept.
     Private ReadOnly Form26IsInserted180 As String = StringDecoder.GetString(29911)
     Private ReadOnly DataBaseEmptyOrNull As String = StringDecoder.GetString(38480)
     Private ReadOnly FY_Notequal_To_F_Y_OF_EnteredPeriod As String = StringDecoder.GetString(38483)
@@ -628,14 +608,14 @@ Partial Public Class Frm_ExcelUtility
     End Function
 
     ''' <summary>The four acknowledgement codes (1 to 4) that rule out row 18's column C, by the keys
-    ''' piece 24 compares; any other index gives none.</summary>
+    ''' ITCommonDataValidation compares; any other index gives none.</summary>
     Private Function Form26ANNFor180_287_3233(ByVal index As Integer) As String
         Dim keys() As Integer = {39970, 39991, 40012, 40033}
         If index < 1 OrElse index > keys.Length Then Return ""
         Return StringDecoder.GetString(keys(index - 1))
     End Function
 
-    ' The 24Q check (piece 26) and the deductee check (piece 37): their counts, totals and tables.
+    ' The 24Q check and the deductee check: their counts, totals and tables.
     Private dt_24 As DataTable
     Private dtDeducteeEx As DataTable
     Private MappingDeducteeColumn As Dictionary(Of String, Integer)
@@ -722,8 +702,7 @@ Partial Public Class Frm_ExcelUtility
     Private Const QuarterlyStatement As String = "Quarterly statement"
     Private Const QuarterlyStatementAdvanceTax As String = "Quarterly statement of advance tax"
     Private Const QuarterlyStatementTDSTCS As String = "Quarterly statement of TDS/TCS"
-    ' Minor heads and reason codes the 24Q check compares; their codes are not to be had here, so
-    ' each stands as its own name.
+    ' Minor heads and reason codes the 24Q check compares, each by its own name.
     Private Const AdvanceTaxPayment As String = "AdvanceTaxPayment"
     Private Const TDSTCSDeposited_Liable_234E_7_8_24Q As String = "TDSTCSDeposited_Liable_234E_7_8_24Q"
     Private Const TDSTCSDeposited_Liable_234E_7_8_26Q As String = "TDSTCSDeposited_Liable_234E_7_8_26Q"
@@ -777,24 +756,23 @@ Partial Public Class Frm_ExcelUtility
         dtImprestTemplate.Prefix = prefix
     End Sub
 
-    ''' <summary>A cell value as text; empty for none.</summary>
+    ''' <summary>A cell value as text, trimmed; empty for none.</summary>
     Private Function CellValueText(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return ""
-        Return value.ToString()
+        Return A.modSecundario.NullToString(value)
     End Function
 
     Private Function NullToBlank(ByVal value As Object) As String
         Return CellValueText(value)
     End Function
 
-    ' The 28A sheet's rows (piece 29): the records read, their count and the sheet's last row.
+    ' The 28A sheet's rows: the records read, their count and the sheet's last row.
     Private OBJArrALLJSONInfo() As JSONInfo28A
     Private FinalBspLine As Integer
     Private FinalRIndex As Integer
 
-    ' The return generation of BtnFetchData_Click (piece 17): its settings, the year and names it
-    ' reads from the sheet, the files it saves, and the windows it opens. Nothing here sets the
-    ' settings: the cut-off flags and the 80C totals stay unset, so it stops at the cut-off check.
+    ' The return generation of BtnFetchData_Click: its settings, the year and names it reads from
+    ' the sheet, the files it saves, and the windows it opens. Nothing sets the cut-off flags and
+    ' the 80C totals, so it stops at the cut-off check.
     Private IniVerified As Boolean
     Private TDSName As String = ""
     Private UserType As String = ""
@@ -806,7 +784,7 @@ Partial Public Class Frm_ExcelUtility
     Private CSIFILESAVENAME As String = ""
     Private Convertedfile As String = ""
     Private fileextension As String = ""
-    ''' <summary>The CSI file of the last download; nothing sets it here.</summary>
+    ''' <summary>The CSI file of the last download; nothing sets it.</summary>
     Private W3_CSI As String = ""
     Private DeclarationNUll As Boolean
     Private Flag_Login As Boolean
@@ -820,7 +798,7 @@ Partial Public Class Frm_ExcelUtility
     Private FrmLogin As Form
     Private ClickGrayfieldRemover As Form
     Private frmCSIPresentTDS As Form
-    ''' <summary>The Excel application and combined text of a generation; nothing opens them here.</summary>
+    ''' <summary>The Excel application and combined text of a generation; nothing opens them.</summary>
     Private ExcelApp As IDisposable
     Private String_Data_Combine As IDisposable
 
@@ -888,7 +866,7 @@ Partial Public Class Frm_ExcelUtility
     Private Const KEYEVENTF_KEYUP As Integer = &H2
     Private Declare Sub keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
 
-    ''' <summary>The year the purpose-code check compares with (piece 48); no window shows it.</summary>
+    ''' <summary>The year the purpose-code check compares with; no window shows it.</summary>
     Private ReadOnly txtYear As New DevExpress.XtraEditors.TextEdit()
 
     ''' <summary>The PAN in a cell's text.</summary>
@@ -915,7 +893,7 @@ Partial Public Class Frm_ExcelUtility
         Return New String(CStr(text).Where(Function(ch) Not Char.IsControl(ch)).ToArray())
     End Function
 
-    ''' <summary>The dealer's folder id; no registration is to be had here, so there is none.</summary>
+    ''' <summary>The dealer's folder id: none, as CommonRegistration is not registered.</summary>
     Private Function GetDealerID() As String
         Return ""
     End Function
@@ -932,7 +910,7 @@ Partial Public Class Frm_ExcelUtility
 #End Region
 
 #Region "Log"
-    ''' <summary>Records a step of the download timer (piece 5) in the log.</summary>
+    ''' <summary>Records a step of the download timer in the log.</summary>
     Private Sub SetValue(ByVal name As String, ByVal key As String, ByVal detail As String)
         LogFile.ShowLog(detail, name, key)
     End Sub
@@ -941,7 +919,7 @@ Partial Public Class Frm_ExcelUtility
         WriteErrorLog(ex, formName, procedure)
     End Sub
 
-    ''' <summary>Steps of the narration check (piece 14) and its status, in the log: the form has no status line.</summary>
+    ''' <summary>Steps of the narration check and its status, in the log: the form has no status line.</summary>
     Private Sub HSSFWorkbook(ByVal sheetName As String, ByVal stepName As String, ByVal title As String)
         LogFile.ShowLog(stepName, title, sheetName)
     End Sub
@@ -967,7 +945,7 @@ Partial Public Class Frm_ExcelUtility
         WriteErrorLog(ex, formName, procedure)
     End Sub
 
-    ''' <summary>Marks the start and end of the header checks (pieces 22, 24) in the log.</summary>
+    ''' <summary>Marks the start and end of the header checks in the log.</summary>
     Private Sub NewPrintingIntegratedEXCEL1(ByVal stepName As String, ByVal sheetName As String, ByVal fileName As String)
         LogFile.ShowLog(stepName, sheetName, fileName)
     End Sub
@@ -976,8 +954,8 @@ Partial Public Class Frm_ExcelUtility
         NewPrintingIntegratedEXCEL1(stepName, sheetName, fileName)
     End Sub
 
-    ''' <summary>The header line of the 24Q and deductee checks (pieces 26, 37): their start, end or
-    ''' failure, in the log.</summary>
+    ''' <summary>The header line of the 24Q and deductee checks: their start, end or failure, in the
+    ''' log.</summary>
     Private Sub ExcelHeaderCommonFill(ByVal message As Object, ByVal source As Object, ByVal detail As String)
         LogFile.ShowLog(message, source, detail)
     End Sub
@@ -991,7 +969,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 
 
-    ''' <summary>Progress of a long step (piece 28), in the log: the form shows no progress bar.</summary>
+    ''' <summary>Progress of a long step, in the log: the form shows no progress bar.</summary>
     Private Sub PB_Update(ByVal message As String)
         LogFile.ShowLog(message, Name, "Progress")
     End Sub

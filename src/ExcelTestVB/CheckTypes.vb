@@ -1,15 +1,16 @@
-' Names the main form's pieces 5-48 (part 10) use that no file defined, written from their callers.
+' Types the main form's checks, uploads and downloads use: the rows they read, their messages, the
+' registration and the shared values they compare.
 Imports DevExpress.Spreadsheet
 
 Namespace ExcelTestVB
 
-''' <summary>One TDS adjustment entry (piece 16, CalculateAdjustedAmount).</summary>
+''' <summary>One TDS adjustment entry (CalculateAdjustedAmount).</summary>
 Public Structure TDSAdjustment
     Public Acknowledgement As String
     Public AdjustedAmount As Double
 End Structure
 
-''' <summary>One row of the salary-head sheet, each field the cell's display text (piece 27, InitlizeSalaryTDS).</summary>
+''' <summary>One row of the salary-head sheet, each field the cell's display text (InitlizeSalaryTDS).</summary>
 Public Structure SalaryTypeTDS
     Public SalaryTypeName As String
     Public GroupType As String
@@ -39,7 +40,7 @@ Public Structure SalaryTypeTDS
     Public Bonus8PercentFlag As String
 End Structure
 
-''' <summary>One row of the Annexure V sheet, each field the cell's display text (piece 28, Split_PAN).</summary>
+''' <summary>One row of the Annexure V sheet, each field the cell's display text (Split_PAN).</summary>
 Public Structure Annexure_V_Type
     Public Annexure_V_Order_No As String
     Public Annexure_V_PAN As String
@@ -106,21 +107,21 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>The company the program works for (piece 38); nothing here loads it, so it stays empty.</summary>
+''' <summary>The company the program works for; nothing loads it, so it stays empty.</summary>
 Public NotInheritable Class DataCollection
     Public NotInheritable Class CompanyInfo
         Public Shared RegistrationType As String = ""
     End Class
 End Class
 
-''' <summary>Messages of the purpose-code check (piece 48), named by their entries.</summary>
+''' <summary>Messages of the purpose-code check, named by their entries.</summary>
 Public Enum E_LanguageEntryName
     MSG_GRID_DATE_LESS_MAY_2015
     MSG_GRID_USE_PURPOSE
     MSG_GRID_DATE_ARRERS_SEP_2016
 End Enum
 
-''' <summary>The message of an entry; its text is not to be had here, so the entry's name stands for it.</summary>
+''' <summary>The message of an entry: the entry's name.</summary>
 Public NotInheritable Class LanguageHelper
     Public Shared Function LangVal(ByVal entry As E_LanguageEntryName) As String
         Return entry.ToString()
@@ -131,7 +132,7 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>Messages and log lines of the version and window look-ups (piece 18).</summary>
+''' <summary>Messages and log lines of the version and window look-ups.</summary>
 Public NotInheritable Class clipoc
     Public Shared Sub ShowMessage(ByVal message As Object, ByVal title As Object, ByVal procedure As String)
         LogFile.ShowLog(message, title, procedure)
@@ -143,7 +144,7 @@ Public NotInheritable Class clipoc
     End Sub
 End Class
 
-''' <summary>The quarter of the cash-book checks (piece 47), compared as a year; nothing sets it.</summary>
+''' <summary>The quarter of the cash-book checks, compared as a year; nothing sets it.</summary>
 Public NotInheritable Class cls_Excel
     Public Shared crctQtr As String = "0"
 End Class
@@ -151,7 +152,7 @@ End Class
 End Namespace
 
 Namespace ExcelTestVB
-''' <summary>The sheets of the annexure workbook, by kind (piece 28).</summary>
+''' <summary>The sheets of the annexure workbook, by kind.</summary>
 Partial Public NotInheritable Class clsExcel
     Public Enum enumExcelSheetName
         AnnexureV
@@ -161,8 +162,8 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>The dealer's registration (piece 5). No registration is to be had here: it is not
-''' registered and knows no e-mail, id or folder.</summary>
+''' <summary>The dealer's registration: the program is not registered and knows no e-mail, id or
+''' folder.</summary>
 Public NotInheritable Class CommonRegistration
     Public Shared RegisteredEmail As String = ""
 
@@ -212,8 +213,8 @@ End Class
 
 End Namespace
 
-''' <summary>The location screen the download timer (piece 5) reads its centre from, and whose input button
-''' ES2013 (A/Module1) turns off; no window of it is made here.</summary>
+''' <summary>The location screen the download timer reads its centre from, and whose input button
+''' ES2013 (A/Module1) turns off; the program makes no window of it.</summary>
 Partial Public NotInheritable Class Form1
     Public Shared ReadOnly cmbCenter As New ComboBox With {.Name = "cmbCenter"}
     Public Shared ReadOnly InputData As New Button With {.Name = "InputData"}
@@ -221,7 +222,7 @@ End Class
 
 Namespace ExcelTestVB
 
-''' <summary>The spreadsheet as the imprest upload (piece 13) works on it: the workbook, and the
+''' <summary>The spreadsheet as the imprest upload works on it: the workbook, and the
 ''' sheet it shows, which the upload sets.</summary>
 Public NotInheritable Class SpreadsheetView
     Private ReadOnly control As DevExpress.XtraSpreadsheet.SpreadsheetControl
@@ -250,7 +251,7 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>One row of the 28A sheet, each field the cell's display text or a total of them (piece 29, Prepare_28AJSONInfo).</summary>
+''' <summary>One row of the 28A sheet, each field the cell's display text or a total of them (Prepare_28AJSONInfo).</summary>
 Public Structure JSONInfo28A
     Public PStatus As String
     Public PYear As String
@@ -352,8 +353,8 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>The e-payment code and counts the challan 281 check (piece 22) writes into its header
-''' sheet; nothing here sets them.</summary>
+''' <summary>The e-payment code and counts the challan 281 check writes into its header sheet;
+''' nothing sets them.</summary>
 Public NotInheritable Class PublicClass180
     Public Shared EPaymentCode180 As String = ""
     Public Shared Form26_IACD_2009_2014 As Double
@@ -364,8 +365,8 @@ End Namespace
 
 Namespace ExcelTestVB
 
-''' <summary>Whether a return too large to check at once may be checked (pieces 26, 37): the
-''' approval comes from a service that is not to be had here, so it is not given.</summary>
+''' <summary>Whether a return too large to check at once may be checked by the 24Q and deductee
+''' checks: the approval is not given.</summary>
 Public NotInheritable Class cls_Export_Data_To_Bulk
     Public Shared Function Fun_Check_V2_Data(ByVal assesseeName As String, ByVal quarterDigit As String, ByVal financialYear As String, ByVal rowCount As Integer) As Boolean
         Return False
