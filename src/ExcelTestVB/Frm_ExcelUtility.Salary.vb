@@ -1,15 +1,15 @@
 Imports DevExpress.Spreadsheet
 
-' The form-level names the salary (24Q) checks use: pieces 30 to 35 (verifySalaryNew_2018_old,
+' The form's state and helpers for the salary (24Q) checks (verifySalaryNew_2018_old,
 ' verifySection194P_Details, verifySalaryNew, verifySalary and their column helpers).
-' The four checks are one routine written four times under different names; where a name here
-' hands on to another, it is because a sibling check does the same step at the same place.
+' The four checks do the same steps, each calling them by its own name; those names hand on to
+' one helper per step.
 
 Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-#Region "The checks under the names the verify job calls them by"
+#Region "The checks as the verification calls them"
     ''' <summary>The salary check for 2018 on, as VerifyData_Brasatia_ETDS calls it: verifySalaryNew_2018_old.</summary>
     Public Sub verifySalaryNew_2018()
         verifySalaryNew_2018_old()
@@ -56,7 +56,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 #End Region
 
-#Region "PAN checks: the sibling checks test the same columns with these names; all are IsPanNo"
+#Region "PAN checks: each check's call of IsPanNo"
     Private Function CheckName(ByVal text As String) As Boolean
         Return IsPanNo(text)
     End Function
@@ -108,7 +108,7 @@ Partial Public Class Frm_ExcelUtility
 #Region "Progress and log of a check"
     ''' <summary>
     ''' Shows that a check is running (the wait cursor) and writes its progress text, when there is
-    ''' one, to the log. The sibling checks call it ExcelColumn.ErrorListing, AppendLogStr and FocusOnTop.
+    ''' one, to the log. The other checks call it as ExcelColumn.ErrorListing, AppendLogStr and FocusOnTop.
     ''' </summary>
     Friend Shared Sub updateStatus(ByVal text As String)
         Cursor.Current = Cursors.WaitCursor
@@ -171,7 +171,7 @@ Partial Public Class Frm_ExcelUtility
     Private Const NOTREQ As String = "NOTREQ"
 #End Region
 
-#Region "Sheets of the loaded workbook, as the salary checks name them"
+#Region "Sheets of the loaded workbook the salary checks read"
     Private ReadOnly Property workbook_vb As IWorkbook
         Get
             Return SpreadsheetControl1.Document

@@ -53,7 +53,7 @@ Partial Public Module ModGlobal
         ExcelTestVB.LogFile.ShowLog(ex, formName, procedure)
     End Sub
 
-    ''' <summary>Shows a step of a long job: the wait cursor while it runs, and the step in the log.</summary>
+    ''' <summary>The wait cursor while a long task runs; UpdateStatus logs its steps and HideProgress ends it.</summary>
     Public Sub ShowProgress()
         Cursor.Current = Cursors.WaitCursor
     End Sub

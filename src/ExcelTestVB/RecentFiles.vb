@@ -10,9 +10,9 @@ Public Module RecentFiles
     ''' <summary>The product type whose recent files are listed with their details.</summary>
     Public ProType As String = "1"
 
+    ''' <summary>A database value as trimmed text: A.modSecundario.NullToString.</summary>
     Public Function FormatValue(ByVal value As Object) As String
-        If value Is Nothing OrElse IsDBNull(value) Then Return ""
-        Return CStr(value).Trim()
+        Return A.modSecundario.NullToString(value)
     End Function
 End Module
 
@@ -22,7 +22,7 @@ Public NotInheritable Class RegCheck
     End Function
 End Class
 
-''' <summary>The local database (the connection string is the setting LocalDatabase).</summary>
+''' <summary>The local database (the connection string is the setting LedgerConnectionString).</summary>
 Public NotInheritable Class db
 
     Public Shared ReadOnly Property ConnectionString As String

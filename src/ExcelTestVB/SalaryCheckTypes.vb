@@ -1,7 +1,7 @@
 Imports DevExpress.Spreadsheet
 Imports ExcelTestVB
 
-' The names the salary (24Q) checks (Frm_ExcelUtility pieces 31 to 35) use only qualified (X.Member).
+' The state and helpers the salary (24Q) checks reach through their classes (ExcelColumn, Util, ...).
 ' Each check keeps its own handle on the salary sheet; they are one sheet, the one the running check
 ' set, so that the column helpers (CalculateTotal, CalculateSubstractNew) read the row being checked.
 
@@ -84,7 +84,7 @@ Public NotInheritable Class Util
     End Sub
 End Class
 
-''' <summary>The sheets and year the column helpers of piece 35 read.</summary>
+''' <summary>The sheets and year the column helpers (CalculateTotal, CalculateTotal194P, CalculateSubstractNew, isDateRange) read.</summary>
 Public NotInheritable Class book_datatable
     ''' <summary>The salary sheet being checked: ExcelColumn.Worksheet1.</summary>
     Public Shared ReadOnly Property sheet_datatable As Worksheet
@@ -99,7 +99,7 @@ Public NotInheritable Class book_datatable
     ''' <summary>The sheet isDateRange reads; nothing sets it, and nothing calls isDateRange.</summary>
     Public Shared sheet_360 As Worksheet
 
-    ''' <summary>The return's year, as the verify job read it (ModGlobal.financialYear).</summary>
+    ''' <summary>The return's year, as the verification read it (ModGlobal.financialYear).</summary>
     Public Shared ReadOnly Property Version As String
         Get
             Return ModGlobal.financialYear
