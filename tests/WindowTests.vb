@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>The main window's smaller jobs: filter, the error list, About.</summary>
+''' <summary>The main window's filter, error list and About.</summary>
 Public Class WindowTests
 
     Private Shared Sub Raise(control As Control, handler As String)

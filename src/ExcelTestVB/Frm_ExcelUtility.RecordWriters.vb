@@ -455,8 +455,7 @@ Partial Public Class Frm_ExcelUtility
 
     ''' <summary>The text with only its letters, digits and spaces.</summary>
     Private Function RemoveSpecialChars(ByVal text As Object) As String
-        Dim value As String = If(text Is Nothing OrElse IsDBNull(text), "", CStr(text))
-        Return New String(value.Where(Function(ch) Char.IsLetterOrDigit(ch) OrElse ch = " "c).ToArray())
+        Return Global.Utility.GeneralFunc.CleanName(Global.Modules.TextHelper.ToText(text))
     End Function
 
     ' The fields of the annexure record and of the 26Q deductee record.

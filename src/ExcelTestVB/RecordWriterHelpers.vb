@@ -460,7 +460,7 @@ Partial Public NotInheritable Class oDataGrid
     End Property
 
     Public Shared Function PadText(ByVal text As String, ByVal length As Integer) As String
-        Return If(text, "").PadLeft(length, "0"c)
+        Return Global.Core.ModMain.PadZero(text, length)
     End Function
 
     Public Shared Function ReplaceText(ByVal text As Object, ByVal find As String, ByVal replacement As String) As String
