@@ -122,6 +122,17 @@ Partial Module CommonFunctions
             End If
             Return resultSet
         Catch ex As Exception
+            If ConnectionSettings.DatabaseType = "MYSQL" Then
+                If MySqlConn IsNot Nothing AndAlso MySqlConn.State = ConnectionState.Open Then
+                    MySqlConn.Close()
+                End If
+                MySqlConn = Nothing
+            Else
+                If OleConn IsNot Nothing AndAlso OleConn.State = ConnectionState.Open Then
+                    OleConn.Close()
+                End If
+                OleConn = Nothing
+            End If
             UiMessageHandler.ShowError(ex, ErrorTitle, QueryErrorSource)
         End Try
         Return Nothing
@@ -240,6 +251,9 @@ Partial Module CommonFunctions
             importConnection = Nothing
             Return True
         Catch ex As Exception
+            If loadCommand.Connection IsNot Nothing AndAlso loadCommand.Connection.State = ConnectionState.Open Then
+                loadCommand.Connection.Close()
+            End If
             UiMessageHandler.ShowError(ex, ErrorTitle, ImportErrorSource)
             Return False
         End Try
@@ -258,8 +272,16 @@ Partial Module CommonFunctions
             ' The restriction array is catalog, schema, table name and table type. Filtering on
             ' "TABLE" returns only table entries, not system tables or views.
             tablesSet.Tables.Add(OleConn.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"}))
+            If OleConn.State = ConnectionState.Open Then
+                OleConn.Close()
+            End If
+            OleConn = Nothing
             Return tablesSet
         Catch ex As Exception
+            If OleConn IsNot Nothing AndAlso OleConn.State = ConnectionState.Open Then
+                OleConn.Close()
+            End If
+            OleConn = Nothing
         End Try
         Return Nothing
     End Function
