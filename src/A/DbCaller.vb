@@ -155,6 +155,14 @@ Partial Module DbCaller
             End If
             Return blnResult
         Catch ex As Exception
+            If mySqlConn IsNot Nothing AndAlso mySqlConn.State = ConnectionState.Open Then
+                mySqlConn.Close()
+            End If
+            mySqlConn = Nothing
+            If cn IsNot Nothing AndAlso cn.State = ConnectionState.Open Then
+                cn.Close()
+            End If
+            cn = Nothing
             ' After logging, the function falls through and returns False, the same result as a
             ' query that changed no rows.
             cLog.WriteLog(ex, cStrings.GetString(75693), cStrings.GetString(75708))
@@ -190,6 +198,7 @@ Partial Module DbCaller
                 accessConnection.Close()
             End If
             cInsertNewRowinCatalog = False
+            cLog.WriteLog(ex, cStrings.GetString(76692), "cInsertNewRowinCatalog")
         End Try
 
     End Function
