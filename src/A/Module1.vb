@@ -165,6 +165,9 @@ Async Sub Exc2()
             Case 3
 
                 sXRet = "0" & FormNo
+            Case Else
+
+                sXRet = FormNo
 
         End Select
         Return sXRet
