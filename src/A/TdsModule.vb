@@ -109,16 +109,16 @@ Partial Module TdsModule
     Public Function CheckDataFolder(ByVal folderPath As String, ByVal attempt As Integer) As Boolean
         If PathExists(folderPath) = True Then
             If AppCommon.DriveExists(Left(folderPath, 3)) = True Then
-                Dim result = VerifyLocationFile(Left(folderPath, 2), folderPath)
+                CheckDataFolder = VerifyLocationFile(Left(folderPath, 2), folderPath)
             Else
-                Dim result = WriteLocationFile(Left(folderPath, 2), folderPath)
+                CheckDataFolder = WriteLocationFile(Left(folderPath, 2), folderPath)
             End If
         Else
             If CStr(MsgBox(TextStore.GetText(94508), MsgBoxStyle.Information + MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 If attempt = 1 Then
-                    Dim retried As Boolean = CheckDataFolder(Left(AppCommon.GetApplicationPath(), 3) & TextStore.GetText(34076), 2)
+                    CheckDataFolder = CheckDataFolder(Left(AppCommon.GetApplicationPath(), 3) & TextStore.GetText(34076), 2)
                 Else
-                    Dim browsed = BrowseDataFolder()
+                    CheckDataFolder = BrowseDataFolder()
                 End If
             End If
         End If
@@ -148,13 +148,13 @@ Partial Module TdsModule
         AppCommon.WriteLog(TextStore.GetText(94711), TextStore.GetText(94814) & drivePath & TextStore.GetText(94799) & folderPath, TextStore.GetText(33864))
         If storedValue = folderPath Then
             isWritten = True
-            Return False
+            Return True
         End If
         Dim cleanupSystem As New Scripting.FileSystemObject()
         File.Delete(locationFile)
         isWritten = WriteLocationFile(drivePath, folderPath)
         AppCommon.WriteLog(TextStore.GetText(94711), TextStore.GetText(94889) & CStr(isWritten), TextStore.GetText(33864))
-        Return False
+        Return isWritten
 ErrHnd:
         Return False
     End Function
@@ -201,6 +201,7 @@ ErrHnd:
         Catch ex As Exception
             isConnected = False
         End Try
+        pinger.Dispose()
         If Not isConnected Then
             Try
                 Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
@@ -234,8 +235,10 @@ ErrHnd:
                     End If
                     Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
                     client.DownloadFile(TextStore.GetText(28941), Application.StartupPath & TextStore.GetText(28904))
+                    client.Dispose()
                     client = Nothing
                 Catch ex As Exception
+                    client.Dispose()
                     AppCommon.WriteLog(TextStore.GetText(29030) & ex.Message, TextStore.GetText(29083), TextStore.GetText(29126))
                 End Try
                 GC.Collect()
