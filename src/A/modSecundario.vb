@@ -117,7 +117,7 @@ Module modSecundario
             If dateText.Trim.Length() > 0 Then
                 ' Expects day/month/year text such as "05/03/2021", which becomes "05032021" once
                 ' the slashes are gone.
-                Dim digits = dateText.Replace(Chr(47), "").Replace(Chr(57), "")
+                Dim digits = dateText.Replace(Chr(47), "")
 
                 ' Anything other than eight characters after removal returns 0.
                 If digits.Trim.Length = 8 Then
