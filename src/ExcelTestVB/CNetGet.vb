@@ -126,7 +126,7 @@ Public Class CNetGet
 					'       grab portion of string between iPos and the delimiter
 					sData = StripNonText(Mid(msHTML, iPos, iOffset - 1))
 					
-					If Len(sData) Then
+					If Len(sData) > 0 AndAlso Not colItems.Contains(sData) Then
 						
 						'           add to collection
 						colItems.Add(sData, sData, , )
@@ -147,6 +147,8 @@ Public Class CNetGet
 			Cursor.Current = Cursors.Default
 			
 		Catch ex As Exception
+			
+			Cursor.Current = Cursors.Default
 			
 		End Try
 		
@@ -174,6 +176,7 @@ Public Class CNetGet
 				'Setup our file for writing
 				iFile = FreeFile()
 				
+				System.IO.File.Delete(CStr(vFileName))
 				FileOpen(iFile, vFileName, OpenMode.Binary)
 				
 				bWriteFile = True
@@ -243,6 +246,10 @@ Public Class CNetGet
 				
 				CheckError()
 				
+				If bWriteFile Then
+					FileClose(iFile)
+				End If
+				
 			End If
 			
 			SetStatus(DONE)
@@ -252,6 +259,9 @@ Public Class CNetGet
 		Catch ex As Exception
 			
 			msLastError = ex.Message.ToString
+			If bWriteFile Then
+				FileClose(iFile)
+			End If
 			Cursor.Current = Cursors.Default
 			
 		End Try
@@ -262,7 +272,9 @@ Public Class CNetGet
 		
 		Try
 			
-			moStatusWindow = vInStatusMsg
+			If Not moStatusWindow Is Nothing Then
+				moStatusWindow.Text = vInStatusMsg
+			End If
 			' Lets the form repaint during the blocking read loop; other pending UI events also
 			' run here.
 			System.Windows.Forms.Application.DoEvents()
