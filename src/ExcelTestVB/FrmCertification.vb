@@ -161,7 +161,7 @@ Public Class FrmCertification
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show("Load Error: " & ex.Message)
         End Try
 
     End Sub
@@ -248,6 +248,7 @@ Public Class FrmCertification
             ' With an empty list no grid is built and no file is written.
             If Me.lvCertificate.Items.Count = 0 Then
                 result = MessageBox.Show("No Data Found for Export to ReoGrid Excel!!!", "Spectrum-Express")
+                objSFD.Dispose()
                 Exit Sub
             End If
             Dim grid As ReoGridControl = New ReoGridControl()
@@ -296,6 +297,8 @@ Public Class FrmCertification
                 MessageBox.Show("File Saved Successfully.")
                 Dim p As Process = Process.Start(objSFD.FileName)
             End If
+            grid.Dispose()
+            objSFD.Dispose()
         Catch ex As Exception
             MessageBox.Show("Export Error: " & ex.Message)
         End Try
