@@ -203,7 +203,7 @@ Public Class FrmReceiptno
                     Else
                         OptYes.Checked = True
                         txtReceipt.Text = ReceiptValue
-                        Ws.Cells(49, 2).Value = txtReceipt.Text
+                        Ws.Cells(48, 1).Value = txtReceipt.Text
                     End If
 
                 Else
