@@ -102,7 +102,7 @@ Public Class Frm_CertifiacteErrorList
             If OnlineFVU.txt2 = "Certify" Then
                 ' The value is passed as a Long, so that column must hold a whole number in
                 ' Certify mode.
-                Dim ft As String = FillTDSRegularExcel.FromDateToDateTimeWEB(CLng(dtRow(3)))
+                Dim ft As String = FillTDSRegularExcel.FromDateToDateTimeWEB(CLng(dtRow(5)))
                 itm.SubItems.Add(CStr(Convert.ToDateTime(ft).Date))
             Else
                 itm.SubItems.Add(CStr(Convert.ToDateTime(dtRow(5)).Date))
