@@ -206,9 +206,9 @@ Partial Public Class Frm_ExcelUtility
             objParamSheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31581)).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(12934)
             objParamSheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31615)).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31458)
 
-            ' This bound gets no added margin, so the appended row number equals the zero-based
-            ' index of the last data row.
-            Dim irow_count As Integer = osheet.GetDataRange().BottomRowIndex
+            ' This bound gets no added margin. Adding 1 turns the zero-based last index into that
+            ' row's 1-based number.
+            Dim irow_count As Integer = osheet.GetDataRange().BottomRowIndex + 1
             osheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31541) & irow_count).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(12934)
             osheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31523) & irow_count).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(12934)
             osheet.Range(A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31681) & irow_count).NumberFormat = A.c88fc8b7d91ae6f818dc335eb2a2ee419.cc2f9822cc98629b1d2c5182694b8cd4f(31458)
