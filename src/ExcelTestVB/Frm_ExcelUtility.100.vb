@@ -51,6 +51,7 @@ Partial Public Class Frm_ExcelUtility
             ExcelWorkSheet_TDSRef = ExcelBook.Worksheets(C_Misc_TDSRef)
 
             ExcelBook.BeginUpdate()
+            Try
 
 
             ' The zero-based cell (15, 1) of the reference sheet is trimmed and lower-cased before
@@ -109,7 +110,9 @@ Partial Public Class Frm_ExcelUtility
                 End If
 
             Next
-            ExcelBook.EndUpdate()
+            Finally
+                ExcelBook.EndUpdate()
+            End Try
 
             ' Rows are marked unchanged only when at least one was added.
             If dblTDSCount > 0 Then
