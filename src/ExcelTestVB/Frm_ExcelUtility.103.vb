@@ -31,6 +31,7 @@ Partial Public Class Frm_ExcelUtility
     Private Sub FillExcelData_Multi()
         Call clearActiveLog()
         Dim c As Integer = 0
+        Dim blnUpdating As Boolean = False
         Try
             d_RowCount = 0
             ExApp = SpreadsheetControl1.Document
@@ -38,6 +39,7 @@ Partial Public Class Frm_ExcelUtility
             wSheet.GetDataRange()
 
             ExApp.BeginUpdate()
+            blnUpdating = True
 
             ' The scan bound is the data range's last row plus 100, so a bottom row index of 50
             ' allows rows 2 through 150; in practice the blank-row check ends the loop first.
@@ -66,22 +68,22 @@ Partial Public Class Frm_ExcelUtility
                         Row1(c_ID) = d_RowCount
                         Row1(c_RowID) = wSheet.Cells(c, 0).DisplayText
                         Row1(c_ActivityID) = d_RowCount
-                        ' Val keeps only the leading numeric part of the text, so "12abc" gives
-                        ' 12, and blank or non-numeric text gives 0.
-                        Row1(c_Customer_Name) = Val(wSheet.Cells(c, 1).DisplayText)
+                        ' Text fields are stored as shown. For the numeric fields Val keeps only
+                        ' the leading numeric part, so "12abc" gives 12, and blank text gives 0.
+                        Row1(c_Customer_Name) = wSheet.Cells(c, 1).DisplayText
                         Row1(c_PAN_No) = wSheet.Cells(c, 2).DisplayText.ToUpper()
                         Row1(c_Is_Compnay) = wSheet.Cells(c, 3).DisplayText
                         Row1(c_Date_Of_Birth) = wSheet.Cells(c, 4).DisplayText
-                        Row1(c_Father_Name) = Val(wSheet.Cells(c, 5).DisplayText)
+                        Row1(c_Father_Name) = wSheet.Cells(c, 5).DisplayText
                         Row1(c_Section_Code) = Val(wSheet.Cells(c, 6).DisplayText)
                         Row1(c_Nature_Of_Payment) = wSheet.Cells(c, 7).DisplayText
                         Row1(c_Mobile_No) = wSheet.Cells(c, 8).DisplayText
-                        Row1(c_Email_ID) = Val(wSheet.Cells(c, 9).DisplayText)
+                        Row1(c_Email_ID) = wSheet.Cells(c, 9).DisplayText
                         Row1(c_TDS_Amount) = wSheet.Cells(c, 10).DisplayText.ToString()
                         Row1(c_Total_Amount_Credited) = Val(wSheet.Cells(c, 11).DisplayText)
                         Row1(c_Total_TDS_Deposited) = Val(wSheet.Cells(c, 12).DisplayText)
                         Row1(c_Amount_Credited) = Val(wSheet.Cells(c, 13).DisplayText)
-                        Row1(c_Date_Of_Credit) = Val(wSheet.Cells(c, 14).DisplayText)
+                        Row1(c_Date_Of_Credit) = wSheet.Cells(c, 14).DisplayText
                         Row1(c_Add1) = wSheet.Cells(c, 15).DisplayText
                         Row1(c_Add_State) = Val(wSheet.Cells(c, 16).DisplayText)
                         Row1(c_Add2) = wSheet.Cells(c, 17).DisplayText
@@ -141,6 +143,8 @@ Partial Public Class Frm_ExcelUtility
             If d_RowCount > 0 Then dt_FillExcelData.AcceptChanges()
 
             ExApp.EndUpdate()
+            blnUpdating = False
+            mEvent1.Dispose()
 
             Call ExportLogShow()
 
@@ -153,6 +157,7 @@ Partial Public Class Frm_ExcelUtility
                 MsgBox("Check your ActiveLog Panel For Error Information", vbInformation, "Error-Information")
             End If
         Catch ex As Exception
+            If blnUpdating Then ExApp.EndUpdate()
             Call ExportLogShow()
             Call ChangeActivityStatus(ex, Me.Name, "")
             MsgBox(ex.Message.ToString())
