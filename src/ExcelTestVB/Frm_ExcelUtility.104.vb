@@ -18,6 +18,8 @@ Partial Public Class Frm_ExcelUtility
         Dim lastRowForLiabilities As Integer
         Dim sFinal As New System.Text.StringBuilder()
         Dim x As Integer = 0
+        Dim batchStarted As Boolean = False
+        Dim eventWaitHandle As Threading.ManualResetEvent = Nothing
         Try
             cf477e76849da5c04b322ed6f6794e2cf = 0
 
@@ -33,8 +35,9 @@ Partial Public Class Frm_ExcelUtility
             ApplyLiabilityFormat()
 
             CType(DocBLC, DevExpress.Utils.IBatchUpdateable).BeginUpdate()
+            batchStarted = True
             Dim ev(0) As IntPtr
-            Dim eventWaitHandle = New Threading.ManualResetEvent(False)
+            eventWaitHandle = New Threading.ManualResetEvent(False)
             ev(0) = eventWaitHandle.SafeWaitHandle.DangerousGetHandle()
 
             cce1b84289db57db281ceea738c3c22ac = 0
@@ -109,7 +112,7 @@ Partial Public Class Frm_ExcelUtility
                 ' Runs only when both amount and days are zero and column 17 is not blank. The
                 ' value stored is column 0 of the matching deductor row.
                 If Val(row("InterestAmount")) = 0 And Val(row("NumberOfDays")) = 0 And WsBLC.Cells(x, 17).DisplayText <> "" Then
-                    row("NumberOfDays") = GetPANByTDSAmount(Val(row("propertyType")))
+                    row("PAN") = GetPANByTDSAmount(Val(row("TDSAmountDeposited")))
                 End If
 
                 dtLiabilities.Rows.Add(row)
@@ -123,6 +126,7 @@ Partial Public Class Frm_ExcelUtility
             End If
 
             CType(DocBLC, DevExpress.Utils.IBatchUpdateable).EndUpdate()
+            batchStarted = False
 
             RefreshStatus()
 
@@ -133,9 +137,12 @@ Partial Public Class Frm_ExcelUtility
             End If
 
         Catch Excep As Exception
+            If batchStarted Then CType(DocBLC, DevExpress.Utils.IBatchUpdateable).EndUpdate()
             RefreshStatus()
             ClsMain.LogBLC(Excep, Me.Name, "CheckStuff()")
             MsgBox(Excep.Message.ToString)
+        Finally
+            If eventWaitHandle IsNot Nothing Then eventWaitHandle.Dispose()
         End Try
     End Sub
     ''' <summary>
