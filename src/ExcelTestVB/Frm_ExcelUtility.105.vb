@@ -25,6 +25,7 @@ Partial Public Class Frm_ExcelUtility
         NewConnection()
         Dim Sb As New System.Text.StringBuilder
         Dim irow As Integer = 0
+        Dim updateStarted As Boolean = False
 
         Try
 
@@ -37,6 +38,7 @@ Partial Public Class Frm_ExcelUtility
             ' normally ends the loop first.
             Dim lastdatarow As Integer = (WorkSheet.GetDataRange.BottomRowIndex) + 100
             Ssheet.BeginUpdate()
+            updateStarted = True
 
             Dim JobDone As New System.Threading.ManualResetEvent(False)
             Dim ManualEvents() As IntPtr = {JobDone.SafeWaitHandle.DangerousGetHandle}
@@ -87,7 +89,7 @@ Partial Public Class Frm_ExcelUtility
                 ' A level is derived only when both the GIS code and the level read as 0 and the
                 ' designation cell has text. A level typed in the sheet is never replaced.
                 If Val(CurrRow("DealerCode_GIS")) = 0 And Val(CurrRow("Employee_LevelId")) = 0 And DirectCast(WorkSheet.Cells(irow, 17), DevExpress.Spreadsheet.Cell).DisplayText <> "" Then
-                    CurrRow("Employee_LevelId") = GetEmployeeLevelId(Val(CurrRow("Designation")))
+                    CurrRow("Employee_LevelId") = GetEmployeeLevelId(CurrRow("Designation").ToString())
                 End If
 
                 CurrRow("Status") = DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText
@@ -141,9 +143,11 @@ Partial Public Class Frm_ExcelUtility
             Call MyErrorHandler("", "", "Results")
 
 
+            updateStarted = False
             Ssheet.EndUpdate()
         Catch ex As Exception
             ' Rows added before a failure stay in the table without AcceptChanges being called.
+            If updateStarted Then Ssheet.EndUpdate()
             CloseConnection()
             Call MyErrorHandler(ex, Me.Name, "Results")
             Dim result6 As MsgBoxResult = MsgBox(ex.Message.ToString())

@@ -588,7 +588,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
 
     ''' <summary>The level of a designation: 0, as no levels are kept.</summary>
-    Private Function GetEmployeeLevelId(ByVal designation As Double) As Double
+    Private Function GetEmployeeLevelId(ByVal designation As String) As Double
         Return 0
     End Function
 
