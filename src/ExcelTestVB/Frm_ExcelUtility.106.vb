@@ -82,6 +82,7 @@ Partial Public Class Frm_ExcelUtility
 
                 ' An empty year stops the run before any deductor, challan or deductee check.
                 If ModGlobal.financialYear = "" Then
+                    ModGlobal.HideProgress()
                     Dim result As MsgBoxResult = MsgBox(StringTable.Lookup(68558), MsgBoxStyle.OkOnly)
                     Exit Sub
                 End If
@@ -133,6 +134,7 @@ Partial Public Class Frm_ExcelUtility
                 ModGlobal.financialYear = VB.Left(ModGlobal.wsMain.Cells(29, 1).DisplayText.ToString(), 4)
 
                 If ModGlobal.financialYear = "" Then
+                    ModGlobal.HideProgress()
                     MsgBox(StringTable.Lookup(68558), MsgBoxStyle.OkOnly)
                     Exit Sub
                 End If
@@ -158,6 +160,7 @@ Partial Public Class Frm_ExcelUtility
                 ModGlobal.financialYear = VB.Left(ModGlobal.wsMain.Cells(28, 1).DisplayText.ToString(), 4)
 
                 If ModGlobal.financialYear = "" Then
+                    ModGlobal.HideProgress()
                     Dim result As MsgBoxResult = MsgBox(StringTable.Lookup(68558), MsgBoxStyle.OkOnly)
                     Exit Sub
                 End If
@@ -183,6 +186,7 @@ Partial Public Class Frm_ExcelUtility
                 ModGlobal.financialYear = VB.Left(ModGlobal.wsMain.Cells(28, 1).DisplayText.ToString(), 4)
 
                 If ModGlobal.financialYear = "" Then
+                    ModGlobal.HideProgress()
                     Dim result As MsgBoxResult = MsgBox(StringTable.Lookup(68558), MsgBoxStyle.OkOnly)
                     Exit Sub
                 End If
@@ -223,7 +227,7 @@ Partial Public Class Frm_ExcelUtility
 
         totalTaxDeducted = 0
         totalAmountPaid = 0
-        totalTaxDeducted = 0
+        counter = 0
 
         ' BottomRowIndex is zero-based but goes into an A1 address as a row number. For example,
         ' index 40 (A1 row 41) gives row 37, four rows above the last used row.
