@@ -38,7 +38,9 @@ Partial Public Class Frm_ExcelUtility
 #Region "upparcase text box"
     Private Sub txtPan_TextChanged(sender As System.Object, e As System.EventArgs)
         ' The whole value is upper-cased on each change, so pasted text is converted too.
+        Dim caretPos As Integer = txtPan.SelectionStart
         txtPan.Text = txtPan.Text.ToUpper
+        txtPan.SelectionStart = caretPos
     End Sub
 #End Region
 #Region "About Form show"
