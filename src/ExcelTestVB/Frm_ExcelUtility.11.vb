@@ -90,7 +90,7 @@ Partial Public Class Frm_ExcelUtility
 
             ElseIf Columnvalue = cPAN Then
                 sort_position = "R6"
-                DeducteeWorksheet.AutoFilter.Columns(18).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
+                DeducteeWorksheet.AutoFilter.Columns(16).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
 
@@ -116,7 +116,7 @@ Partial Public Class Frm_ExcelUtility
 
             ElseIf Columnvalue = cPAN Then
                 sort_position = "R6"
-                DeducteeWorksheet.AutoFilter.Columns(18).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
+                DeducteeWorksheet.AutoFilter.Columns(16).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
         Else
@@ -141,7 +141,7 @@ Partial Public Class Frm_ExcelUtility
 
             ElseIf Columnvalue = cPAN Then
                 sort_position = "T6"
-                DeducteeWorksheet.AutoFilter.Columns(19).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
+                DeducteeWorksheet.AutoFilter.Columns(17).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
         End If

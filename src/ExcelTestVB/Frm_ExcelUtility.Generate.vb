@@ -53,7 +53,7 @@ Partial Public Class Frm_ExcelUtility
     Private Const colDeducteeChallanSrNo As Integer = 4
     Private Const colDeducteeCode As Integer = 5
     Private Const colDeducteeName As Integer = 6
-    Private Const colDeducteePan As Integer = 21
+    Private Const colDeducteePan As Integer = 19
 
     ''' <summary>
     ''' Reads the challan rows (until one with no serial number) into the challan table, under every name
