@@ -160,9 +160,9 @@ Partial Public Class Frm_ExcelUtility
     Public Sub CheckAmount(ByVal r As Double, ByVal c As Double)
         Call ifValueIsZero(r, c)
 
-        ' DisplayText is read without cleaning, so Val stops at the first character it cannot
-        ' read: "1,200" gives 1 and "-250.5" gives -250.5, which is marked red.
-        CStrAmount = ExcelActiveSheet.Cells(r, c).DisplayText
+        ' DisplayText is cleaned before Val reads it, so formatting characters do not cut the
+        ' number short; "-250.5" gives -250.5, which is marked red.
+        CStrAmount = CleanNumberString(ExcelActiveSheet.Cells(r, c).DisplayText)
         If Len(CStrAmount) > 0 Then
             CStrAmount = Val(CStrAmount)
             If Not IsNumeric(CStrAmount) Then
