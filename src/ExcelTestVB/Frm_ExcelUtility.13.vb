@@ -28,20 +28,20 @@ Partial Public Class Frm_ExcelUtility
             ' upload.
             CreatedDataTable("dtImprestTemplate", "dtImprestTemplate", "dtImprestTemplate")
             ' First pass counts rows from index 3 (sheet row 4) until columns 0, 2 and 3 are all
-            ' blank. The blank row that stops it is counted too: data in indices 3 to 5 and a
-            ' blank index 6 give last_row = 4.
+            ' blank. The blank row that stops it is not counted: data in indices 3 to 5 and a
+            ' blank index 6 give last_row = 3.
             For rownum = 3 To r.BottomRowIndex
-                last_row = last_row + 1
                 If Trim(spd.ActiveWorksheet.Cells(rownum, 0).DisplayText.ToString()) = "" And Trim(spd.ActiveWorksheet.Cells(rownum, 2).DisplayText.ToString()) = "" And Trim(spd.ActiveWorksheet.Cells(rownum, 3).DisplayText.ToString()) = "" Then Exit For
+                last_row = last_row + 1
             Next
             ' This count is the upper limit for serial numbers checked in column 0.
             TotalRow_Import = last_row
             Dim lastrow1 As Integer
             lastrow1 = r.BottomRowIndex
             For rownum = 3 To lastrow1
-                ' Stops when the next row's column 1 reads "Total:", so the row just above the
-                ' total line is neither checked nor copied.
-                If Trim(spd.ActiveWorksheet.Cells(rownum + 1, 1).DisplayText.ToString()) = "Total:" Then Exit For
+                ' Stops when this row's column 1 reads "Total:", so the total line is neither
+                ' checked nor copied.
+                If Trim(spd.ActiveWorksheet.Cells(rownum, 1).DisplayText.ToString()) = "Total:" Then Exit For
 
                 If (Trim(spd.ActiveWorksheet.Cells(rownum, 0).DisplayText.ToString()) = "") And (Trim(spd.ActiveWorksheet.Cells(rownum, 1).DisplayText.ToString()) = "") Then Exit For ' to check if row is empty then stop processing(at the time of reading)
                 ' Any row with a blank serial ends the second pass, including rows with text only
@@ -244,7 +244,7 @@ Partial Public Class Frm_ExcelUtility
                 dr.Item("ImportType") = ((spd.ActiveWorksheet.Cells(rownum, 9).DisplayText))
                 dr.Item("TotalTDSAmount") = ((spd.ActiveWorksheet.Cells(rownum, 10).DisplayText))
                 dr.Item("ChallanSerialNo") = ((spd.ActiveWorksheet.Cells(rownum, 11).DisplayText))
-                If UCase(dr.Item("ChallanSerialNo").Trim) = "Non Salary" Then
+                If UCase(dr.Item("ChallanSerialNo").Trim) = "NON SALARY" Then
                     If Trim(dr.Item("ECess").Trim) = "" Then
                         dr.Item("ECess") = "Upload Imprest"
                     End If
