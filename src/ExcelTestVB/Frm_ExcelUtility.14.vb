@@ -49,6 +49,7 @@ Partial Public Class Frm_ExcelUtility
             For K As Integer = 1 To 5 Step 1
                 ExcelWS.Cells(4, K).FillColor = Color.Red
             Next
+            exwb.EndUpdate()
         Else
             HSSFWorkbook("Data", "B4", "ERROR NARRATION")
             ' Scanning stops at the first row left blank in column 0 and in column 1 or column 2.
@@ -88,10 +89,14 @@ Partial Public Class Frm_ExcelUtility
                                     If (Val(tcnt) > irc) Then
                                         ExcelWS.Cells(I, J).FillColor = Color.Red
                                         UserError("Data", I + 1, ExcelWS.Cells(I, J).DisplayText.ToString, "Roll no is miss filling.", ExcelWS.Cells(I, J).GetReferenceA1.ToString, "")
+                                        exwb.EndUpdate()
+                                        RefreshWorkbook()
                                         Exit Sub
                                     ElseIf (tcnt = "") Then
                                         ExcelWS.Cells(I, J).FillColor = Color.Red
                                         UserError("Data", I + 1, ExcelWS.Cells(I, J).DisplayText.ToString, "Roll no is miss filling.", ExcelWS.Cells(I, J).GetReferenceA1.ToString, "")
+                                        exwb.EndUpdate()
+                                        RefreshWorkbook()
                                         Exit Sub
                                     End If
                                 Case 1
@@ -175,7 +180,8 @@ Partial Public Class Frm_ExcelUtility
                                             ExcelWS.Cells(I, 14).FillColor = Color.Red
                                             UserError("Data", I + 1, ExcelWS.Cells(I, J).DisplayText.ToString, "Challan no is miss filling from the oltas", ExcelWS.Cells(I, 14).GetReferenceA1.ToString, "")
                                         End If
-                                    ElseIf Trim(ExcelWS.Cells(I, 12).DisplayText.ToString) <> "OLTAS" Then
+                                    End If
+                                    If J = 14 And Trim(ExcelWS.Cells(I, 12).DisplayText.ToString) <> "OLTAS" Then
                                         If Trim(ExcelWS.Cells(I, J).DisplayText.ToString) <> "" Then
                                             If taxtype >= 2011 Then
                                                 ExcelWS.Cells(I, 14).FillColor = Color.Red
@@ -226,7 +232,7 @@ Partial Public Class Frm_ExcelUtility
                                                 TCSDate(I, J)
                                             Else
                                                 ExcelWS.Cells(I, J).FillColor = Color.Red
-                                                UserError("Data", I + 1, ExcelWS2.Cells(I, J).Value.ToString, "Section 206C(1H) Date is miss filling.", ExcelWS.Cells(I, J).GetReferenceA1.ToString, "")
+                                                UserError("Data", I + 1, ExcelWS.Cells(I, J).DisplayText.ToString, "Section 206C(1H) Date is miss filling.", ExcelWS.Cells(I, J).GetReferenceA1.ToString, "")
 
                                             End If
 
