@@ -64,6 +64,7 @@ Partial Public Class Frm_ExcelUtility
                 Next
             Else
                 Thswip.ReoGrid.BeginUpdate()
+                Try
                 Thswip.LogMessage(ExcelUtility_Work_Sheet(33387), ExcelUtility_Work_Sheet(33649), ExcelUtility_Work_Sheet(33292))
                 ' The range includes the marker row itself. That row stops the loop at one of the
                 ' blank-column checks below, so it is never checked as data.
@@ -76,7 +77,7 @@ Partial Public Class Frm_ExcelUtility
                     ' Zero-based position of the current row among the challan rows. Row index 3
                     ' gives 0.
                     Thswip.NumberOfChallanVerificationRowStart = r1 - 3
-                    If [Trim](Thswip.Worksheets_Grid.Cells(r1, 0).DisplayText.ToString()) = "" Then
+                    If [Trim](Thswip.Worksheets_Grid.Cells(r1, 0).DisplayText.ToString()) = "" And [Trim](Thswip.Worksheets_Grid.Cells(r1, 2).DisplayText.ToString()) = "" And [Trim](Thswip.Worksheets_Grid.Cells(r1, 3).DisplayText.ToString()) = "" Then
                         Thswip.NumberOfChallanVerificationRowStart = r1 - 3
                         Thswip.Worksheets_Grid.Cells(r1, 1).SetValue(ExcelUtility_Work_Sheet(32156))
                         Thswip.Worksheets_Grid.Cells(r1, 1).FillColor = Color.Cyan
@@ -92,8 +93,8 @@ Partial Public Class Frm_ExcelUtility
                             Case 0
                                 Sno = Thswip.Worksheets_Grid.Cells(r1, c1).DisplayText.ToString()
                                 ' Val returns 0 for non-numeric text, so only a blank or a number
-                                ' above the row count is rejected here. Return skips EndUpdate,
-                                ' the end log entry and adding this row.
+                                ' above the row count is rejected here. Return skips the end
+                                ' log entry and adding this row.
                                 If Val(Sno) > ChallanColumnIndex Then
                                     Thswip.Worksheets_Grid.Cells(r1, c1).FillColor = Color.Red
                                     ErrorMessage2(ExcelUtility_Work_Sheet(29630), r1 + 1, Thswip.Worksheets_Grid.Cells(r1, c1).DisplayText.ToString(), ExcelUtility_Work_Sheet(32179), Thswip.Worksheets_Grid.Cells(r1, c1).GetReferenceA1().ToString(), ExcelUtility_Work_Sheet(17711))
@@ -267,7 +268,9 @@ Partial Public Class Frm_ExcelUtility
                 If NumberOfChallanVerificationRowTotal > 0 Then
                     ChallanVerificationDataTable.AcceptChanges()
                 End If
-                Thswip.ReoGrid.EndUpdate()
+                Finally
+                    Thswip.ReoGrid.EndUpdate()
+                End Try
                 Thswip.LogMessage(ExcelUtility_Work_Sheet(33214), ExcelUtility_Work_Sheet(33649), ExcelUtility_Work_Sheet(33292))
             End If
         Catch exception As System.Exception
