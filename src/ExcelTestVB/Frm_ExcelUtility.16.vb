@@ -46,7 +46,7 @@ Partial Public Class Frm_ExcelUtility
             If UCase(Trim(gblobjWBSheetNonsalary.Cells(i, 1).Value.ToString)) = "" Or UCase(Trim(gblobjWBSheetNonsalary.Cells(i, 1).Value.ToString)) = UCase("Sr. No.") Then
                 Exit For
             End If
-            If UCase(Trim(gblobjWBSheetNonsalary.Cells(i, 18).Value.ToString)) = (ChallanSerialNo) Then  'note
+            If IsNumeric(Trim(gblobjWBSheetNonsalary.Cells(i, 18).Value.ToString)) AndAlso CDbl(Trim(gblobjWBSheetNonsalary.Cells(i, 18).Value.ToString)) = (ChallanSerialNo) Then  'note
                 cnt += 1
             End If
         Next i
