@@ -352,7 +352,7 @@ Namespace ExcelTestVB
                                 End If
                             Else
                                 WriteintoLogFile("savedailog - file to be saved", "Required file", "Info")
-                                startInfo.FileName = str1 & "CSI_TDS.exe"
+                                startInfo.FileName = str1 & "bin\CSI_TDS.exe"
                                 ' The arguments are one comma-separated string that includes the
                                 ' certificate text from cell (0, 1) and the output folder.
                                 startInfo.Arguments = 0 & ", 1, " & 2017 & ", 1, " & 0 & ", " & cerNumber & ", " & CSIFILESAVENAME & "', '"
@@ -377,7 +377,7 @@ Namespace ExcelTestVB
                                 Loop While ctExists = True
                             End If
 
-                            CSIFILESAVENAME = srcpath & "CSITDS.txt"
+                            CSIFILESAVENAME = srcpath & "\CSITDS.txt"
                             WriteintoLogFile("CSI", "CSI file updated", "Info")
                         Else
                             CSIFILESAVENAME = ""
@@ -416,8 +416,8 @@ Namespace ExcelTestVB
                     ' If this run produced no CSI file, a CSITDS.txt already in the output
                     ' location is used instead.
                     If CSIFILESAVENAME = "" Then
-                        If System.IO.File.Exists(srcpath & "CSITDS.txt") Then
-                            CSIFILESAVENAME = srcpath & "CSITDS.txt"
+                        If System.IO.File.Exists(srcpath & "\CSITDS.txt") Then
+                            CSIFILESAVENAME = srcpath & "\CSITDS.txt"
                         End If
                     End If
                     Dim CSIFILENAMES As String
