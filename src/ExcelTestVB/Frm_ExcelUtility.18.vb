@@ -50,16 +50,16 @@ Partial Public Class Frm_ExcelUtility
     ''' </summary>
     Public Function GetWindowHandleByTitle(ByVal wName As String) As IntPtr
         Dim Rtn As IntPtr = IntPtr.Zero
-        Try
-            For Each p As Process In Process.GetProcesses
+        For Each p As Process In Process.GetProcesses
+            Try
                 If p.MainWindowTitle.Contains(wName) = True Then
                     Rtn = p.MainWindowHandle
                 End If
                 clipoc.WriteToLogFile("Window title : " & p.MainWindowTitle.ToString, "APPLY MACRO CLICKED", "GetWindowHandleByTitle")
-            Next
-        Catch ex As Exception
+            Catch ex As Exception
 
-        End Try
+            End Try
+        Next
         Return Rtn
     End Function
 
@@ -131,7 +131,7 @@ Partial Public Class Frm_ExcelUtility
         ' Lines starting with "<CSIID" in any case are skipped.
         If UCase(Strings.Left(line(0), 6)) <> UCase("<CSIID") Then
             If Trim(line(1)) = UCase(CurrentSheet.Cells(0, 1).DisplayText.ToString) Then
-                If UBound(line) Then
+                If UBound(line) >= 2 Then
                     If Trim(line(2)) <> Trim(CompName) Then
                         If MsgBox("Existing CSI file compay name is same as Form16/Form27 Compay name = " + Trim(CompName) + ".CSI company name is = " + Trim(line(2)) + vbNewLine +
                                   "Do you want to modify?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
