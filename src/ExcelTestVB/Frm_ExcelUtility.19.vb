@@ -137,7 +137,7 @@ Partial Public Class Frm_ExcelUtility
                         Exit Sub
                     ElseIf Field10 = "" Then
                         Worksheet.Cells(iRowsI, 10).FillColor = Color.Red
-                        HighlightTaxAuditCells(c1("0c286533c56719a06707841d0f8917fd9"), iRowsI + 1, Worksheet.Cells(iRowsI, 10).DisplayText.ToString, c1("010ed38020263ce3ab305fd9bd3861fd0"), Worksheet.Cells(iRowsI, 10).GetReferenceA1.ToString, c1("17cae45f6d8b6e3f188a2d5fb2d81f4f3"))
+                        HighlightTaxAuditCells(c1("0c286533c56719a06707841d0f8917fd9"), iRowsI, Worksheet.Cells(iRowsI, 10).DisplayText.ToString, c1("010ed38020263ce3ab305fd9bd3861fd0"), Worksheet.Cells(iRowsI, 10).GetReferenceA1.ToString, c1("17cae45f6d8b6e3f188a2d5fb2d81f4f3"))
                         Exit Sub
                     ElseIf Field9 = "" Then
 
@@ -150,7 +150,7 @@ Partial Public Class Frm_ExcelUtility
                         Exit Sub
                     ElseIf Field13 <> "" Then
                         Worksheet.Cells(iRowsI, 13).FillColor = Color.Red
-                        HighlightTaxAuditCells(c1("0c286533c56719a06707841d0f8917fd9"), iRowsI + 1, Worksheet.Cells(iRowsI, 13).DisplayText.ToString, c1("04cd714a0a1d32ac7844f07f4e7d0e0df"), Worksheet.Cells(iRowsI, 13).GetReferenceA1.ToString, c1("17cae45f6d8b6e3f188a2d5fb2d81f4f3"))
+                        HighlightTaxAuditCells(c1("0c286533c56719a06707841d0f8917fd9"), iRowsI, Worksheet.Cells(iRowsI, 13).DisplayText.ToString, c1("04cd714a0a1d32ac7844f07f4e7d0e0df"), Worksheet.Cells(iRowsI, 13).GetReferenceA1.ToString, c1("17cae45f6d8b6e3f188a2d5fb2d81f4f3"))
                         Exit Sub
                     End If
                 End If
