@@ -376,7 +376,7 @@ Partial Public Class Frm_ExcelUtility
                                     ' 11. Because row 26 comes later in the loop, the red set here
                                     ' on row 11 lasts to the end of the pass.
                                     WorksheetTDS.Cells(11, iCol).FillColor = Color.Red
-                                    AppendErrorLog(enumRegularService180("FilledText"), 12, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message20"), SourceWorksheet.Cells(11, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                    AppendErrorLog(enumRegularService180("FilledText"), 12, SourceWorksheet.Cells(11, iCol).DisplayText.ToString, enumRegularService180("Message20"), SourceWorksheet.Cells(11, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                                 End If
 
@@ -481,7 +481,7 @@ Partial Public Class Frm_ExcelUtility
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) = "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
 
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message38"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message38"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
                             End If
 
                         Else
@@ -496,7 +496,7 @@ Partial Public Class Frm_ExcelUtility
                                 GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus3") Then
                                 If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) <> "" Then
                                     WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message38"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message38"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
                                 End If
                             End If
 
@@ -512,7 +512,7 @@ Partial Public Class Frm_ExcelUtility
 
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) = "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message40"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message40"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                             End If
                         Else
@@ -528,7 +528,7 @@ Partial Public Class Frm_ExcelUtility
                                 If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) <> "" Then
                                     WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
 
-                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message40"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message40"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                                 End If
 
@@ -551,7 +551,7 @@ Partial Public Class Frm_ExcelUtility
                             GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) = enumRegularService180("AINStatus1") Then
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) = "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message44"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message44"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                             End If
                         Else
@@ -564,7 +564,7 @@ Partial Public Class Frm_ExcelUtility
                                 GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus3") Then
                                 If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) <> "" Then
                                     WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message44"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                    AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message44"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                                 End If
 
@@ -581,7 +581,7 @@ Partial Public Class Frm_ExcelUtility
                         If Trim(WorksheetTDS.Cells(41, iCol).DisplayText.ToString) = Trim(Form26_BRANCHNAME2009_2014) Then
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) = "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message45"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message45"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                             End If
                         End If
@@ -602,7 +602,7 @@ Partial Public Class Frm_ExcelUtility
                             GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus3") Then
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) <> "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message46"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message46"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
                             End If
                         End If
@@ -621,11 +621,11 @@ Partial Public Class Frm_ExcelUtility
                             GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> MsgAllAINsAreArdySaved And
                             GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus1") And
                             GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus2") And
-                            GetStatusCode(Trim(WorksheetTDS.Cells(dc, 16).DisplayText.ToString)) <> Form26_2MGRP_2009_2014Nulled And
-                            GetStatusCode(Trim(WorksheetTDS.Cells(dc, 16).DisplayText.ToString)) <> enumRegularService180("AINStatus3") Then
+                            GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> Form26_2MGRP_2009_2014Nulled And
+                            GetStatusCode(Trim(WorksheetTDS.Cells(15, iCol).DisplayText.ToString)) <> enumRegularService180("AINStatus3") Then
                             If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) <> "" Then
                                 WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message41"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message41"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
 
                             End If
@@ -663,7 +663,7 @@ Partial Public Class Frm_ExcelUtility
                                 If CheckBookEntryForAIN(13) = True Then
                                     If Trim(WorksheetTDS.Cells(dc, iCol).DisplayText.ToString) = "" Then
                                         WorksheetTDS.Cells(dc, iCol).FillColor = Color.Red
-                                        AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message42"), SourceWorksheet.Cells(12, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
+                                        AppendErrorLog(enumRegularService180("FilledText"), dc + 1, SourceWorksheet.Cells(dc, iCol).DisplayText.ToString, enumRegularService180("Message42"), SourceWorksheet.Cells(dc, iCol).GetReferenceA1.ToString, enumRegularService180("Message1"))
 
 
                                     End If
