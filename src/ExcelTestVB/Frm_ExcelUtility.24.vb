@@ -36,7 +36,7 @@ Partial Public Class Frm_ExcelUtility
         Dim colIndex As Integer = 1
         'Modify1
         AddNamedExpression(strVar_Utility(38883), strVar_Utility(40630), strVar_Utility(38948))
-        ' Any exception inside the loop ends validation at that row and shows no message. Rows
+        ' Any exception inside the loop ends validation at that row and shows its message. Rows
         ' after it keep their previous fill and values, and the closing AddNamedExpression is not
         ' run.
         Try
@@ -251,7 +251,7 @@ Partial Public Class Frm_ExcelUtility
 
                         ' AssesmentYear is a String compared with a number, so it is converted
                         ' here. "2010" passes and "2009" does not. Text that cannot be read as a
-                        ' number throws, the outer Catch swallows it, and every later row is
+                        ' number throws, the outer Catch shows its message, and every later row is
                         ' neither reset nor checked.
                         If AssesmentYear > 2009 Then
                             ' B27 may be empty only when B13 is filled; both empty flags B27.
@@ -268,7 +268,7 @@ Partial Public Class Frm_ExcelUtility
                             If Trim(UseWorkSheet.Cells(12, colIndex).DisplayText.ToString) <> "" Then
                                 If Trim(UseWorkSheet.Cells(11, colIndex).DisplayText.ToString) = "" Then
                                     UseWorkSheet.Cells(11, colIndex).FillColor = Color.Red
-                                    AddIndUtilityErrorLogWithRow(strVar_Utility(26394), 12, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40194), ErrLogDataSheet.Cells(11, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                    AddIndUtilityErrorLogWithRow(strVar_Utility(26394), 12, ErrLogDataSheet.Cells(11, colIndex).DisplayText.ToString(), strVar_Utility(40194), ErrLogDataSheet.Cells(11, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                                 End If
                             End If
                         End If
@@ -329,12 +329,12 @@ Partial Public Class Frm_ExcelUtility
                         If GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) = strVar_Utility(29911) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) = "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40252), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40252), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         ElseIf (GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(29911) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38480) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38483) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38486) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38489) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38492) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38495) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(32419)) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) <> "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40252), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40252), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 39
@@ -342,12 +342,12 @@ Partial Public Class Frm_ExcelUtility
                         If GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) = strVar_Utility(29911) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) = "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40285), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40285), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         ElseIf (GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(29911) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38480) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38483) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38486) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38489) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38492) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38495) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(32419)) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) <> "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40285), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40285), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 40
@@ -357,19 +357,19 @@ Partial Public Class Frm_ExcelUtility
                         If GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) = strVar_Utility(29911) Or GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) = strVar_Utility(38483) Or GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) = strVar_Utility(38489) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) = "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40318), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40318), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         ElseIf (GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(29911) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38480) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38486) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38492) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38495) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(32419)) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) <> "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40318), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40318), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 41
                         If Trim(UseWorkSheet.Cells(41, colIndex).DisplayText.ToString) = Trim(strVar_Utility(24009)) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) = "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40361), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40361), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 42
@@ -379,14 +379,14 @@ Partial Public Class Frm_ExcelUtility
                         If GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(29911) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38480) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38483) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38486) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38489) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38492) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38495) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(32419) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) <> "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40416), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40416), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 43
                         If GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(29911) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38480) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38483) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38486) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38489) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38492) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(38495) And GetCodeText(Trim(UseWorkSheet.Cells(15, colIndex).DisplayText.ToString)) <> strVar_Utility(32419) Then
                             If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) <> "" Then
                                 UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40473), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40473), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                             End If
                         End If
                     Case 47
@@ -406,7 +406,7 @@ Partial Public Class Frm_ExcelUtility
                             If CheckBookEntryForAIN(13) = True Then
                                 If Trim(UseWorkSheet.Cells(rowIndex, colIndex).DisplayText.ToString) = "" Then
                                     UseWorkSheet.Cells(rowIndex, colIndex).FillColor = Color.Red
-                                    AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40530), ErrLogDataSheet.Cells(12, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
+                                    AddIndUtilityErrorLogWithRow(strVar_Utility(26394), rowIndex + 1, ErrLogDataSheet.Cells(rowIndex, colIndex).DisplayText.ToString(), strVar_Utility(40530), ErrLogDataSheet.Cells(rowIndex, colIndex).GetReferenceA1().ToString(), strVar_Utility(17711))
                                 End If
                             End If
                         End If
@@ -416,6 +416,7 @@ Partial Public Class Frm_ExcelUtility
             ' This runs only when all 51 rows finish without an exception.
             AddNamedExpression(strVar_Utility(40569), strVar_Utility(33649), strVar_Utility(38948))
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
     End Sub
