@@ -55,7 +55,7 @@ Partial Public Class Frm_ExcelUtility
     Private Sub ValidateChallanNo(ByVal iRow As Double, ByVal iChallanColIndx As Double)
         Try
             Dim sBookID As String = Trim(ShheetBookDetails.Cells(1, 1).Value.ToString)
-            Dim sChallanNo As String = Trim(ShheetBookDetails.Cells(iRow, 2).Value.ToString)
+            Dim sChallanNo As String = Trim(ShheetBookDetails.Cells(iRow, iChallanColIndx).Value.ToString)
             ' Anything other than 15 characters is reported once and skips the account ID check.
             If Len(sChallanNo) <> 15 Then
                 ShheetBookDetails.Cells(iRow, iChallanColIndx).FillColor = System.Drawing.Color.Red
