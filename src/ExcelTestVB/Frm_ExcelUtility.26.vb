@@ -120,6 +120,7 @@ Partial Public Class Frm_ExcelUtility
                 For temp As Integer = 1 To 5
                     CType(ws_queutility24.Cells(3, temp), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
                 Next
+                SP_App.EndUpdate()
 
             Else
 
@@ -296,13 +297,9 @@ Partial Public Class Frm_ExcelUtility
                                     dr.Item(conConstDeducte) = TextPad(Val(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText))
 
                                 Case 12
-                                    ' CheckAmount runs before the sum overwrites this cell, so it
-                                    ' sees the value as entered; CheckRefundAmount and the
-                                    ' negative test below see the computed sum of columns 7, 8 and
-                                    ' 9.
+                                    ' CheckAmount, CheckRefundAmount and the negative test below
+                                    ' all see the value as entered.
                                     CheckAmount(RowTransItem, RowquField)
-                                    CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).SetValue(ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 7), Global.DevExpress.Spreadsheet.Range).DisplayText) + ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 8), Global.DevExpress.Spreadsheet.Range).DisplayText) + _
-                                        ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 9), Global.DevExpress.Spreadsheet.Range).DisplayText))
                                     CheckRefundAmount(RowTransItem, RowquField)
                                     If Val(StrCellValue) < 0 Then
                                         CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
