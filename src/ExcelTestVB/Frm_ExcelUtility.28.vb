@@ -68,7 +68,7 @@ Partial Public Class Frm_ExcelUtility
 
             Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_Address1 = cln.Cells(mRowCnt, 10).DisplayText
             Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_Address2 = cln.Cells(mRowCnt, 11).DisplayText
-            Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_City_Town_District = CStr(Val(cln.Cells(mRowCnt, 10).DisplayText) + Val(cln.Cells(mRowCnt, 11).DisplayText))
+            Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_City_Town_District = cln.Cells(mRowCnt, 10).DisplayText & cln.Cells(mRowCnt, 11).DisplayText
             Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_State = cln.Cells(mRowCnt, 12).DisplayText
             Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_Pincode = cln.Cells(mRowCnt, 13).DisplayText
             Annexure_V_Array(CInt(mAnnextureV)).Annexure_V_Phone_No = cln.Cells(mRowCnt, 14).DisplayText
