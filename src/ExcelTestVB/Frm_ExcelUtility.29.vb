@@ -51,9 +51,9 @@ Partial Public Class Frm_ExcelUtility
                 OBJArrALLJSONInfo(FinalBspLine).NTTCHSec193 = CompleteRangeSalType.Cells(I_, 7).DisplayText.ToString
                 OBJArrALLJSONInfo(FinalBspLine).NTTCHSec194 = CompleteRangeSalType.Cells(I_, 8).DisplayText.ToString
                 OBJArrALLJSONInfo(FinalBspLine).NTTCHSuchotherthan192b193194 = CompleteRangeSalType.Cells(I_, 9).DisplayText.ToString
-                ' Column 6 is read but left out of this sum. For example, columns 7, 8 and 9
-                ' holding "100", "50" and blank give 150, since Val of blank text is 0.
-                OBJArrALLJSONInfo(FinalBspLine).NTTCHSum1 = Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSec193) + Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSec194) + Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSuchotherthan192b193194)
+                ' Columns 6 to 9 are summed. For example, columns 6, 7, 8 and 9 holding blank,
+                ' "100", "50" and blank give 150, since Val of blank text is 0.
+                OBJArrALLJSONInfo(FinalBspLine).NTTCHSum1 = Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSec192bd) + Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSec193) + Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSec194) + Val(OBJArrALLJSONInfo(FinalBspLine).NTTCHSuchotherthan192b193194)
                 ' Column 10 is never read. This total is always the computed one.
                 OBJArrALLJSONInfo(FinalBspLine).NTTCHSum2 = OBJArrALLJSONInfo(FinalBspLine).NTTCHSum1
                 OBJArrALLJSONInfo(FinalBspLine).NSEC192VC = CompleteRangeSalType.Cells(I_, 11).DisplayText.ToString
