@@ -428,7 +428,7 @@ Partial Public Class Frm_ExcelUtility
                                                 End If
                                             End If
                                         End If
-                                    ElseIf Val(tdsaAmt2) < 2 And strReason <> "" Then
+                                    ElseIf Val(tdsaAmt2) < 3 And strReason <> "" Then
                                         ExcelColumn.Worksheet1.Cells(i, j).FillColor = Color.Red
                                         WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(46328), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
                                     End If
@@ -470,7 +470,7 @@ Partial Public Class Frm_ExcelUtility
                                                 End If
                                             End If
                                         End If
-                                    ElseIf Val(tdsaAmt2) < 2 And strReason <> "" Then
+                                    ElseIf Val(tdsaAmt2) < 4 And strReason <> "" Then
                                         ExcelColumn.Worksheet1.Cells(i, j).FillColor = Color.Red
                                         WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(46436), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
                                     End If
@@ -634,7 +634,7 @@ Partial Public Class Frm_ExcelUtility
                                             ExcelColumn.Worksheet1.Cells(i, j).FillColor = Color.Red
                                             WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(46942), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
                                         End If
-                                    ElseIf Val(tdsaAmt2) < 2 And strReason <> "" Then
+                                    ElseIf Val(tdsaAmt2) < 3 And strReason <> "" Then
                                         ExcelColumn.Worksheet1.Cells(i, j).FillColor = Color.Red
                                         WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(46942), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
                                     End If
@@ -679,7 +679,7 @@ Partial Public Class Frm_ExcelUtility
                                             WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(47044), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
 
                                         End If
-                                    ElseIf Val(tdsaAmt2) < 2 And strReason <> "" Then
+                                    ElseIf Val(tdsaAmt2) < 4 And strReason <> "" Then
                                         ExcelColumn.Worksheet1.Cells(i, j).FillColor = Color.Red
                                         WebGridColumn(GlobalizeString(29793), i + 1, ExcelColumn.Worksheet1.Cells(i, j).DisplayText.ToString(), GlobalizeString(47044), ExcelColumn.Worksheet1.Cells(i, j).GetReferenceA1().ToString(), GlobalizeString(17711))
                                     End If
