@@ -187,14 +187,14 @@ Namespace ExcelTestVB
                                 ' passes for 2014 and fails for 2013. An amount exactly at the
                                 ' limit passes.
                                 If Year > 2013 Then
-                                    ' Val reads only the leading number and stops at a comma, so a
-                                    ' display text such as "1,60,000" is read as 1.
-                                    If Val(CleanText(tmpWorksheet.Cells.Item(i, j).DisplayText)) > 150000 Then
+                                    ' Commas are removed before Val reads the number, so a
+                                    ' display text such as "1,60,000" is read as 160000.
+                                    If Val(Replace(CleanText(tmpWorksheet.Cells.Item(i, j).DisplayText), ",", "")) > 150000 Then
                                         tmpWorksheet.Cells.Item(i, j).FillColor = Color.Red
                                         InsertError(1, i + 1, tmpWorksheet.Cells.Item(i, j).DisplayText.ToString(), "C" & CStr(43794), tmpWorksheet.Cells.Item(i, j).GetReferenceA1.ToString(), "A")
                                     End If
                                 Else
-                                    If Val(CleanText(tmpWorksheet.Cells.Item(i, j).DisplayText)) > 100000 Then
+                                    If Val(Replace(CleanText(tmpWorksheet.Cells.Item(i, j).DisplayText), ",", "")) > 100000 Then
                                         tmpWorksheet.Cells.Item(i, j).FillColor = Color.Red
                                         InsertError(1, i + 1, tmpWorksheet.Cells.Item(i, j).DisplayText.ToString(), "C" & CStr(43794), tmpWorksheet.Cells.Item(i, j).GetReferenceA1.ToString(), "A")
                                     End If
@@ -265,7 +265,7 @@ Namespace ExcelTestVB
                                 End If
 
                             Case 30 'Nature of other allowances
-                                perName = Strings.Left(tmpWorksheet.Cells.Item(i, j).DisplayText.ToUpper, 1)
+                                perName = tmpWorksheet.Cells.Item(i, j).DisplayText.ToUpper
 
                                 If Year > 2015 Then
                                     If UCase(perName) = "HOUSE RENT" Or UCase(perName) = "LEAVE TRAVEL CONCESSION" Then
@@ -329,7 +329,7 @@ Namespace ExcelTestVB
                                 End If
 
                             Case 33
-                                perName = Strings.Left(tmpWorksheet.Cells.Item(i, j).DisplayText.ToUpper, 1)
+                                perName = tmpWorksheet.Cells.Item(i, 30).DisplayText.ToUpper
 
                                 If Year > 2015 Then
                                     If UCase(perName) = "HOUSE RENT" Then
@@ -519,7 +519,7 @@ Namespace ExcelTestVB
                             Case 42
                                 nm_str = ""
                                 nm_str = CleanText(tmpWorksheet.Cells.Item(i, j).DisplayText)
-                                perName = Strings.Left(tmpWorksheet.Cells.Item(i, j).DisplayText.ToUpper, 1)
+                                perName = CleanText(tmpWorksheet.Cells.Item(i, 40).DisplayText)
 
                                 If Year > 2015 Then
                                     If UCase(perName) = "HOUSE RENT" Then
