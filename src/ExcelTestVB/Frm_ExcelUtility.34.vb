@@ -234,7 +234,7 @@ Partial Public Class Frm_ExcelUtility
             Util.EndProgress()
             CatchExceptionForSuccessFunc(VariableHelper.SalVeri, VariableHelper.vsostr, VariableHelper.SalVeriFunc)
 
-            If Util.RowCount > 0 Then
+            If VerifiedRowCount > 0 Then
                 IsSalaryVerified = True
             Else
                 IsSalaryVerified = False
