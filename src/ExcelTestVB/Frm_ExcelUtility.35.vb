@@ -84,7 +84,7 @@ Partial Public Class Frm_ExcelUtility
             Dim sStartDate As Date
             Dim sEndDate As Date
             Dim myDate As Date
-            sStartDate = StringResources.GetText(49153) + book_datatable.Version
+            sStartDate = StringResources.GetText(49153) & book_datatable.Version
             ' The range runs from a date in Version to one in Version + 1, since the financial
             ' year spans two calendar years.
             sEndDate = StringResources.GetText(49166) & (book_datatable.Version + 1)
