@@ -63,20 +63,26 @@ Public Class ValidateAndAdpTests
     ' Refusal: nothing is started.
 
     <Fact>
-    Public Sub AdpRefusesAYearBefore2013()
+    Public Sub AdpRefusesAYearBefore2013OrAShortYearOnTheDeducteeSheet()
         Dim salary = Path.Combine(CompanyFolder, "TDSSalary.TXT")
         File.WriteAllLines(salary, {"E01^Anil Kumar^ABCPK1234F^600000^5000"})
-        Dim workbook = Path.Combine(CompanyFolder, "XLS", Guid.NewGuid().ToString("N") & ".xlsm")
-        ' The open financial year, read from the parameters sheet when the workbook is loaded.
-        Dim form = OpenReturn(workbook, "26429", "B30", "2012-13")
+        ' The open financial year, read from the parameters sheet when the workbook is loaded, and the
+        ' year the ADP output is for, read from the deductee sheet.
         Try
-            Dim dialogs = AppStart.AnswerDialogs(Sub() form.btnADP.PerformClick(), DialogResult.OK)
-            Assert.Single(dialogs)
-            AppStart.Pump(1000)
-            Assert.Empty(Directory.GetFiles(CompanyFolder, "ADP*.TXT"))
+            For Each yearCell In {({"26429", "B30", "2012-13"}), ({"Form 26 Q Deductee", "B29", "20"})}
+                Dim workbook = Path.Combine(CompanyFolder, "XLS", Guid.NewGuid().ToString("N") & ".xlsm")
+                Dim form = OpenReturn(workbook, yearCell(0), yearCell(1), yearCell(2))
+                Try
+                    Dim dialogs = AppStart.AnswerDialogs(Sub() form.btnADP.PerformClick(), DialogResult.OK)
+                    Assert.Single(dialogs)
+                    AppStart.Pump(1000)
+                    Assert.Empty(Directory.GetFiles(CompanyFolder, "ADP*.TXT"))
+                Finally
+                    form.Dispose()
+                    File.Delete(workbook)
+                End Try
+            Next
         Finally
-            form.Dispose()
-            File.Delete(workbook)
             File.Delete(salary)
         End Try
     End Sub

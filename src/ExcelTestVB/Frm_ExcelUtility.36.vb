@@ -77,15 +77,19 @@ Partial Public Class Frm_ExcelUtility
         LogData("STRQUARTER", "TDSADP", "[text 1]")
 
         ' DevExpress cell indexes are zero-based, so Cells(30, 1) is row 31, column B, and the
-        ' file type picks which row holds the year. Substring(0, 4) keeps the first four
-        ' characters, for example "2017-18" gives "2017", and throws when the cell text is shorter
-        ' than four characters.
+        ' file type picks which row holds the year. VB.Left(..., 4) keeps the first four
+        ' characters, for example "2017-18" gives "2017"; when the cell text is shorter than four
+        ' characters a message is shown and the run stops.
         If strTDSFileType = "[text 2]" Then
-            strMajorYear = objworksheet.Cells(30, 1).DisplayText.ToString().Substring(0, 4)
+            strMajorYear = VB.Left(objworksheet.Cells(30, 1).DisplayText.ToString(), 4)
         ElseIf strTDSFileType = "[text 3]" Then
-            strMajorYear = objworksheet.Cells(29, 1).DisplayText.ToString().Substring(0, 4)
+            strMajorYear = VB.Left(objworksheet.Cells(29, 1).DisplayText.ToString(), 4)
         Else
-            strMajorYear = objworksheet.Cells(28, 1).DisplayText.ToString().Substring(0, 4)
+            strMajorYear = VB.Left(objworksheet.Cells(28, 1).DisplayText.ToString(), 4)
+        End If
+        If Len(strMajorYear) < 4 Then
+            MsgBox("PLEASE CHECK FINANCIAL YEAR ON DEDUCTEE SHEET")
+            Exit Sub
         End If
 
         LogData("The financial year", "[text 4]" + strMajorYear, "[text 5]" + StrCheck_Path)
