@@ -23,6 +23,7 @@ Partial Public Class Frm_ExcelUtility
         Dim currentRowSummary As Integer = 0
         Dim colum As Integer = 0
         Dim panNumber As String = ""
+        Dim updateSuspended As Boolean = False
         Try
             cellValueTDSnonSal = 0
             GrandTotalTDSSalary = 0.0
@@ -31,8 +32,9 @@ Partial Public Class Frm_ExcelUtility
             worksheettds = SSExcelUtility.Worksheets(clsDeducteeForm.SheetName(29661))
             worksheetchl = SSExcelUtility.Worksheets(clsDeducteeForm.SheetName(29630))
             ' Screen updates stay suspended while cells are rewritten and recoloured. They resume
-            ' only at the EndUpdate call after the row loop.
+            ' at an EndUpdate call before the method returns.
             SSExcelUtility.BeginUpdate()
+            updateSuspended = True
 
             ' This is only an upper bound. The loop below stops at the first blank cell in column
             ' 0, and the 100 extra rows just leave room past the used range.
@@ -70,7 +72,9 @@ Partial Public Class Frm_ExcelUtility
                     ' converts to Boolean, such as True or False; other text throws and ends up in
                     ' the Catch block. When the file is missing or says False, the decision falls
                     ' to Fun_Check_V2_Data instead.
-                    analysenfile = New StreamReader(Application.StartupPath & clsDeducteeForm.SheetName(41563)).ReadLine
+                    Using analysenReader As New StreamReader(Application.StartupPath & clsDeducteeForm.SheetName(41563))
+                        analysenfile = analysenReader.ReadLine
+                    End Using
                 End If
                 If analysenfile = False Then
                     analysenfile = cls_Export_Data_To_Bulk.Fun_Check_V2_Data(lblAssessName.Text, Strings.Right(strQuarter, 1), actiontype, rowCountDeducteeEx)
@@ -81,6 +85,7 @@ Partial Public Class Frm_ExcelUtility
                 If analysenfile = False Then
                     If rowCountDeducteeEx > 100000 Then
                         Dim reSplitecf As DialogResult = MessageBox.Show(clsDeducteeForm.SheetName(41608), clsDeducteeForm.SheetName(12459))
+                        SSExcelUtility.EndUpdate()
                         Exit Sub
                     End If
                 End If
@@ -95,6 +100,7 @@ Partial Public Class Frm_ExcelUtility
                 For colIndex = 1 To 5
                     worksheettds.Cells(3, colIndex).FillColor = Color.Red
                 Next
+                SSExcelUtility.EndUpdate()
             Else
                 SetCellProperties(clsDeducteeForm.SheetName(41833), clsDeducteeForm.SheetName(40630), clsDeducteeForm.SheetName(42692))
                 TraceInnerCode("")
@@ -437,15 +443,17 @@ Partial Public Class Frm_ExcelUtility
                             Case 15
                                 latestchallantsdonsal = Val(worksheettds.Cells(currentRowSummary, 11).DisplayText.ToString)
                                 ' The date is cleared when the rate or the column 11 amount is
-                                ' zero. A positive amount with no date is an error and also adds
-                                ' to cellValueTDSnonSal.
+                                ' zero. A positive amount with no date is an error and, unless the
+                                ' column 8 step already logged it, adds to cellValueTDSnonSal.
                                 If Val(worksheettds.Cells(currentRowSummary, 9).DisplayText.ToString) = 0.0 Or latestchallantsdonsal = 0.0 Then
                                     worksheettds.Cells(currentRowSummary, colum).SetValue("")
                                 End If
                                 If latestchallantsdonsal > 0 And worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString() = "" Then
                                     worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
-                                    cellValueTDSnonSal = cellValueTDSnonSal + 1
-                                    Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(50603), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
+                                    If ConvertToStringValue(worksheettds.Cells(currentRowSummary, 8).DisplayText) <> "" Then
+                                        cellValueTDSnonSal = cellValueTDSnonSal + 1
+                                        Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(50603), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
+                                    End If
                                 ElseIf Val(worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString) = 0.0 Then
                                     worksheettds.Cells(currentRowSummary, colum).SetValue("")
                                 ElseIf Val(worksheettds.Cells(currentRowSummary, 9).DisplayText.ToString()) = 0.0 Then
@@ -625,9 +633,9 @@ Partial Public Class Frm_ExcelUtility
                                     If CDbl(assessmentyear) >= 2017 Then
 
                                         strConcernedPerson = UCase(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 30).DisplayText))
-                                        ' Column 29 is compared without upper-casing, unlike the
+                                        ' Column 29 is upper-cased before the compare, like the
                                         ' other code checks.
-                                        If (ConvertToStringValue(worksheettds.Cells(currentRowSummary, 29).DisplayText) = clsDeducteeForm.SheetName(43636)) Then
+                                        If (UCase(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 29).DisplayText)) = clsDeducteeForm.SheetName(43636)) Then
                                             If (strConcernedPerson = "") Then
                                                 worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                                 Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(55492), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
@@ -722,6 +730,7 @@ Partial Public Class Frm_ExcelUtility
                 End If
 
                 SSExcelUtility.EndUpdate()
+                updateSuspended = False
                 ' intExSlNo is still 0 only when no row reached the loop body. It then becomes 1
                 ' if row index 2 has columns 0, 4 and 2 filled.
                 If intExSlNo = 0.0 Then
@@ -734,6 +743,7 @@ Partial Public Class Frm_ExcelUtility
                 SetCellProperties(clsDeducteeForm.SheetName(52473), clsDeducteeForm.SheetName(40630), clsDeducteeForm.SheetName(42692))
             End If
         Catch excp As Exception
+            If updateSuspended Then SSExcelUtility.EndUpdate()
             SetCellProperties(excp, clsDeducteeForm.SheetName(40630), clsDeducteeForm.SheetName(55743))
             scrollTDSTextControlExcel()
             ' The message shows one-based positions. A failure at row index 4 and column index 9
