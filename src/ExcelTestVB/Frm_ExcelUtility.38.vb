@@ -28,45 +28,45 @@ Partial Public Class Frm_ExcelUtility
         itemDescription = itemDescription.Trim.ToUpper
 
         ' Branches are tested in order, and only the first one whose condition holds runs.
-        If (((itemDescription = "Automotive Battery - Under Warranty"))) And Val(taxRate) < 7.5 Then
+        If (((itemDescription = "AUTOMOTIVE BATTERY - UNDER WARRANTY"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Canned Software"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "CANNED SOFTWARE"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Closed Circuit Television System "))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "CLOSED CIRCUIT TELEVISION SYSTEM"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Compact Disc"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "COMPACT DISC"))) And Val(taxRate) < 7.5 Then
             isValid = False
         ElseIf (((itemDescription = "COMPUTER PRINTOUT"))) And Val(taxRate) < 1.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Cordless Phone"))) And Val(taxRate) < 1.5 Then
+        ElseIf (((itemDescription = "CORDLESS PHONE"))) And Val(taxRate) < 1.5 Then
             isValid = False
         ElseIf (((itemDescription = "Canned Software"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Furniture"))) And Val(taxRate) < 3.75 Then
+        ElseIf (((itemDescription = "FURNITURE"))) And Val(taxRate) < 3.75 Then
             isValid = False
         ElseIf (((itemDescription = "GLUCOMETER"))) And Val(taxRate) < 3.75 Then
             isValid = False
         ElseIf (((itemDescription = "GLUCOMETER STRIPES"))) And Val(taxRate) < 0.75 Then
             isValid = False
-        ElseIf (((itemDescription = "Golf - Golf Club or Golf Kit"))) And Val(taxRate) < 3.75 Then
+        ElseIf (((itemDescription = "GOLF - GOLF CLUB OR GOLF KIT"))) And Val(taxRate) < 3.75 Then
             isValid = False
-        ElseIf (((itemDescription = "Golf- Golf Ball"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "GOLF- GOLF BALL"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Golf- Golf Other Accessories"))) And Val(taxRate) < 15 Then
+        ElseIf (((itemDescription = "GOLF- GOLF OTHER ACCESSORIES"))) And Val(taxRate) < 15 Then
             isValid = False
-        ElseIf (((itemDescription = "Golf- Golf Tee"))) And Val(taxRate) < 3.75 Then
+        ElseIf (((itemDescription = "GOLF- GOLF TEE"))) And Val(taxRate) < 3.75 Then
             isValid = False
-        ElseIf (((itemDescription = "Hawai slippers"))) And Val(taxRate) < 3.75 Then
+        ElseIf (((itemDescription = "HAWAI SLIPPERS"))) And Val(taxRate) < 3.75 Then
             isValid = False
-        ElseIf (((itemDescription = "Home Theater System"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "HOME THEATER SYSTEM"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Luggage"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "LUGGAGE"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Music Keyboards"))) And Val(taxRate) < 7.5 Then
+        ElseIf (((itemDescription = "MUSIC KEYBOARDS"))) And Val(taxRate) < 7.5 Then
             isValid = False
         ElseIf (((itemDescription = "MUSICAL INSTRUMENTS ACCESSORIES-BOW STRING GUITAR PICK BRIDGE(JHALAR)"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Musical Instruments, it's accessories & parts except Sitar, Flute and Violin"))) And Val(taxRate) < 7.5 And DataCollection.CompanyInfo.RegistrationType = "APREGCIN" Then
+        ElseIf (((itemDescription = "MUSICAL INSTRUMENTS, IT'S ACCESSORIES & PARTS EXCEPT SITAR, FLUTE AND VIOLIN"))) And Val(taxRate) < 7.5 And DataCollection.CompanyInfo.RegistrationType = "APREGCIN" Then
             isValid = False
         ElseIf (((itemDescription = "Musical Instruments, it's accessories & parts except Sitar, Flute and Violin"))) And Val(taxRate) < 3.75 And DataCollection.CompanyInfo.RegistrationType = "APREGCIN" Then
             isValid = False
@@ -76,7 +76,7 @@ Partial Public Class Frm_ExcelUtility
             isValid = False
         ElseIf (((itemDescription = "PRINTER"))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Projection Television"))) Then
+        ElseIf (((itemDescription = "PROJECTION TELEVISION"))) Then
             ' Any rate that meets the second test also meets the first, so the effective minimum
             ' is 18.75.
             If (Val(taxRate) >= 18.75 Or Val(taxRate) >= 22.5) Then
@@ -84,14 +84,14 @@ Partial Public Class Frm_ExcelUtility
             Else
                 isValid = False
             End If
-        ElseIf (((itemDescription = "Scanner"))) Then
+        ElseIf (((itemDescription = "SCANNER"))) Then
             ' The effective minimum is 1.5.
             If (Val(taxRate) >= 1.5 Or Val(taxRate) >= 7.5) Then
                 isValid = True
             Else
                 isValid = False
             End If
-        ElseIf (((itemDescription = "Security Face Assesories - Visor") Or (itemDescription = "SECURITY FACE GUARD"))) Then
+        ElseIf (((itemDescription = "SECURITY FACE ASSESORIES - VISOR") Or (itemDescription = "SECURITY FACE GUARD"))) Then
             ' Two bands are accepted: 3.75 and above, or 1.5 to 2.0 inclusive. For example, 3.0
             ' fails, while 2.0 and 1.8 pass.
             If ((Val(taxRate) >= 3.75)) Then
@@ -106,28 +106,28 @@ Partial Public Class Frm_ExcelUtility
 
         ElseIf (((itemDescription = "Closed Circuit Television System "))) And Val(taxRate) < 7.5 Then
             isValid = False
-        ElseIf (((itemDescription = "Sports Equipment) "))) Then
+        ElseIf (((itemDescription = "SPORTS EQUIPMENT)"))) Then
             ' The effective minimum is 0.75.
             If ((Val(taxRate) >= 1.5 Or Val(taxRate) >= 0.75)) Then
                 isValid = True
             Else
                 isValid = False
             End If
-        ElseIf (((itemDescription = "Speaker"))) Then
+        ElseIf (((itemDescription = "SPEAKER"))) Then
             ' The effective minimum is 3.75.
             If ((Val(taxRate) >= 7.5 Or Val(taxRate) >= 3.75)) Then
                 isValid = True
             Else
                 isValid = False
             End If
-        ElseIf (((itemDescription = "Sunglasses ( Only Frame)"))) Then
+        ElseIf (((itemDescription = "SUNGLASSES ( ONLY FRAME)"))) Then
             ' The effective minimum is 0.75.
             If ((Val(taxRate) >= 1.5 Or Val(taxRate) >= 0.75)) Then
                 isValid = True
             Else
                 isValid = False
             End If
-        ElseIf (((itemDescription = "Universal Case"))) Then
+        ElseIf (((itemDescription = "UNIVERSAL CASE"))) Then
             ' The effective minimum is 1.5.
             If ((Val(taxRate) >= 1.5 Or Val(taxRate) >= 7.5)) Then
                 isValid = True
