@@ -210,8 +210,8 @@ Partial Public Class Frm_ExcelUtility
     Dim aa As String
     Dim intCount As Integer
     ''' <summary>
-    ''' The cell is marked red when its text is longer than 7 characters. Nothing here removes the
-    ''' red fill from a cell that is later shortened.
+    ''' The cell is marked red when its text is not empty and is not ten characters long, as a PAN
+    ''' is. Nothing here removes the red fill from a cell that is later shortened.
     ''' </summary>
     Private Sub checkPANValidation(ByVal row As Double, ByVal col As Double)
         Dim _r, _c5 As Double
@@ -221,7 +221,7 @@ Partial Public Class Frm_ExcelUtility
         ' This overwrites the shared field aa on every call.
         aa = UCase(GetString(_worksheet.Cells(CInt(_r), CInt(_c5)).DisplayText))
 
-        If Len(aa) > 7 Then
+        If aa <> "" AndAlso Len(aa) <> 10 Then
             _worksheet.Cells(CInt(_r), CInt(_c5)).FillColor = Color.Red
         End If
     End Sub
