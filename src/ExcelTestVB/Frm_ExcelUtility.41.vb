@@ -64,7 +64,7 @@ Partial Public Class Frm_ExcelUtility
         If RateInt = 0 Then
             If TACurrentFinance <> 0 Then
                 Spreadsheet.Cells(r, 9).FillColor = Color.Red
-                VerifiedFillField("s_Mess_Rate_Amount_minus_Check.Text", r + 1, Spreadsheet.Cells(r, 11).DisplayText.ToString(), "TA Current Finance Amount is minus due to Rate Amt as 0", Spreadsheet.Cells(r, 11).GetReferenceA1().ToString(), "s_Give_Verification_Comment")
+                VerifiedFillField("s_Mess_Rate_Amount_minus_Check.Text", r + 1, Spreadsheet.Cells(r, 9).DisplayText.ToString(), "TA Current Finance Amount is minus due to Rate Amt as 0", Spreadsheet.Cells(r, 9).GetReferenceA1().ToString(), "s_Give_Verification_Comment")
             End If
             Spreadsheet.Cells(r, 19).SetValue("s_Give_Verification_Comment")
         End If
