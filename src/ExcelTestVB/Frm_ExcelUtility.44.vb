@@ -33,7 +33,7 @@ Partial Public Class Frm_ExcelUtility
             Else
                 Range_Sheet1.Cells(r, 29).SetValue("B")
             End If
-        ElseIf Len(OldChallanCheckPan) <> 10 Then
+        ElseIf Len(OldChallanCheckPan) <> 10 AndAlso OldChallanCheckPan <> "T" AndAlso OldChallanCheckPan <> "T2" AndAlso OldChallanCheckPan <> "T3" Then
             WriteLogServer("HigherRateMultiYearFillingIsInvalidat_row:", r + 1, Range_Sheet1.Cells(r, c).DisplayText.ToString(), "UsingForPAN", Range_Sheet1.Cells(r, c).GetReferenceA1().ToString, "HigherRateMultiYear")
             If (CDbl(sheetXver) >= 2018) Then
                 Range_Sheet1.Cells(r, 62).SetValue("B")
