@@ -43,7 +43,7 @@ Partial Public Class Frm_ExcelUtility
                 objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).FillColor = Color.Red
                 Call InsertRemarks("Designation", counter + 1, objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).DisplayText.ToString, "is not applicable in this quarter", objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).GetReferenceA1().ToString, "Error")
             End If
-        ElseIf Len(Trim(objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).DisplayText)) = 1 Then
+        ElseIf Len(Trim(objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).DisplayText)) > 1 Then
             If CDbl(cls_Excel.crctQtr) > 2012 Then
                 correctDesig = UCase(objSpreadSheet.Document.Worksheets(0).Cells(counter, colNo).DisplayText)
                 If UCase(Trim(correctDesig)) = "CHALLAN" Or UCase(Trim(correctDesig)) = "CHQPAY" Or _
