@@ -89,8 +89,8 @@ Namespace ExcelTestVB
                 End If
                 SetValue("Val Month", "TDS_" & g_val_month, "File: " & sourcexl)
                 '' File move code
-                If File.Exists(Replace(sourcexl, ".XLSM", ".LOCK")) Then
-                    File.Delete(Replace(sourcexl, ".XLSM", ".LOCK"))
+                If File.Exists(Replace(sourcexl, ".XLSM", ".LOCK", 1, -1, CompareMethod.Text)) Then
+                    File.Delete(Replace(sourcexl, ".XLSM", ".LOCK", 1, -1, CompareMethod.Text))
                     Exit Sub
                 End If
 
@@ -116,7 +116,7 @@ Namespace ExcelTestVB
 
                     ' UCase on both sides makes the match case-insensitive. When it fails, the
                     ' address files are skipped and the default address is used.
-                    If UCase(Form1.cmbCenter.Name) = UCase(addressid) Then
+                    If UCase(Form1.cmbCenter.Text) = UCase(addressid) Then
 
                         SetValue("Dealer Address 26as", "TDS", "Dealer " & addressid & " IS SELECTED ON Location Screen & BTN in Login ID is " & UCase(Form1.cmbCenter.Name))
                         ' The marker path is the dealer id minus "\BASEFOLDER", with "TDS.txt"
@@ -124,10 +124,10 @@ Namespace ExcelTestVB
                         ' marker exists, the address files are searched in the user folder first
                         ' and then in the dealer folder.
                         If File.Exists(Replace(btndealerid, "\BASEFOLDER", "") & "TDS.txt") Then
-                            lastfolder2 = CommonRegistration.GetUserPath(btndealerid) & "\TDS"
+                            lastfolder2 = CommonRegistration.GetUserPath(btndealerid) & "\TDS\"
                             SetValue("User Folder", "TDS", "User Folder: " & lastfolder2)
-                            ' Candidate names are appended with no separator, so a user folder
-                            ' "P\TDS" is searched for "P\TDSADD.txt". The registered branch below
+                            ' The user folder ends with a separator, so a user folder "P\TDS\"
+                            ' is searched for "P\TDS\ADD.txt". The registered branch below
                             ' adds "\ADD.txt" instead.
                             If File.Exists(lastfolder2 & "ADD.txt") Then
                                 ' The first existing file in the list wins, and only its first
@@ -541,7 +541,7 @@ Namespace ExcelTestVB
 
                 ' A lock file present at this point stops the launch: the run count is reset and
                 ' the user is asked to select the company code file.
-                If File.Exists(Replace(sourcexl, ".XLSM", ".LOCK")) Then
+                If File.Exists(Replace(sourcexl, ".XLSM", ".LOCK", 1, -1, CompareMethod.Text)) Then
 
 
                     Timer2.Enabled = False
