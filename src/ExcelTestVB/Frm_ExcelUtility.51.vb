@@ -58,6 +58,7 @@ Partial Public Class Frm_ExcelUtility
 
                 If varAllowRecord = True Then
                     MsgBox("")
+                    globalVar.W_file.Close()
                     ' Exit Function returns Nothing here, so callers must allow for a Nothing
                     ' result.
                     Exit Function
