@@ -44,6 +44,8 @@ Partial Public Class Frm_ExcelUtility
                 If UCase(Trim(DrRows("Column01"))) = "TYPE01" Or UCase(Trim(DrRows("Column01"))) = "TYPE02" Or UCase(Trim(DrRows("Column01"))) = "TYPE03" Then
                     If Val(Trim(DrRows("Column02"))) > 0 Then
                         Field08 = SetLength(UCase(Trim(DrRows("Column02"))) & "", 10) & GetDelimiter()
+                    Else
+                        Field08 = "" & GetDelimiter()
                     End If
                 Else
                     Field08 = "" & GetDelimiter()
