@@ -378,7 +378,7 @@ Partial Public Class Frm_ExcelUtility
                         DD_Field31 & DD_Field32 & DD_Field33 & DD_Field34 & DD_Field35 & DD_Field36 & DD_Field37 & DD_Field38 & DD_Field39 & DD_Field40 &
                         DD_Field41 & DD_Field42 & DD_Field43 & DD_Field44 & DD_Field45 & DD_Field46 & DD_Field47 & DD_Field48 & DD_Field49 & DD_Field50 &
                         DD_Field51 & DD_Field52 & DD_Field53 & DD_Field54 & DD_Field55 & DD_Field56 & DD_Field57 & DD_Field58 & DD_Field59 & DD_Field60 &
-                        DD_Field61 & DD_Field62 & DD_Field63 & DD_Field64 & DD_Field65 & DD_Field66 & DD_Field67, "'", ""), """", ""))
+                        DD_Field61 & DD_Field62 & DD_Field63 & DD_Field64 & DD_Field65 & DD_Field66 & DD_Field67, "'", ""), """", "") & Environment.NewLine)
                     str.Append(fun_TDS_26Q_Regu_Excel_Data_Line2(counter, cnnstring, DD_RecordNo, AckNumbers, dr))
                     counter = gCounter
                     counter = CDbl(fun_TDS_26Q_Regu_Excel_NextCounter(counter, cnnstring, DD_RecordNo, AckNumbers, dr))
