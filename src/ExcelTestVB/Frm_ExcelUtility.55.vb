@@ -245,7 +245,7 @@ Partial Public Class Frm_ExcelUtility
                         n = "0.00" & clsDat.seprator
                         o = "0.00" & clsDat.seprator
                     Else
-                        m = FormatNumber(Val("" & dr(clsTDSReturnZip.csDeductionsRow9)), 2, TriState.True, TriState.False, TriState.False) & clsDat.seprator
+                        m = FormatNumber(Val("" & dr(clsTDSReturnZip.csRateRow9)), 2, TriState.True, TriState.False, TriState.False) & clsDat.seprator
                         n = FormatNumber(Val("" & dr(clsTDSReturnZip.csTaxRow9)), 2, TriState.True, TriState.False, TriState.False) & clsDat.seprator
                         o = FormatNumber(Val("" & dr(clsTDSReturnZip.csDeductionsRow9)), 2, TriState.True, TriState.False, TriState.False) & clsDat.seprator
                     End If
@@ -416,7 +416,7 @@ Partial Public Class Frm_ExcelUtility
                     i = DeductorNameWord & clsDat.seprator
                     j = TanWord
                     k = TotalCount & clsDat.seprator
-                    l = clsTDSReturnZip.csRow15Identifier & clsDat.seprator
+                    l = clsTDSReturnZip.csOldIdentifier3 & clsDat.seprator
                     m = FormatNumber(Val("" & dr(clsTDSReturnZip.csOldDeductions3)), 2, TriState.True, TriState.False, TriState.False) & clsDat.seprator
                     n = "" & clsDat.seprator
                     o = "" & clsDat.seprator
