@@ -57,7 +57,7 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         ' The two zeroing branches produce identical output, so together they
                         ' cover every AY from 2020 upward. AY 2018 and 2019 always take the
                         ' formatted branch. The literal is seven spaces and a 0, which is not the
@@ -66,7 +66,7 @@ Partial Public Class Frm_ExcelUtility
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
@@ -97,10 +97,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -126,10 +126,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -153,10 +153,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -180,10 +180,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -228,10 +228,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -255,10 +255,10 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                     Else
@@ -284,11 +284,11 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
@@ -313,11 +313,11 @@ Partial Public Class Frm_ExcelUtility
 
                     '-----------------------------------BSR Code-------------------------------------
 
-                    If "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
+                    If ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2023 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
-                    ElseIf "" & pDrCr_Row("").Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
+                    ElseIf ("" & pDrCr_Row("")).Trim.ToUpper = "" And BU.ITR_AY >= 2020 And BU.ITR_AY <= 2022 Then
                         vTaxDeposited = "       0" & FieldSeparator()
                         vSurcharge = "       0" & FieldSeparator()
                         vEducationCess = "       0" & FieldSeparator()
