@@ -20,7 +20,7 @@ Partial Public Class Frm_ExcelUtility
 #Region "Function"
 
     Private Function Purchase2314_GetHSNItems(ByVal i As Double, ByVal strBuyer_City As String, ByVal strBuyer As String, ByVal ContactNo As String, Optional ByVal index As Double = 0) As String
-        On Error Resume Next
+        On Error GoTo 0
 
         Dim fsoDB As New Scripting.FileSystemObject
 
@@ -170,10 +170,11 @@ Partial Public Class Frm_ExcelUtility
             bal = i
             strResult = sb.ToString()
         Catch ex As Exception
+            Throw
         End Try
 
-        ' If any step throws, Nothing is returned instead of partial text, and bal keeps its
-        ' earlier value.
+        ' If any step throws, the exception reaches the caller instead of partial text, and bal
+        ' keeps its earlier value.
         Return strResult
     End Function
 
