@@ -144,8 +144,8 @@ Partial Public Class Frm_ExcelUtility
     End Function
 
     ''' <summary>
-    ''' Builds the same numbered lines for three other components. Here the values are passed to Val
-    ''' without the "" prefix, and no line break is added between lines.
+    ''' Builds the same numbered lines for three other components. Here no line break is added
+    ''' between lines.
     ''' </summary>
     Private Function Form16_27_BAudit(ByVal RowIndex As Double, ByVal cpankan55 As String, ByVal cpankan75 As String, ByVal cpankan76 As String, ByRef dtrow_Challan As DataRow) As String
         Dim fs
@@ -158,7 +158,7 @@ Partial Public Class Frm_ExcelUtility
         LoopRow = 1
 
         Try
-            If Val(dtrow_Challan(Common.StringTable.GetString(64290))) > 0 Then
+            If Val("" & dtrow_Challan(Common.StringTable.GetString(64290))) > 0 Then
 
                 RowIndex += 1
                 GHH = RowIndex & Common.TextFormat.Separator()
@@ -169,13 +169,13 @@ Partial Public Class Frm_ExcelUtility
                 GHH13 = cpankan75
                 GHH14 = LoopRow & Common.TextFormat.Separator()
                 GHH15 = Common.StringTable.GetString(64314) & Common.TextFormat.Separator()
-                GHH16 = FormatNumber(Val(dtrow_Challan(Common.StringTable.GetString(64290))), 2, True, False, False) & Common.TextFormat.Separator()
+                GHH16 = FormatNumber(Val("" & dtrow_Challan(Common.StringTable.GetString(64290))), 2, True, False, False) & Common.TextFormat.Separator()
                 TEMPSTR = ""
                 SB.Append(GHH & GHH11 & GHH12 & GHH13 & GHH14 & GHH15 & GHH16 & TEMPSTR & TEMPSTR1 & TEMPSTR2)
                 LoopRow += 1
             End If
 
-            If Val(dtrow_Challan(Common.StringTable.GetString(64325))) > 0 Then
+            If Val("" & dtrow_Challan(Common.StringTable.GetString(64325))) > 0 Then
                 RowIndex += 1
                 GHH = RowIndex & Common.TextFormat.Separator()
                 GHH11 = Common.StringTable.GetString(64307) & Common.TextFormat.Separator()
@@ -183,14 +183,14 @@ Partial Public Class Frm_ExcelUtility
                 GHH13 = cpankan75
                 GHH14 = LoopRow & Common.TextFormat.Separator()
                 GHH15 = Common.StringTable.GetString(64342) & Common.TextFormat.Separator()
-                GHH16 = FormatNumber(Val(dtrow_Challan(Common.StringTable.GetString(64325))), 2, True, False, False) & Common.TextFormat.Separator()
+                GHH16 = FormatNumber(Val("" & dtrow_Challan(Common.StringTable.GetString(64325))), 2, True, False, False) & Common.TextFormat.Separator()
                 TEMPSTR = ""
                 SB.Append(GHH & GHH11 & GHH12 & GHH13 & GHH14 & GHH15 & GHH16 & TEMPSTR & TEMPSTR1 & TEMPSTR2)
                 LoopRow += 1
 
             End If
 
-            If Val(dtrow_Challan(Common.StringTable.GetString(64353))) > 0 Then
+            If Val("" & dtrow_Challan(Common.StringTable.GetString(64353))) > 0 Then
                 RowIndex += 1
                 GHH = RowIndex & Common.TextFormat.Separator()
                 GHH11 = Common.StringTable.GetString(64307) & Common.TextFormat.Separator()
@@ -198,7 +198,7 @@ Partial Public Class Frm_ExcelUtility
                 GHH13 = cpankan75
                 GHH14 = LoopRow & Common.TextFormat.Separator()
                 GHH15 = Common.StringTable.GetString(64183) & Common.TextFormat.Separator()
-                GHH16 = FormatNumber(Val(dtrow_Challan(Common.StringTable.GetString(64353))), 2, True, False, False) & Common.TextFormat.Separator()
+                GHH16 = FormatNumber(Val("" & dtrow_Challan(Common.StringTable.GetString(64353))), 2, True, False, False) & Common.TextFormat.Separator()
                 TEMPSTR = ""
                 SB.Append(GHH & GHH11 & GHH12 & GHH13 & GHH14 & GHH15 & GHH16 & TEMPSTR & TEMPSTR1 & TEMPSTR2)
                 LoopRow += 1
