@@ -49,7 +49,7 @@ Public Class SearchTests
             AppStart.Pump(200)
             Assert.Equal({"Anil Kumar", "Bela Sharma"}, VisibleDeductees(form))
 
-            ' A value that matches no deductee leaves none shown; a PAN of under five characters searches nothing.
+            ' A value that matches no deductee leaves none shown; a PAN of under five characters is searched as typed.
             form.rdoNameofParty.Checked = True
             form.cboDeductee.Text = "Nobody"
             form.BtnSearch.PerformClick()
@@ -59,8 +59,7 @@ Public Class SearchTests
             form.txtPan.Text = "AB"
             form.BtnSearch.PerformClick()
             AppStart.Pump(200)
-            Assert.Equal("AB", form.txtPan.Text)
-            Assert.True(form.Visible)
+            Assert.Equal({"Anil Kumar"}, VisibleDeductees(form))
         Finally
             form.Dispose()
         End Try

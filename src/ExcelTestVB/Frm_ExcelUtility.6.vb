@@ -80,6 +80,8 @@ Partial Public Class Frm_ExcelUtility
             If (pingStatus = System.Net.NetworkInformation.IPStatus.Success) Then blnIsInternet = True
         Catch objPingError As Exception
             blnIsInternet = False
+        Finally
+            objPingResponse.Dispose()
         End Try
         If blnIsInternet = False Then
 
@@ -196,9 +198,8 @@ Partial Public Class Frm_ExcelUtility
                     Exit Sub
                 End If
                 ' Only the first five characters are searched, upper-cased, so "abcde1234f"
-                ' becomes "ABCDE". Input shorter than five characters throws, and the empty Catch
-                ' below ends the search with no message.
-                SearchDeducteebyFilter(txtPan.Text.ToUpper.Substring(0, 5), "dedPANNO")
+                ' becomes "ABCDE". Input shorter than five characters is searched as typed.
+                SearchDeducteebyFilter(Mid(txtPan.Text.ToUpper, 1, 5), "dedPANNO")
 
             ElseIf (rbochallanno.Checked = True) Then
 
@@ -227,8 +228,8 @@ Partial Public Class Frm_ExcelUtility
                 Exit Sub
             End If
             ' Unlike BtnSearch, this path searches only the first four characters, so "Traders"
-            ' becomes "Trad". It needs at least four characters and has no Try around it.
-            SearchDeducteebyFilter(cboDeductee.Text.Substring(0, 4), "dedname")
+            ' becomes "Trad". Shorter names are searched as typed, and it has no Try around it.
+            SearchDeducteebyFilter(Mid(cboDeductee.Text, 1, 4), "dedname")
 
         ElseIf (rdoPAN.Checked = True) Then
 
@@ -238,7 +239,7 @@ Partial Public Class Frm_ExcelUtility
                 result = MsgBox("Please Enter PAN Number" + Chr(13) + "Try Again", MsgBoxStyle.OkOnly, Nothing)
                 Exit Sub
             End If
-            SearchDeducteebyFilter(txtPan.Text.ToUpper.Substring(0, 5), "dedPANNO")
+            SearchDeducteebyFilter(Mid(txtPan.Text.ToUpper, 1, 5), "dedPANNO")
 
         ElseIf (rbochallanno.Checked = True) Then
 
