@@ -160,7 +160,7 @@ Partial Public Class Frm_ExcelUtility
             getcount = getcount + 1
 
             For j = 0 To UBound(cca888daf909c099b7f867be7ba44624d)
-                If UCase(Trim(cca888daf909c099b7f867be7ba44624d(j).BDBankNum)) = UCase(Trim(vStatus)) Then
+                If UCase(Trim(cca888daf909c099b7f867be7ba44624d(j).BDBankName)) = UCase(Trim(vStatus)) Then
                 Else
                     vStatus = cca888daf909c099b7f867be7ba44624d(j).BDBankName
                     Dests(getcount) = vStatus
