@@ -121,7 +121,7 @@ Partial Public Class Frm_ExcelUtility
 
             Else
 
-                field18 = frmExcelSave.ReplaceText(frmExcelSave.ReplaceText(frmExcelSave.ReplaceText(CDate(frmExcelSave.frmConsolidated.Cells(30, 1).DisplayText).ToString("DD/MM/YYYY"), "", ""), "", ""), "", "") & rowDevider
+                field18 = frmExcelSave.ReplaceText(frmExcelSave.ReplaceText(frmExcelSave.ReplaceText(CDate(frmExcelSave.frmConsolidated.Cells(30, 1).DisplayText).ToString("dd/MM/yyyy"), "", ""), "", ""), "", "") & rowDevider
                 field19 = "" & rowDevider
                 field20 = "" & rowDevider
 
