@@ -31,6 +31,7 @@ Partial Public Class Frm_ExcelUtility
                 If Val("" & dr(excelcoldeducamt)) <= 0 Then
                     flgErrExcelData = True
                     Call WriteLog("Deduction Amount is blank For Line No " & tempLineNo & " Cell No " & lineNo)
+                End If
 
                     lineNo = lineNo + 1
 
@@ -183,7 +184,6 @@ Partial Public Class Frm_ExcelUtility
                     annexurecount = annexurecount + 1
                     lineCounter = lineCounter + 1
                     srno = srno + 1
-                End If
             Next
             Return csv.ToString
 
