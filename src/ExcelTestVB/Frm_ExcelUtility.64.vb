@@ -13,9 +13,8 @@ Partial Public Class Frm_ExcelUtility
     ''' unchanged. If cr is below 1, the result is empty.
     ''' </summary>
     Private Function FunDeduction(ByVal cr As Double, ByRef a_arrStrBlkNm() As String, Optional ByVal sradmPayIndNo As Double = 0, Optional ByVal sradmTDSChnumber As Double = 0, Optional ByVal sratmCallFrom As String = "", Optional ByVal sratmcustomerType As String = "") As String
-        ' A failing statement is skipped and the loop carries on, so a field whose statement fails
-        ' keeps the value it had before.
-        On Error Resume Next
+        ' A failing statement stops the method and its error is passed to the caller.
+        On Error GoTo 0
         Dim SrcFileName As New Scripting.FileSystemObject
 
         Dim aSRNo As Object
