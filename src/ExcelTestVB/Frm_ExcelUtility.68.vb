@@ -34,11 +34,11 @@ Partial Public Class Frm_ExcelUtility
     End Function
     Private Function GetCountAsPerDeducteeNameFromDataBase(ByVal strDeducteeName80 As String, ByVal strcDt As Double) As Double
         Dim dt As DataTable = objclsMNC_Download.MonthlyAmountAsPerFrmTrackerForTDS
-        Dim strfilter = ProjectForSATAXUtility.clsLocal.hdDeducteeName + strDeducteeName80 + ProjectForSATAXUtility.clsLocal.head80GGUserNo
+        Dim strfilter = ProjectForSATAXUtility.clsLocal.hdDeducteeName + If(strDeducteeName80, "").Replace("'", "''") + ProjectForSATAXUtility.clsLocal.head80GGUserNo
         Dim strExpression = ProjectForSATAXUtility.clsLocal.hdQ5Head & strcDt
         If strExpression Is Nothing Then : strExpression = "" : End If
         ' Val turns an empty or non-numeric result into 0.
-        Dim dTotalAmount_80 As Double = Val(NullCheckString(dt.Compute(strfilter, strExpression)))
+        Dim dTotalAmount_80 As Double = Val(NullCheckString(dt.Compute(strExpression, strfilter)))
         dTotalAmount_80 = Val(dTotalAmount_80)
         Return dTotalAmount_80
     End Function
