@@ -23,7 +23,8 @@ Partial Public Class Frm_ExcelUtility
         Try
             ' The prompt text is stripped before parsing. Val reads only leading digits, so "All"
             ' or an empty entry gives 0, and "12" gives 12.
-            nFvou = CInt(Val(Replace(iC_Fvou, "Enter 'All' or Expenses Voucher head Number.", "")))
+            iC_Fvou = Replace(iC_Fvou, "Enter 'All' or Expenses Voucher head Number.", "")
+            nFvou = CInt(Val(iC_Fvou))
             sPanNo = ""
             sb = New System.Text.StringBuilder
             ' The deductee serial restarts at 1 on every call.
@@ -231,7 +232,7 @@ Partial Public Class Frm_ExcelUtility
                         sLineNo = gnDeducteeNo & FieldSep()
                         sRecordType = "" & FieldSep()
                         sType = iC_Type & FieldSep()
-                        sVoucher = iC_Fvou
+                        sVoucher = iC_Fvou & FieldSep()
                         sDeducteeSrNo = dTotalrecord & FieldSep()
                         sMode = "" & FieldSep()
                         sBlank1 = FieldSep() & ""
