@@ -48,7 +48,7 @@ Partial Public Class Frm_ExcelUtility
 
                         SQL_Array_DATA(ChallanArrayIndex).Field01 = LineNumber & GetSeparator()
                         SQL_Array_DATA(ChallanArrayIndex).Field02 = NewChallanx_ & GetSeparator()
-                        SQL_Array_DATA(ChallanArrayIndex).Field03 = StrSQL_LOOKUPPING_
+                        SQL_Array_DATA(ChallanArrayIndex).Field03 = StrSQL_LOOKUPPING_ & GetSeparator()
                         ' As in the written line, chsumstring is stored with no separator added.
                         SQL_Array_DATA(ChallanArrayIndex).Field04 = chsumstring
                         SQL_Array_DATA(ChallanArrayIndex).Field05 = iCntSerial & GetSeparator()
