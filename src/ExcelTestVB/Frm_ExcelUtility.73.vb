@@ -53,7 +53,7 @@ Partial Public Class Frm_ExcelUtility
             ' Rows are taken in the integer order of this column. A non-numeric value makes CInt
             ' throw, which lands in the Catch block.
             Dim Filterdata = From r As DataRow In fgsheet__NewFormat.AsEnumerable
-                     Where r.Item(65267) = ""
+                     Where r.Item(65267) = "" OrElse Val(r.Item(65267)) = lookupValueqtr
                      Order By CInt(r.Item(64733))
           Select r
 
@@ -201,7 +201,7 @@ Partial Public Class Frm_ExcelUtility
                             ' Both branches set the same fields and differ only in the four
                             ' certificate values. Any change to the remaining fields has to be
                             ' made in both branches.
-                            If FYStartYear >= 2016 And Val(p.Item(21003)) < 20 And (Trim(td) = "Quater 1" Or Trim(td) = "Quater 2" Or Trim(td) = "Quater 3") Then
+                            If FYStartYear >= 2016 And Val(p.Item(21003)) < 20 And (lookupValueqtr = 1 Or lookupValueqtr = 2 Or lookupValueqtr = 3) Then
 
                                 CertificatenumberOther = Trim(NullToString(p.Item(66166))) & FieldSeparator()
                                 certificatedateOther = Trim(UCase(NullToString(p.Item(66181)))) & FieldSeparator()
