@@ -488,7 +488,7 @@ Partial Public Class Frm_ExcelUtility
 
             ' Whatever is still buffered after the loop, including rows before an Exit For, is
             ' written here.
-            If j < 10000 Then
+            If j <= 10000 Then
                 oWriter.Write(sb)
                 sb.Clear()
             End If
