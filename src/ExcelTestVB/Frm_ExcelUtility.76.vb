@@ -121,11 +121,11 @@ Namespace ExcelTestVB
                             zp(CInt(ZippedInvIndex)).Ztype = GetSectionCode(Trim(grd_finsheet.Cells(lr, 22).DisplayText)) & TabSep()
                             zp(CInt(ZippedInvIndex)).ZDeclVal = Trim(grd_finsheet.Cells(lr, 23).DisplayText) & TabSep()
                             zp(CInt(ZippedInvIndex)).ZLorryHire = GetReasonCode(Trim(grd_finsheet.Cells(lr, 24).DisplayText)) & TabSep()
-                            ' From 2016 columns 25 to 31 are cleaned, upper-cased and joined with
+                            ' From 2013 columns 25 to 31 are cleaned, upper-cased and joined with
                             ' tabs. Trim strips spaces only, so an empty column still leaves its
                             ' tab. The joined text always holds six tabs and the seven values keep
                             ' their positions.
-                            If CDbl(FinYear) >= 2016 Then
+                            If CDbl(FinYear) >= 2013 Then
                                 lrRemark = ""
                                 lrRemark = Trim(UCase(CleanText(grd_finsheet.Cells(lr, 25).DisplayText))) & ""
                                 lrRemark = Trim(lrRemark)
@@ -385,6 +385,16 @@ Namespace ExcelTestVB
                                     ZLRRem1 = "" & TabSep()
                                     ZDtlsnderadd = "" & TabSep()
                                 End If
+                            Else
+                                ZLorRmks = "" & TabSep()
+                                Zremrk = "" & TabSep()
+                                ZLRREM = "" & TabSep()
+                                zletter = "" & TabSep()
+                                ZPMt = "" & TabSep()
+                                ZADt = "" & TabSep()
+                                ZPD = "" & TabSep()
+                                ZLRRem1 = "" & TabSep()
+                                ZDtlsnderadd = "" & TabSep()
                             End If
                             ' Unlike the zp lines, the whole joined line goes through fn4excln
                             ' again before the newline is added.
