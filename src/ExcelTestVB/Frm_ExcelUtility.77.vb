@@ -126,8 +126,8 @@ Partial Public Class Frm_ExcelUtility
 
                     acknofile(AckFileIndex).Ack24 = "" & Newline()
                     ' Four decimals, so a PANSTATUS of "0" is written as "0.0000". An empty
-                    ' PANSTATUS passes the Val test above but makes FormatNumber throw.
-                    acknofile(AckFileIndex).Ack25 = FormatNumber(Trim(row.Item("PANSTATUS")), 4, TriState.True, TriState.False, TriState.False) & Newline()
+                    ' PANSTATUS is read by Val as 0 and is also written as "0.0000".
+                    acknofile(AckFileIndex).Ack25 = FormatNumber(Val("" & row.Item("PANSTATUS")), 4, TriState.True, TriState.False, TriState.False) & Newline()
                     acknofile(AckFileIndex).Ack26 = "" & Newline()
 
                     ' From FinYear 2013 on, the rate field is left empty. Earlier years carry RATE
@@ -178,7 +178,7 @@ Partial Public Class Frm_ExcelUtility
                             Dim dMonth As Object = Month(CDate(row.Item("DATEDEDUCTION").ToString))
                             Dim dYear As Object = Year(CDate(row.Item("DATEDEDUCTION").ToString))
 
-                            dt1 = CDate(dDay & "-" & dMonth & "-" & dYear)
+                            dt1 = DateSerial(dYear, dMonth, dDay)
                             strDateText = dt1.ToString("dd-MMM-yyyy")
                             acknofile(AckFileIndex).Ack36 = Replace(Replace(Replace(strDateText, "-", ""), "/", ""), " ", "") & Newline()
                         Else
@@ -316,21 +316,21 @@ Partial Public Class Frm_ExcelUtility
                         strName = CleanName(Trim(row.Item("DEDUCTEENAME")))
                         Ack12 = ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(Trim(strName), ".", ""), ";", ""), "'", "") & Newline()
 
-                        Ack13 = FormatNumber(Trim(row.Item("CERTIFICATENATURE")), 2, TriState.True, TriState.False, TriState.False) & Newline()
-                        Ack14 = FormatNumber(Trim(row.Item("GROSSAMOUNT")), 2, TriState.True, TriState.False, TriState.False) & Newline()
-                        Ack15 = FormatNumber(Trim(row.Item("TAXDEDUCTED")), 2, TriState.True, TriState.False, TriState.False) & Newline()
-                        Ack16 = FormatNumber(Trim(row.Item("TAXDEPOSITED")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack13 = FormatNumber(Trim(row.Item("GROSSAMOUNT")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack14 = FormatNumber(Trim(row.Item("TAXDEDUCTED")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack15 = FormatNumber(Trim(row.Item("TAXDEPOSITED")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack16 = FormatNumber(Trim(row.Item("TAXDEPOSITEDDEDUCTEE")), 2, TriState.True, TriState.False, TriState.False) & Newline()
                         Ack17 = "" & Newline()
-                        Ack18 = FormatNumber(Trim(row.Item("DATEREMITTANCEOFTDS")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack18 = FormatNumber(Trim(row.Item("TAXDEDUCTIONATLOWERRATEVALUE")), 2, TriState.True, TriState.False, TriState.False) & Newline()
                         Ack19 = "" & Newline()
                         Ack20 = "" & Newline()
-                        Ack21 = FormatNumber(Trim(row.Item("POSSIBLETDSMATCH")), 2, TriState.True, TriState.False, TriState.False) & Newline()
+                        Ack21 = FormatNumber(Trim(row.Item("DEDUCTIONRATE")), 2, TriState.True, TriState.False, TriState.False) & Newline()
 
-                        dt1 = CDate(row.Item("DEDUCTIONRATE"))
+                        dt1 = CDate(row.Item("DATEPAYMENTCREDIT"))
                         strPayDate = dt1.ToString("dd-MMM-yyyy")
                         Ack22 = ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(strPayDate, "-", ""), "/", ""), " ", "") & Newline()
 
-                        dt1 = CDate(row.Item("TAXDEPOSITEDDEDUCTEE"))
+                        dt1 = CDate(row.Item("DATEREMITTANCEOFTDS"))
                         strDepositDate = dt1.ToString("dd-MMM-yyyy")
                         Ack23 = ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(strDepositDate, "-", ""), "/", ""), " ", "") & Newline()
 
@@ -437,7 +437,7 @@ Partial Public Class Frm_ExcelUtility
 
             Next
 
-            If recCnt < 10000 Then
+            If recCnt <= 10000 Then
                 recCnt = 0
                 CreateFile.Write(SBFile)
                 SBFile.Clear()
