@@ -29,7 +29,7 @@ Inherits System.Windows.Forms.Form
 
         Dim deducteeName As String
         Dim deducteePan As String
-        Dim challanTotal As Integer
+        Dim challanTotal As Double
 
         Dim serialNo As Double
 
@@ -41,8 +41,8 @@ Inherits System.Windows.Forms.Form
         Dim computedTotal As Double
         Try
 
-            ' Assigning Val to an Integer rounds half to even, so text giving 1234.5 becomes 1234
-            ' and can never equal a computed total of 1234.5 in the later comparisons.
+            ' Val keeps any fractional part, so text giving 1234.5 stays 1234.5 and can equal a
+            ' computed total of 1234.5 in the later comparisons.
             challanTotal = Val(Replace(challanText, Modules.StringTable.GetString(6871), ""))
             output = New StringBuilder()
             serialNo = 1
@@ -78,6 +78,7 @@ Inherits System.Windows.Forms.Form
                 End If
             Next
             For Each detailRow As DataRow In orderedRows
+                rowIndex = detailRow.Table.Rows.IndexOf(detailRow)
                 If Val("" & detailRow(Modules.StringTable.GetString(21003))) <= 0 AndAlso (Not allowZeroRows Or stopAtZeroRow) Then
                     If currentRowIndex > lastSourceRow Then
                         Exit For
@@ -99,9 +100,9 @@ Inherits System.Windows.Forms.Form
                     Exit For
                 End If
                 If Val(Modules.TextHelper.ToText(detailRow(Modules.StringTable.GetString(21003)))) > 0 Then
-                    ' This also ends the loop rather than skipping. CStr on a DBNull cell throws
-                    ' here, outside the row Try, and aborts the whole call.
-                    If Trim(CStr(detailRow(Modules.StringTable.GetString(22734)))) = "" Then
+                    ' This also ends the loop rather than skipping. A DBNull cell counts as
+                    ' empty text here.
+                    If Trim("" & detailRow(Modules.StringTable.GetString(22734))) = "" Then
                         Exit For
                     End If
                     If Val("" & detailRow(Modules.StringTable.GetString(65267))) = challanIndex Then
