@@ -25,15 +25,15 @@ Partial Public Class Frm_ExcelUtility
             Core.ModMain.DataSheet.GetDataRange()
             Dim query1 = (From infor000 In Core.ModMain.DeducteeTable).Where(Function(infor000 As DataRow)
                                                                                  ' A row is kept when either of two date columns is
-                                                                                 ' on or before UptoDate. Each date becomes the Val
-                                                                                 ' of three formatted parts joined as text, so
-                                                                                 ' leading zeros drop: a month of "04" and a day of
-                                                                                 ' "05" add "45" after the first part. Because Or
+                                                                                 ' on or before UptoDate. Each date becomes three
+                                                                                 ' formatted parts joined as text, with month and
+                                                                                 ' day kept at two digits: a month of "04" and a day
+                                                                                 ' of "05" add "0405" after the first part. Because Or
                                                                                  ' evaluates both sides, both columns must convert to
                                                                                  ' Date. A blank in either throws, and the Catch ends
                                                                                  ' the whole build.
-                                                                                 Return Val(CType(infor000(Core.StrRes.GetText(13981)), Date).ToString(Core.StrRes.GetText(7009))).ToString & Val(CType(infor000(Core.StrRes.GetText(13981)), Date).ToString("MM")) & Val(CType(infor000(Core.StrRes.GetText(13981)), Date).ToString("dd")) <= Core.ModMain.UptoDate Or
-                                                                                        Val(CType(infor000(Core.StrRes.GetText(13983)), Date).ToString(Core.StrRes.GetText(7009))).ToString & Val(CType(infor000(Core.StrRes.GetText(13983)), Date).ToString("MM")) & Val(CType(infor000(Core.StrRes.GetText(13983)), Date).ToString("dd")) <= Core.ModMain.UptoDate
+                                                                                 Return Val(CType(infor000(Core.StrRes.GetText(13981)), Date).ToString(Core.StrRes.GetText(7009))).ToString & CType(infor000(Core.StrRes.GetText(13981)), Date).ToString("MM") & CType(infor000(Core.StrRes.GetText(13981)), Date).ToString("dd") <= Core.ModMain.UptoDate Or
+                                                                                        Val(CType(infor000(Core.StrRes.GetText(13983)), Date).ToString(Core.StrRes.GetText(7009))).ToString & CType(infor000(Core.StrRes.GetText(13983)), Date).ToString("MM") & CType(infor000(Core.StrRes.GetText(13983)), Date).ToString("dd") <= Core.ModMain.UptoDate
                                                                              End Function).Select(Function(infor000 As DataRow)
                                                                                                       Return infor000
                                                                                                   End Function)
