@@ -131,10 +131,10 @@ Partial Public Class Frm_ExcelUtility
                         DDRec.g_36 = TdsGlobals.FormatAckNo(Trim(ogg1("AckNo"))) & TextFunc.Delimiter()
                         DDRec.g_37 = Trim(ogg1("CountryCode")) & TextFunc.Delimiter()
                         DDRec.g_38 = TdsGlobals.FormatFlag(Trim(ogg1("GrossingUp"))) & TextFunc.Delimiter()
-                        ' From FY 2016 the seven address parts are upper-cased and joined with one
+                        ' The seven address parts are upper-cased and joined with one
                         ' space. Trimming after each join keeps empty parts from adding spaces:
                         ' "12 MAIN RD", "", "PUNE" gives "12 MAIN RD PUNE".
-                        If CDbl(GetTDS_FYYear) >= 2016 Then
+                        If CDbl(GetTDS_FYYear) > 2012 Then
                             StrAdd = ""
                             StrAdd = Trim(UCase(TextFunc.NullToStr(ogg1("Address1")))) & ""
                             StrAdd = Trim(StrAdd)
@@ -304,7 +304,7 @@ Partial Public Class Frm_ExcelUtility
                         g_01 = CStr(TdsGlobals.SalesTaxDNo) & TextFunc.Delimiter()
                         g_02 = "DD" & TextFunc.Delimiter()
                         g_03 = MastId & TextFunc.Delimiter()
-                        g_04 = LastDeductorCode
+                        g_04 = LastDeductorCode & TextFunc.Delimiter()
                         g_05 = CStr(RcNo) & TextFunc.Delimiter()
                         g_06 = "34B3" & TextFunc.Delimiter()
                         g_07 = "" & TextFunc.Delimiter()
