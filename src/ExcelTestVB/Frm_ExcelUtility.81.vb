@@ -88,7 +88,7 @@ Partial Public Class Frm_ExcelUtility
                     FinancialyearArray = Split(oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 4).DisplayText), "", ""), "", ""), "", ""), " ", -1, CompareMethod.Text)
                     TransactionSectionCode = ""
                     ' This code feeds the 94I, 94IA and 94IB test further down.
-                    TransactionSectionCode = GetPayHeadCode(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 2).DisplayText)
+                    TransactionSectionCode = ModTDS.GetSectionCode(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 0).DisplayText)
                     FinancialyearString = ""
                     For InputTdsAmount = 0 To UBound(FinancialyearArray)
                         FinancialyearString = FinancialyearString & Space(1) & FinancialyearArray(InputTdsAmount)
