@@ -96,7 +96,7 @@ Partial Public Class Frm_ExcelUtility
                     End If
                     TCSRec.cTSRefNo = "" & GetDelimiter()
                     ' The rate keeps four decimals, so 1 becomes "1.0000".
-                    TCSRec.cRate = FormatNumber(Trim(dr.Item(2)), 4, TriState.True, TriState.False, TriState.False) & GetDelimiter()
+                    TCSRec.cRate = FormatNumber(Val("" & dr.Item(2)), 4, TriState.True, TriState.False, TriState.False) & GetDelimiter()
                     TCSRec.cMisc = "" & GetDelimiter()
                     ' From FY 2013 onward the serial number field is always empty.
                     If CurrentFY > 2012 Then
@@ -399,6 +399,7 @@ Partial Public Class Frm_ExcelUtility
                         LastEntryNo = CountEntry
                     End If
                 End If
+                RowNo += 1
             Next
             Return sb.ToString
         Catch ex As Exception
