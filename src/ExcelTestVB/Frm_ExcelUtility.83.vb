@@ -269,6 +269,7 @@ Partial Public Class Frm_ExcelUtility
                         countrw += 1
                         LastRowCount = countrw
                     End If
+                    ExcelRowIndex += 1
                 End If
             Next
 
