@@ -41,10 +41,10 @@ Partial Public Class Frm_ExcelUtility
                 ' on to the stop checks and the main output.
                 Try
                     ' Plain And evaluates all three terms. isFirst is set only inside this block,
-                    ' so when Is_Default_YEAR is True the block never runs. Otherwise every
-                    ' matching row overwrites DefaultRow, and only the last match's values
-                    ' survive.
-                    If Val("" & row(LookupText(14266))) <= 0 And NATURE_ID = 0 AndAlso (Is_Default_YEAR = False Or isFirst = True) Then
+                    ' so when Is_Default_YEAR is True only the first matching row fills
+                    ' DefaultRow. Otherwise every matching row overwrites DefaultRow, and only
+                    ' the last match's values survive.
+                    If Val("" & row(LookupText(14266))) <= 0 And NATURE_ID = 0 AndAlso (Is_Default_YEAR = False Or isFirst = False) Then
                         Has_Default_Entry = True
                         isFirst = True
                         DefaultRow.REF = CURR_CSV_Row_IX & c_Columns.Comma
@@ -79,7 +79,7 @@ Partial Public Class Frm_ExcelUtility
                         DefaultRow.Total_CR = FormatNumber(Val(row(LookupText(20960))), 2, TriState.True, TriState.False, TriState.False) & c_Columns.Comma
                         ' Unlike the main row, this date has no blank check. An empty or invalid
                         ' value throws, and the fields after it keep the previous row's values,
-                        ' while Has_Default_Entry is already True.
+                        ' so the Catch below clears Has_Default_Entry.
                         DefaultRow.VDATE = FormatDate(CDate("" & row(LookupText(23172)))) & c_Columns.Comma
                         If "" & row(LookupText(20913)) <> "" Then
                             DefaultRow.TRANDT = FormatDate(CDate("" & row(LookupText(20913)))) & c_Columns.Comma
@@ -157,13 +157,15 @@ Partial Public Class Frm_ExcelUtility
                     ' Logs the CSV row index at the time of failure, which is the index the next
                     ' written line would get.
                     LogError(ex, Me.Name, LookupText(66604) & CURR_CSV_Row_IX)
+                    Has_Default_Entry = False
                 End Try
                 If Val("" & row(LookupText(65267))) = 0 And Val("" & row(LookupText(64750))) > 0 Then
                     Blank_Default_YEAR = True
                 End If
                 ' First stop condition: a non-positive column value together with a blank code
-                ' ends the loop for all remaining rows, since rows are sorted by branch.
-                If Val("" & row(LookupText(20896))) <= 0 And row(LookupText(20822)).Trim = "" Then
+                ' in this branch ends the loop for all remaining rows, since rows are sorted by
+                ' branch.
+                If Val("" & row(LookupText(65267))) = acc_branch And Val("" & row(LookupText(20896))) <= 0 And row(LookupText(20822)).Trim = "" Then
                     Exit For
                 End If
                 ' Rows with a negative closing value are skipped without stopping the loop.
