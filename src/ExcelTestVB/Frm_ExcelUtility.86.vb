@@ -60,9 +60,9 @@ Partial Public Class Frm_ExcelUtility
             Dim TotalRows As Integer
             TotalRows = xlSheet.GetDataRange.BottomRowIndex
 
-            ' Each row's "Invoice No." is used as a Boolean here, so rows whose value converts to
-            ' False, such as zero, never reach the loop.
-            datarows = From dw In DtExcel.AsEnumerable() Where dw.Item("Invoice No.") Select dw
+            ' Each row's "Invoice No." is read with Val here, so rows whose value reads as zero,
+            ' such as zero, blank or non-numeric text, never reach the loop.
+            datarows = From dw In DtExcel.AsEnumerable() Where Val("" & dw.Item("Invoice No.")) <> 0 Select dw
             For Each dr As DataRow In datarows
                 ' Zero is filtered out above, so this branch only sees non-zero values that Val
                 ' reads as zero or less, such as negatives. Its fields come from the table row,
@@ -254,7 +254,11 @@ Partial Public Class Frm_ExcelUtility
                         ' always written as a four-digit year, two-digit month and two-digit day,
                         ' joined by hyphens.
                         qsLinkType = ReplaceAll(ReplaceAll(ReplaceAll(CDate(xlSheet.Cells(DCTDS.index, 5).DisplayText).ToString("yyyy-MM-dd"), "", ""), "", ""), "", "") & BN()
-                        qsCertificateNo = ReplaceAll(ReplaceAll(ReplaceAll(CDate(xlSheet.Cells(DCTDS.index, 13).DisplayText).ToString("yyyy-MM-dd"), "", ""), "", ""), "", "") & BN()
+                        If Trim(xlSheet.Cells(DCTDS.index, 13).DisplayText) <> "" Then
+                            qsCertificateNo = ReplaceAll(ReplaceAll(ReplaceAll(CDate(xlSheet.Cells(DCTDS.index, 13).DisplayText).ToString("yyyy-MM-dd"), "", ""), "", ""), "", "") & BN()
+                        Else
+                            qsCertificateNo = BN() & ""
+                        End If
                         qsDateOfIssue = BN() & ""
                         qsTypeOfPayment = BN() & ""
                         qsCertificateNoEcf = BN() & ""
