@@ -24,7 +24,7 @@ Partial Public Class Frm_ExcelUtility
             ' This code is returned with a space, as "195 IA".
             Return "195 IA"
         ElseIf UCase(Trim(section)) = UCase("26QD") Then
-            Return "26QB"
+            Return "26QD"
         ElseIf UCase(Trim(section)) = UCase("26QE") Then
             Return "26QE"
         ElseIf UCase(Trim(section)) = UCase("194C") Then
