@@ -15,7 +15,7 @@ Partial Public Class Frm_ExcelUtility
     Private Sub doAutoUpdate()
         Dim fVerPath As String = Application.StartupPath & Web_Utility.cSlsh & "version.xml"
 
-        Dim pendingFVerPath As String = Nothing
+        Dim pendingFVerPath As String = Application.StartupPath & Web_Utility.cSlsh & "version_pending.xml"
         If Not System.IO.File.Exists(Application.StartupPath & Web_Utility.cSlsh & "config_pending.xml") Then
             pendingFVerPath = Application.StartupPath & Web_Utility.cSlsh & "version_pending.xml"
         End If
