@@ -404,11 +404,11 @@ Partial Public Class Frm_ExcelUtility
                                 ' "2018" and later protect formula sheets, 2013 to 2017 use the
                                 ' pre-2018 protection, and anything else, including text that does
                                 ' not start with a year, falls to the pre-2012 routine.
-                                If Vyear >= 2018 Then
+                                If Val(Vyear) >= 2018 Then
                                     SetProtectionOnFormulaCells()
 
                                     ProtectFormulaWorkSheets()
-                                ElseIf Vyear > 2012 And Vyear < 2018 Then
+                                ElseIf Val(Vyear) > 2012 And Val(Vyear) < 2018 Then
                                     SetProtectionOnFormulaCells_BeforeFY2018()
                                 Else
                                     SetProtectionOnFormulaCells_BeforeYear2012()
@@ -428,7 +428,7 @@ Partial Public Class Frm_ExcelUtility
                             SetDefaultForPrevQtrsFY2019_2020()
                             writeErrorLog("Setting default values completed", "Previous quarter defaults (2019-2020)", "Information")
 
-                        ElseIf gblFinancialYear = "2017-2018" Then
+                        Else
                             writeErrorLog("Setting default values started", "Previous quarter defaults", "Information")
 
                             SetDefaultForPrevQtrs()
