@@ -35,7 +35,14 @@ Partial Public Class Frm_ExcelUtility
         i_response = 0
         ' Takes the first four characters of row 31, column B of the other sheet, so that cell's
         ' text must be at least four characters long.
-        objCommon.BoneCode_XBRL = objCommon.Sheet_Name.Cells(30, 1).DisplayText.ToString.Substring(0, 4)
+        Try
+            objCommon.BoneCode_XBRL = objCommon.Sheet_Name.Cells(30, 1).DisplayText.ToString.Substring(0, 4)
+        Catch ex As Exception
+            Call prgbar_Close()
+            Call Error_Msg(ex, Me.Name, AssignValue_Internal(70 + 92, 1642 + 92))
+            Dim aa1 As MsgBoxResult = MsgBox(ex.Message.ToString)
+            Exit Sub
+        End Try
         Dim myWorkBook As IWorkbook = SpreadsheetControl1.Document
         objCommon.Sheet_Name_xbrl = myWorkBook.Worksheets.Item(AssignValue_Maintained(AssignValue_Internal(70, 822) & AssignValue_Internal(70 + 92, 1131)))
         ' BottomRowIndex is zero-based, so the status line shows maxRows + 1 as the row count.
@@ -103,7 +110,6 @@ Partial Public Class Frm_ExcelUtility
                 i_response += 1
             Next i
 
-            myWorkBook.EndUpdate()
             ' AcceptChanges marks the added rows as unchanged, so they no longer count as new rows
             ' in later change tracking.
             If i_response > 0 Then
@@ -120,6 +126,8 @@ Partial Public Class Frm_ExcelUtility
             Call prgbar_Close()
             Call Error_Msg(ex, Me.Name, AssignValue_Internal(70 + 92, 1642 + 92))
             Dim aa2 As MsgBoxResult = MsgBox(ex.Message.ToString)
+        Finally
+            myWorkBook.EndUpdate()
         End Try
 
     End Sub
