@@ -33,9 +33,10 @@ Partial Public Class Frm_ExcelUtility
         Dim LLastRow As Integer = dmworksheet.GetDataRange.BottomRowIndex
 
         worksheet.BeginUpdate()
+        Dim updateEnded As Boolean = False
+        Try
         Call SetAllBorderTypeNone(SheetNameTDSXlsxFileRegular, "A:BN", "")
         RowCnt = 0
-        Try
             For LRowCount = 2 To LLastRow
                 ' Reading stops at the first row whose receipt number (column 0) and address
                 ' (column 3) are both blank. Filled rows below it are ignored.
@@ -161,6 +162,7 @@ Partial Public Class Frm_ExcelUtility
             ' This closes the BeginUpdate above and is reached only when the loop finishes without
             ' an exception.
             worksheet.EndUpdate()
+            updateEnded = True
 
             ' AcceptChanges changes the added rows from Added to Unchanged. Rows added before an
             ' exception stay in the table without this step.
@@ -170,6 +172,9 @@ Partial Public Class Frm_ExcelUtility
 
             Call SetAllBorderTypeNone(SheetNameTDSXlsxFileRegular, "A:BN", "")
         Catch EX As Exception
+            If Not updateEnded Then
+                worksheet.EndUpdate()
+            End If
             Call ErrorDetails(EX, Me.Name, "")
             MsgBox(EX.Message.ToString)
         End Try
