@@ -39,6 +39,8 @@ Partial Public Class Frm_ExcelUtility
 
             CurrentWorkbook.BeginUpdate()
 
+            Try
+
 
             WriteLog(GetString(69959), GetString(33273), GetString(70661))
 
@@ -192,7 +194,9 @@ Partial Public Class Frm_ExcelUtility
 
             Next
 
+            Finally
             CurrentWorkbook.EndUpdate()
+            End Try
 
             ' Marks the imported rows as unchanged, so later change tracking on the table sees
             ' only edits made after the import. This is skipped when no row was added.
