@@ -73,16 +73,16 @@ Partial Public Class Frm_ExcelUtility
             Dim empFirstName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_No, GetType(Decimal))
             Dim empMiddleName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_Date, GetType(Decimal))
             Dim empEmployerCategory As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employer_Category, GetType(Decimal))
-            Dim empLastName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Deductor_Email_Address, GetType(Decimal))
+            Dim empLastName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Deductor_Email_Address, GetType(String))
             Dim empLogBookBarCodeNo As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Serial_No, GetType(Decimal))
             Dim empOuCode As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Voucher_Serial_No, GetType(Decimal))
             Dim EmpApointmentDate As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Entry_Date, GetType(Decimal))
-            Dim Office As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_First_Name, GetType(Decimal))
-            dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Middle_Name, GetType(Decimal))
+            Dim Office As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_First_Name, GetType(String))
+            dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Middle_Name, GetType(String))
             Dim EmployeeFirstName As DataColumn
-            EmployeeFirstName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Last_Name, GetType(Decimal))
+            EmployeeFirstName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Last_Name, GetType(String))
             Dim EmployeeMiddleName As DataColumn
-            EmployeeMiddleName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Email_Address, GetType(Decimal))
+            EmployeeMiddleName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Email_Address, GetType(String))
             Dim EmployeeLastName As DataColumn
             EmployeeLastName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Main_Scheme, GetType(Decimal))
             Dim empstartDate As DataColumn
@@ -153,14 +153,14 @@ Partial Public Class Frm_ExcelUtility
             EmployeeFatherMiddleName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Cheque_Dd_No, GetType(Decimal))
             Dim EmployeeFatherLastName As DataColumn
             EmployeeFatherLastName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Cheque_Dd_Date, GetType(Decimal))
-            dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Branch_Name, GetType(Decimal))
+            dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Branch_Name, GetType(String))
 
             Dim CertificateNumber As DataColumn
             CertificateNumber = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Deduction_Of_Tax_Interest, GetType(Decimal))
             Dim CertificateNumberSeries As DataColumn
-            CertificateNumberSeries = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Remarks, GetType(Decimal))
+            CertificateNumberSeries = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Remarks, GetType(String))
             Dim CertificateNumberOption As DataColumn
-            CertificateNumberOption = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Employer_City, GetType(Decimal))
+            CertificateNumberOption = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Employer_City, GetType(String))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Deduction_Of_Tax_Education_Cess, GetType(Decimal))
             Dim CertificateNumberIssueDate As DataColumn
             ' The column type changes from Decimal to String at this point. Values stored here are
