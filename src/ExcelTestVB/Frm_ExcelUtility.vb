@@ -428,7 +428,7 @@ Partial Public Class Frm_ExcelUtility
     ''' Called with SW_SHOWNORMAL, this restores a minimized or maximized window to its normal size
     ''' and position and activates it.
     ''' </summary>
-    Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Long
+    Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
 
     ''' <summary>
     ''' CharSet.Unicode lets the runtime bind "FindWindow" to FindWindowW, so both strings reach
