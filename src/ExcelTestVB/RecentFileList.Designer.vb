@@ -107,7 +107,7 @@ Partial Class RecentFileList
         '
         'ColDate
         '
-        Me.ColDate.Text = "X"
+        Me.ColDate.Text = "Date"
         Me.ColDate.Width = 80
         '
         'GroupBox2
