@@ -51,12 +51,16 @@ Public NotInheritable Class MyDbStatic
         End Try
     End Function
 
-    ''' <summary>True when the statement ran; False when the database could not run it (the failure is logged).</summary>
-    Public Shared Function ExecuteQuery(ByVal sql As String, ByVal dbType As String, ByVal connectionString As String) As Boolean
+    ''' <summary>True when the statement ran; False when the database could not run it (the failure is logged).
+    ''' The values go to the statement's parameters @p0, @p1 and so on.</summary>
+    Public Shared Function ExecuteQuery(ByVal sql As String, ByVal dbType As String, ByVal connectionString As String, ByVal ParamArray values() As Object) As Boolean
         Try
             Using connection As New MySqlConnection(connectionString)
                 connection.Open()
                 Using command As New MySqlCommand(sql, connection)
+                    For i As Integer = 0 To values.Length - 1
+                        command.Parameters.AddWithValue("@p" & i, values(i))
+                    Next
                     command.ExecuteNonQuery()
                 End Using
             End Using

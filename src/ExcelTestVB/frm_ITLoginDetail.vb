@@ -24,20 +24,19 @@ Public Class frm_ITLoginDetail
         Dim DsIT As New DataSet
         Dim ResPass As String = ""
         Try
-            Sq = "select Pass from IT_LoginDetail where  UserID='" & SqlText(MyDbStatic.g_UserId) & "'"
+            Sq = "select Pass from IT_LoginDetail where  UserID='" & SqlText(txtUserid.Text.ToUpper().Trim) & "'"
 
             DsIT = MyDbStatic.GetInitialData(Sq, MyDbStatic.g_DbType, dbConstr)
             ResPass = txtpass.Text
 
             If DsIT.Tables(0).Rows.Count > 0 Then
                 If MyDbStatic.ExecuteQuery("Update  IT_LoginDetail set Pass='" & SqlText(ResPass) & "' " & _
-                                                    "Where UserId='" & SqlText(MyDbStatic.g_UserId) & "'", MyDbStatic.g_DbType, dbConstr) = True Then
+                                                    "Where UserId='" & SqlText(txtUserid.Text.ToUpper().Trim) & "'", MyDbStatic.g_DbType, dbConstr) = True Then
                     Return
                 End If
             Else
 
-                If MyDbStatic.ExecuteQuery("Update  IT_LoginDetail set Pass='" & SqlText(ResPass) & "' " & _
-                                                    "Where UserId='" & SqlText(MyDbStatic.g_UserId) & "'", MyDbStatic.g_DbType, dbConstr) = True Then
+                If MyDbStatic.ExecuteQuery("Insert into IT_LoginDetail (UserID, Pass) values (@p0, @p1)", MyDbStatic.g_DbType, dbConstr, txtUserid.Text.ToUpper().Trim, ResPass) = True Then
                     Return
                 End If
             End If
@@ -46,6 +45,7 @@ Public Class frm_ITLoginDetail
             Return
 
         Catch ex As Exception
+            Me.DialogResult = DialogResult.None
             Call ModMain.ExceptionTemplate_NoMail(ex, Me.Name, "btnSaveDetail_Click")
         End Try
 
@@ -59,7 +59,7 @@ Public Class frm_ITLoginDetail
     End Function
 
     Private Sub frm_ITLoginDetail_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.KeyCode Then
+        If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
     End Sub
