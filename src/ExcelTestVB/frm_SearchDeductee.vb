@@ -16,12 +16,13 @@ Public Class frm_SearchDeductee
 
 
             cboDeductee.Items.AddRange(My.Forms.frm_TaxRecon.FillCombo("DoSearch").Items.Cast(Of String).ToArray())
-            ' An empty list makes this throw; the Catch below still hides the message.
+            ' An empty list makes this throw; the Catch below reports the message.
             cboDeductee.SelectedIndex = 0
             Hide_MSG()
         Catch ex As Exception
 
             Hide_MSG()
+            MsgBox(ex.Message)
 
         End Try
 
@@ -29,9 +30,8 @@ Public Class frm_SearchDeductee
 
     Private Sub cmdSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearch.Click
 
-        ' Only the first four characters are searched; text shorter than four throws here, outside
-        ' any Try.
-        My.Forms.frm_TaxRecon.SearchDeducteebyFilter(cboDeductee.Text.Substring(0, 4), "")
+        ' The whole text entered is searched.
+        My.Forms.frm_TaxRecon.SearchDeducteebyFilter(cboDeductee.Text, "")
 
     End Sub
 
