@@ -58,22 +58,24 @@ Public Class frmcsidate
                 If OpenForm = "Challan" Then
                     OKButton.Visible = False
                     btnDwnldChllan.Visible = True
+                    Dim challanfrom As Date = fromdate
                     If OpenQtr = "M1" Then
-                        fromdate = Convert.ToDateTime(ModGlobal.Teston0th & Val(pclCommon.md_cntr_test)).AddMonths(1)
+                        challanfrom = Convert.ToDateTime(ModGlobal.Teston0th & Val(pclCommon.md_cntr_test)).AddMonths(1)
                         DTPicker2.Value = Convert.ToDateTime(ModGlobal.ToStartDate & Val(pclCommon.md_cntr_test)).AddMonths(1)
                     ElseIf OpenQtr = "M2" Then
-                        fromdate = Convert.ToDateTime(ModGlobal.Teston1th & Val(pclCommon.md_cntr_test)).AddMonths(1)
+                        challanfrom = Convert.ToDateTime(ModGlobal.Teston1th & Val(pclCommon.md_cntr_test)).AddMonths(1)
                         DTPicker2.Value = Convert.ToDateTime(ModGlobal.Teston1st & Val(pclCommon.md_cntr_test)).AddMonths(1)
                     ElseIf OpenQtr = "Q1" Then
-                        fromdate = Convert.ToDateTime(ModGlobal.Teston1Q & Val(pclCommon.md_cntr_test)).AddMonths(1)
+                        challanfrom = Convert.ToDateTime(ModGlobal.Teston1Q & Val(pclCommon.md_cntr_test)).AddMonths(1)
                         DTPicker2.Value = Convert.ToDateTime(ModGlobal.Teston1st & Val(pclCommon.md_cntr_test)).AddMonths(1)
                     ElseIf OpenQtr = "Q2" Then
-                        fromdate = Convert.ToDateTime(ModGlobal.Teston2q & Val(pclCommon.md_cntr_test) + 1).AddMonths(1)
+                        challanfrom = Convert.ToDateTime(ModGlobal.Teston2q & Val(pclCommon.md_cntr_test) + 1).AddMonths(1)
                         DTPicker2.Value = Convert.ToDateTime(ModGlobal.Teston1st & Val(pclCommon.md_cntr_test) + 1).AddMonths(1)
                     End If
                     If DateTime.Now < DTPicker2.Value Then
                         DTPicker2.Value = DateTime.Now
                     End If
+                    fromdate = challanfrom
                     Label1.Text = "From :" & Format(fromdate, "dd-MMM-yyyy") & " to " & Format(DTPicker2.Value, "dd-MMM-yyyy")
                 End If
                 Dim urltext As String = ""
@@ -93,6 +95,7 @@ Public Class frmcsidate
                 Dim j As Boolean = txtCapcha.Focus()
             End If
         Catch ex As Exception
+            Call pclCommon.writelogfile("Error:" & ex.Message.ToString, "frmcsidate", "LoadFailed")
         End Try
     End Sub
     Private Sub DTPicker2_ValueChanged(sender As System.Object, e As System.EventArgs) Handles DTPicker2.ValueChanged
@@ -256,8 +259,10 @@ Public Class frmcsidate
     Private Sub btnRefresh_Click(sender As System.Object, e As System.EventArgs) Handles btnRefresh.Click
         Dim imgtext As String = ""
         OCHN = New OnlineChallan
+        Dim oldImage As System.Drawing.Image = OriginalImage
         OriginalImage = OCHN.LoadCaptcha(imgtext)
         pictureBox1.Image = OriginalImage
+        If oldImage IsNot Nothing AndAlso oldImage IsNot OriginalImage Then oldImage.Dispose()
         If imgtext <> "" Then
             ModGlobal.Isfileexists = False
             If imgtext.Contains("Space") = True Then
