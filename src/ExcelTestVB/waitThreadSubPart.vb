@@ -50,6 +50,7 @@ Public Class waitThreadSubPart
                 fobj.frmwait.SetSimpleWait()
             End If
             If form IsNot Nothing Then
+                RemoveHandler fobj.meForm.Activated, AddressOf Form1_activated
                 AddHandler fobj.meForm.Activated, AddressOf Form1_activated
             End If
             fobj.id = globId
@@ -60,7 +61,9 @@ Public Class waitThreadSubPart
             AddHandler fobj.frmwait.Disposed, AddressOf frmWait_FormClosed
 
             Dim th As New Thread(New ParameterizedThreadStart(AddressOf RunDialog))
+            th.IsBackground = True
 
+            thsList.RemoveAll(Function(t) Not t.IsAlive)
             thsList.Add(th)
 
             th.Start(message)
@@ -104,8 +107,13 @@ Public Class waitThreadSubPart
         Try
             ' An exception on any dialog ends the loop for the dialogs after it.
             For intI As Integer = 0 To formObjectList.Count - 1
-                formObjectList(intI).frmwait.BringToFront()
-                formObjectList(intI).frmwait.Activate()
+                Dim f As frmProcess = formObjectList(intI).frmwait
+                If f IsNot Nothing AndAlso f.IsHandleCreated Then
+                    f.BeginInvoke(New MethodInvoker(Sub()
+                                                        f.BringToFront()
+                                                        f.Activate()
+                                                    End Sub))
+                End If
             Next
         Catch ex As Exception
         End Try
@@ -123,7 +131,7 @@ Public Class waitThreadSubPart
                 If CInt(aProcs(0).MainWindowHandle) <> 0 Then
                     intIndex = 0
                 Else
-                    intIndex = 1
+                    Return
                 End If
                 SetForegroundWindow(aProcs(intIndex).MainWindowHandle)
                 ' 8 is the Win32 SW_SHOWNA command, which shows the window in its current state.
@@ -210,8 +218,8 @@ Public Class waitThreadSubPart
 
 
     Public Function HasMethod(ByVal objectToCheck As Object, ByVal methodName As String) As Boolean
-        Dim objType As Object = objectToCheck.GetType()
-        Return objType.InvokeMember(methodName) IsNot Nothing
+        Dim objType As Type = objectToCheck.GetType()
+        Return objType.GetMethods().Any(Function(m) m.Name = methodName)
     End Function
 
 
@@ -221,11 +229,14 @@ Public Class waitThreadSubPart
             If strMessage IsNot Nothing Then
                 ' If Close emptied the list before this thread ran, nothing is shown.
                 If formObjectList.Count > 0 Then
-                    formObjectList(formObjectList.Count - 1).frmwait.ShowDialog(strMessage)
+                    Dim dlg As frmProcess = formObjectList(formObjectList.Count - 1).frmwait
+                    dlg.ShowDialog(strMessage)
 
-                    formObjectList(formObjectList.Count - 1).frmwait.Refresh()
-                    formObjectList(formObjectList.Count - 1).frmwait.Invalidate()
-                    formObjectList(formObjectList.Count - 1).frmwait.Update()
+                    If Not dlg.IsDisposed Then
+                        dlg.Refresh()
+                        dlg.Invalidate()
+                        dlg.Update()
+                    End If
                 End If
             End If
         Catch ex As Exception
