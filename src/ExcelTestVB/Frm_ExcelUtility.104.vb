@@ -7,7 +7,7 @@ Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
     Dim cce1b84289db57db281ceea738c3c22ac As Integer
-    Dim cf477e76849da5c04b322ed6f6794e2cf As Double
+    Dim RowsRead As Double
 
     Private Sub CreateLiabilityData()
 
@@ -21,7 +21,7 @@ Partial Public Class Frm_ExcelUtility
         Dim batchStarted As Boolean = False
         Dim eventWaitHandle As Threading.ManualResetEvent = Nothing
         Try
-            cf477e76849da5c04b322ed6f6794e2cf = 0
+            RowsRead = 0
 
 
             DocBLC = SpreadsheetControl1.Document
@@ -58,17 +58,17 @@ Partial Public Class Frm_ExcelUtility
                 End Select
 
 
-                cf477e76849da5c04b322ed6f6794e2cf = cf477e76849da5c04b322ed6f6794e2cf + 1
+                RowsRead = RowsRead + 1
 
                 Dim row As DataRow = dtLiabilities.NewRow()
 
-                Dim NumLiabilitiesTyp As Integer = CInt(cf477e76849da5c04b322ed6f6794e2cf)
+                Dim NumLiabilitiesTyp As Integer = CInt(RowsRead)
 
 
-                row("No") = cf477e76849da5c04b322ed6f6794e2cf
+                row("No") = RowsRead
                 row("Financial_Year") = WsBLC.Cells(x, 0).DisplayText
 
-                row("GridNo") = cf477e76849da5c04b322ed6f6794e2cf
+                row("GridNo") = RowsRead
 
                 row("Date") = WsBLC.Cells(x, 1).DisplayText
 
@@ -121,7 +121,7 @@ Partial Public Class Frm_ExcelUtility
 
             ' AcceptChanges marks the added rows Unchanged, so later change tracking starts from
             ' this point.
-            If cf477e76849da5c04b322ed6f6794e2cf > 0 Then
+            If RowsRead > 0 Then
                 dtLiabilities.AcceptChanges()
             End If
 

@@ -29,7 +29,7 @@ Partial Public Class Frm_ExcelUtility
 
         Try
 
-            cf477e76849da5c04b322ed6f6794e2cf = 0
+            RowsRead = 0
             Ssheet = SpreadsheetControl1.Document
             WorkSheet = Ssheet.Worksheets("Master")
             Dim DRange As DevExpress.Spreadsheet.Range = WorkSheet.GetDataRange
@@ -58,12 +58,12 @@ Partial Public Class Frm_ExcelUtility
 
                 ' This counter is reset to 0 on each call and counts the rows added. The row at
                 ' irow 2 gets SNo 1, irow 3 gets SNo 2, and so on.
-                cf477e76849da5c04b322ed6f6794e2cf = cf477e76849da5c04b322ed6f6794e2cf + 1
+                RowsRead = RowsRead + 1
                 CurrRow = RegularExcel_Table.NewRow()
-                ShtRow = cf477e76849da5c04b322ed6f6794e2cf
-                CurrRow("SNo") = cf477e76849da5c04b322ed6f6794e2cf
+                ShtRow = RowsRead
+                CurrRow("SNo") = RowsRead
                 CurrRow("Segment") = DirectCast(WorkSheet.Cells(irow, 0), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("State") = cf477e76849da5c04b322ed6f6794e2cf
+                CurrRow("State") = RowsRead
                 ' Val reads leading digits and gives 0 for blank or non-numeric text, e.g. "12abc"
                 ' becomes 12 and "" becomes 0.
                 CurrRow("Category") = Val(DirectCast(WorkSheet.Cells(irow, 1), DevExpress.Spreadsheet.Cell).DisplayText)
@@ -136,7 +136,7 @@ Partial Public Class Frm_ExcelUtility
             Next
             ' AcceptChanges marks the added rows as unchanged. If no rows were read, the table is
             ' not touched.
-            If cf477e76849da5c04b322ed6f6794e2cf > 0 Then
+            If RowsRead > 0 Then
                 RegularExcel_Table.AcceptChanges()
 
             End If
