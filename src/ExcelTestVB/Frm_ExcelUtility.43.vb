@@ -19,7 +19,7 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    Private cab61e0007ce4499844e76079f2665fe0 As String
+    Private DateCellText As String
 
     Sub CheckQTRDateDeductee(ByVal r As Double, ByVal c As Double)
         ' Any failing statement is skipped and the next one runs, so later checks still run if an
@@ -27,8 +27,8 @@ Partial Public Class Frm_ExcelUtility
         On Error Resume Next
         ' Resets the fill first so a cell corrected since the last run loses its earlier red mark.
         workSheet.Cells(r, c).FillColor = Color.White
-        cab61e0007ce4499844e76079f2665fe0 = UCase(Trim(workSheet.Cells(r, c).DisplayText.ToString))
-        If Not IsDate(cab61e0007ce4499844e76079f2665fe0) Then
+        DateCellText = UCase(Trim(workSheet.Cells(r, c).DisplayText.ToString))
+        If Not IsDate(DateCellText) Then
             workSheet.Cells(r, c).FillColor = Color.Red
             If PublicRelease = "REGULAR" Then
                 ' Only the message key differs by mode: SheetInfo(326) for REGULAR, SheetInfo(325)
@@ -62,7 +62,7 @@ Partial Public Class Frm_ExcelUtility
             End If
 
             ' A date before t1 is flagged in every release mode.
-            If DateDiff(SheetInfo(33), t1, cab61e0007ce4499844e76079f2665fe0) < 0 Then
+            If DateDiff(SheetInfo(33), t1, DateCellText) < 0 Then
                 workSheet.Cells(r, c).FillColor = Color.Red
                 If PublicRelease = "REGULAR" Then
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).DisplayText.ToString(), SheetInfo(326), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
@@ -73,7 +73,7 @@ Partial Public Class Frm_ExcelUtility
                 ' Outside REGULAR mode a date must fall within t1..t2, both ends inclusive. In
                 ' REGULAR mode any date on or after t1 passes.
                 If PublicRelease <> "REGULAR" Then
-                    If (DateDiff(SheetInfo(33), t1, cab61e0007ce4499844e76079f2665fe0) >= 0 And DateDiff(SheetInfo(33), t2, cab61e0007ce4499844e76079f2665fe0) <= 0) Then
+                    If (DateDiff(SheetInfo(33), t1, DateCellText) >= 0 And DateDiff(SheetInfo(33), t2, DateCellText) <= 0) Then
                         Exit Sub
                     Else
                         workSheet.Cells(r, c).FillColor = Color.Red
@@ -84,7 +84,7 @@ Partial Public Class Frm_ExcelUtility
                         End If
                     End If
                 ElseIf PublicRelease = "RELEASE2" Then
-                    If (DateDiff(SheetInfo(33), t1, cab61e0007ce4499844e76079f2665fe0) >= 0 And DateDiff(SheetInfo(33), t2, cab61e0007ce4499844e76079f2665fe0) <= 0) Then
+                    If (DateDiff(SheetInfo(33), t1, DateCellText) >= 0 And DateDiff(SheetInfo(33), t2, DateCellText) <= 0) Then
                         Exit Sub
                     End If
 
