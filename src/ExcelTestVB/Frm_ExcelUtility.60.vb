@@ -4,8 +4,8 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    Dim cd4e78e9ad6aed64423704fb8b948bd8b As Double
-    Dim c0ab75316257832a1d3d04f9251b0fa26() As clsFmtDtl
+    Dim LastChallanRowIndex As Double
+    Dim InvoiceChallans() As clsFmtDtl
     Dim ce029c65d911d4a77fe1bc6c5ff1a9d5d As String
     Dim c2612f25c7e07993e8f11c193c45a159c As String
 
@@ -24,7 +24,7 @@ Partial Public Class Frm_ExcelUtility
         ' Each of the three challan slots gives one row only when its amount parses above zero.
         ' RwIndx moves on by one for each row written, and RwCnt numbers the rows of this entry
         ' from 1.
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt1) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnAmt1) > 0 Then
             RwIndx += 1
             ColLet1 = RwIndx & GetColSeparator()
             ColLet2 = Fld_TalnoNo & GetColSeparator()
@@ -36,13 +36,13 @@ Partial Public Class Frm_ExcelUtility
             ColLet6 = Fld_ChlnAmt & GetColSeparator()
             ' The amount is written with two decimals, a leading zero and no digit grouping, so
             ' 12345.5 becomes "12345.50". Only positive amounts reach this line.
-            ColLet7 = FormatNumber(Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt1), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
+            ColLet7 = FormatNumber(Val(InvoiceChallans(InvIndx).ChlnAmt1), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
             ColLet8 = ""
             ' No line break is added, so rows follow one another in the same string.
             Str.Append(ColLet1 & ColLet2 & ColLet3 & ColLet4 & ColLet5 & ColLet6 & ColLet7 & ColLet8 & ColLet9 & ColLet10)
             RwCnt += 1
         End If
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt2) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnAmt2) > 0 Then
             RwIndx += 1
             ColLet1 = RwIndx & GetColSeparator()
             ColLet2 = Fld_TalnoNo & GetColSeparator()
@@ -50,12 +50,12 @@ Partial Public Class Frm_ExcelUtility
             ColLet4 = TalNo2
             ColLet5 = RwCnt & GetColSeparator()
             ColLet6 = Fld_ChlnAmt2 & GetColSeparator()
-            ColLet7 = FormatNumber(Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt2), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
+            ColLet7 = FormatNumber(Val(InvoiceChallans(InvIndx).ChlnAmt2), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
             ColLet8 = ""
             Str.Append(ColLet1 & ColLet2 & ColLet3 & ColLet4 & ColLet5 & ColLet6 & ColLet7 & ColLet8 & ColLet9 & ColLet10)
             RwCnt += 1
         End If
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt3) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnAmt3) > 0 Then
             RwIndx += 1
             ColLet1 = RwIndx & GetColSeparator()
             ColLet2 = Fld_TalnoNo & GetColSeparator()
@@ -63,7 +63,7 @@ Partial Public Class Frm_ExcelUtility
             ColLet4 = TalNo2
             ColLet5 = RwCnt & GetColSeparator()
             ColLet6 = Fld_ChlnAmt3 & GetColSeparator()
-            ColLet7 = FormatNumber(Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnAmt3), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
+            ColLet7 = FormatNumber(Val(InvoiceChallans(InvIndx).ChlnAmt3), 2, TriState.True, TriState.False, TriState.False) & GetColSeparator()
             ColLet8 = ""
             Str.Append(ColLet1 & ColLet2 & ColLet3 & ColLet4 & ColLet5 & ColLet6 & ColLet7 & ColLet8 & ColLet9 & ColLet10)
             RwCnt += 1
@@ -71,7 +71,7 @@ Partial Public Class Frm_ExcelUtility
 
         ' The last row index used is kept in this field so that the caller can go on numbering
         ' rows from it.
-        cd4e78e9ad6aed64423704fb8b948bd8b = RwIndx
+        LastChallanRowIndex = RwIndx
         Return Str.ToString
     End Function
 
@@ -82,15 +82,15 @@ Partial Public Class Frm_ExcelUtility
     Private Function Fun_GetNoOfChallanFY2019(ByVal InvIndx As Double) As Double
         Dim co, j As Double
 
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnId1) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnId1) > 0 Then
             j += 1
         End If
 
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnId2) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnId2) > 0 Then
             j += 1
         End If
 
-        If Val(c0ab75316257832a1d3d04f9251b0fa26(InvIndx).ChlnId3) > 0 Then
+        If Val(InvoiceChallans(InvIndx).ChlnId3) > 0 Then
             j += 1
         End If
 
