@@ -4,9 +4,9 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits Form
 
-    Dim cca888daf909c099b7f867be7ba44624d() As cChallanDetail
+    Dim ChallanBankDetails() As cChallanDetail
 
-    Dim ce8c835e0a4948bab003453d58040517d As Double
+    Dim StoredBankCount As Double
     Dim c6f2f208ba5fa169bc53426b4e110d9f0() As String
     Private c24cc1c307c0c0eeb9162a55e36b341c4 As String
     Private ce506f9c8775f446d40b34416db27d56f As String
@@ -148,21 +148,21 @@ Partial Public Class Frm_ExcelUtility
         getcount = 0
 
         If gRectified = ctest.con_NO_Code Then
-            vStatus = cca888daf909c099b7f867be7ba44624d(0).BDStatus
+            vStatus = ChallanBankDetails(0).BDStatus
             Dests(getcount) = ctest.con_NO_Code
             getcount = getcount + 1
             sb.Append(UpdatePdfOuterBankDetailLine(getcount, Dests, qs_pageNo, iCount, qs_prop, qs_roll))
         Else
             ' The first challan's bank name always starts the list, so the array must hold at
             ' least one challan.
-            vStatus = cca888daf909c099b7f867be7ba44624d(0).BDBankName
+            vStatus = ChallanBankDetails(0).BDBankName
             Dests(getcount) = vStatus
             getcount = getcount + 1
 
-            For j = 0 To UBound(cca888daf909c099b7f867be7ba44624d)
-                If UCase(Trim(cca888daf909c099b7f867be7ba44624d(j).BDBankName)) = UCase(Trim(vStatus)) Then
+            For j = 0 To UBound(ChallanBankDetails)
+                If UCase(Trim(ChallanBankDetails(j).BDBankName)) = UCase(Trim(vStatus)) Then
                 Else
-                    vStatus = cca888daf909c099b7f867be7ba44624d(j).BDBankName
+                    vStatus = ChallanBankDetails(j).BDBankName
                     Dests(getcount) = vStatus
                     getcount = getcount + 1
                 End If
@@ -183,10 +183,10 @@ Partial Public Class Frm_ExcelUtility
        .Where(Function(dtResult) dtResult.Field(Of String)(gArrConstPropName(ctest.i_Bdes_Req_ItsumShow)) <> "STATUS") _
        .Select(Function(dtResult) dtResult)
 
-        ' Under con_NO_Code the stored ce8c835e0a4948bab003453d58040517d is returned instead of a
+        ' Under con_NO_Code the stored StoredBankCount is returned instead of a
         ' row count.
         If gRectified = ctest.con_NO_Code Then
-            GetBankRowCount = ce8c835e0a4948bab003453d58040517d
+            GetBankRowCount = StoredBankCount
         Else
 
             GetBankRowCount = resultRows.Count
@@ -198,13 +198,13 @@ Partial Public Class Frm_ExcelUtility
         On Error Resume Next
         Dim i As Double
         If gRectified = ctest.con_NO_Code Then
-            GetBankChallanCount = ce8c835e0a4948bab003453d58040517d
+            GetBankChallanCount = StoredBankCount
 
         Else
             ' Names match ignoring case and surrounding spaces. The count starts at 0 and stays 0
             ' when nothing matches.
-            For i = 0 To UBound(cca888daf909c099b7f867be7ba44624d)
-                If UCase(Trim(bankName)) = UCase(Trim(cca888daf909c099b7f867be7ba44624d(i).BDBankName)) Then
+            For i = 0 To UBound(ChallanBankDetails)
+                If UCase(Trim(bankName)) = UCase(Trim(ChallanBankDetails(i).BDBankName)) Then
                     GetBankChallanCount = GetBankChallanCount + 1
                 End If
             Next
