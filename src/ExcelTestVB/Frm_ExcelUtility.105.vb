@@ -49,7 +49,7 @@ Partial Public Class Frm_ExcelUtility
 
                 ' The read stops at the first row where columns 0, 2 and 4 all show blank text. A
                 ' row with only other columns filled still ends the import.
-                If Trim(DirectCast(WorkSheet.Cells(irow, 0), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" And Trim(DirectCast(WorkSheet.Cells(irow, 4), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" And Trim(DirectCast(WorkSheet.Cells(irow, 2), DevExpress.Spreadsheet.Cell).DisplayText.ToString) = "" Then
+                If Trim(WorkSheet.Cells(irow, 0).DisplayText.ToString) = "" And Trim(WorkSheet.Cells(irow, 4).DisplayText.ToString) = "" And Trim(WorkSheet.Cells(irow, 2).DisplayText.ToString) = "" Then
                     Exit For
                 End If
 
@@ -62,71 +62,71 @@ Partial Public Class Frm_ExcelUtility
                 CurrRow = RegularExcel_Table.NewRow()
                 ShtRow = RowsRead
                 CurrRow("SNo") = RowsRead
-                CurrRow("Segment") = DirectCast(WorkSheet.Cells(irow, 0), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Segment") = WorkSheet.Cells(irow, 0).DisplayText
                 CurrRow("State") = RowsRead
                 ' Val reads leading digits and gives 0 for blank or non-numeric text, e.g. "12abc"
                 ' becomes 12 and "" becomes 0.
-                CurrRow("Category") = Val(DirectCast(WorkSheet.Cells(irow, 1), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("SalesOrg") = DirectCast(WorkSheet.Cells(irow, 2), DevExpress.Spreadsheet.Cell).DisplayText.ToUpper
-                CurrRow("City_Code") = DirectCast(WorkSheet.Cells(irow, 3), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Dealer_Code") = DirectCast(WorkSheet.Cells(irow, 4), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("DealerCode_GIS") = Val(DirectCast(WorkSheet.Cells(irow, 5), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("Department") = DirectCast(WorkSheet.Cells(irow, 6), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Login_Status") = DirectCast(WorkSheet.Cells(irow, 7), DevExpress.Spreadsheet.Cell).DisplayText.Trim
-                CurrRow("Sales_Rep") = Val(DirectCast(WorkSheet.Cells(irow, 8), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Category") = Val(WorkSheet.Cells(irow, 1).DisplayText)
+                CurrRow("SalesOrg") = WorkSheet.Cells(irow, 2).DisplayText.ToUpper
+                CurrRow("City_Code") = WorkSheet.Cells(irow, 3).DisplayText
+                CurrRow("Dealer_Code") = WorkSheet.Cells(irow, 4).DisplayText
+                CurrRow("DealerCode_GIS") = Val(WorkSheet.Cells(irow, 5).DisplayText)
+                CurrRow("Department") = WorkSheet.Cells(irow, 6).DisplayText
+                CurrRow("Login_Status") = WorkSheet.Cells(irow, 7).DisplayText.Trim
+                CurrRow("Sales_Rep") = Val(WorkSheet.Cells(irow, 8).DisplayText)
 
-                CurrRow("JessiID") = DirectCast(WorkSheet.Cells(irow, 9), DevExpress.Spreadsheet.Cell).DisplayText.ToString
-                CurrRow("Dealer_AssetNo") = Val(DirectCast(WorkSheet.Cells(irow, 10), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("FocusDealer") = Val(DirectCast(WorkSheet.Cells(irow, 11), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("Category_Class") = Val(DirectCast(WorkSheet.Cells(irow, 12), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("Sales_Potential") = Val(DirectCast(WorkSheet.Cells(irow, 13), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("Position") = DirectCast(WorkSheet.Cells(irow, 14), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Employe_No") = Val(DirectCast(WorkSheet.Cells(irow, 15), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("Head_Quater") = DirectCast(WorkSheet.Cells(irow, 16), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Designation") = DirectCast(WorkSheet.Cells(irow, 17), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Employee_LevelId") = Val(DirectCast(WorkSheet.Cells(irow, 18), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("JessiID") = WorkSheet.Cells(irow, 9).DisplayText.ToString
+                CurrRow("Dealer_AssetNo") = Val(WorkSheet.Cells(irow, 10).DisplayText)
+                CurrRow("FocusDealer") = Val(WorkSheet.Cells(irow, 11).DisplayText)
+                CurrRow("Category_Class") = Val(WorkSheet.Cells(irow, 12).DisplayText)
+                CurrRow("Sales_Potential") = Val(WorkSheet.Cells(irow, 13).DisplayText)
+                CurrRow("Position") = WorkSheet.Cells(irow, 14).DisplayText
+                CurrRow("Employe_No") = Val(WorkSheet.Cells(irow, 15).DisplayText)
+                CurrRow("Head_Quater") = WorkSheet.Cells(irow, 16).DisplayText
+                CurrRow("Designation") = WorkSheet.Cells(irow, 17).DisplayText
+                CurrRow("Employee_LevelId") = Val(WorkSheet.Cells(irow, 18).DisplayText)
 
                 ' A level is derived only when both the GIS code and the level read as 0 and the
                 ' designation cell has text. A level typed in the sheet is never replaced.
-                If Val(CurrRow("DealerCode_GIS")) = 0 And Val(CurrRow("Employee_LevelId")) = 0 And DirectCast(WorkSheet.Cells(irow, 17), DevExpress.Spreadsheet.Cell).DisplayText <> "" Then
+                If Val(CurrRow("DealerCode_GIS")) = 0 And Val(CurrRow("Employee_LevelId")) = 0 And WorkSheet.Cells(irow, 17).DisplayText <> "" Then
                     CurrRow("Employee_LevelId") = GetEmployeeLevelId(CurrRow("Designation").ToString())
                 End If
 
-                CurrRow("Status") = DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("Status") = WorkSheet.Cells(irow, 19).DisplayText
 
                 ' FocusLevel_Str takes the first non-blank Status value met. Once it is set, later
                 ' rows leave it unchanged.
                 If FocusLevel_Str.Trim = "" Then
-                    If DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText.ToString() <> "" Then
-                        FocusLevel_Str = DirectCast(WorkSheet.Cells(irow, 19), DevExpress.Spreadsheet.Cell).DisplayText.ToString()
+                    If WorkSheet.Cells(irow, 19).DisplayText.ToString() <> "" Then
+                        FocusLevel_Str = WorkSheet.Cells(irow, 19).DisplayText.ToString()
 
                     End If
                 End If
 
-                CurrRow("Joining_Date") = DirectCast(WorkSheet.Cells(irow, 20), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("DealerCode_Move") = DirectCast(WorkSheet.Cells(irow, 21), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("DealerName_Move") = DirectCast(WorkSheet.Cells(irow, 22), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("MOnth_Move") = DirectCast(WorkSheet.Cells(irow, 23), DevExpress.Spreadsheet.Cell).DisplayText.ToString
-                CurrRow("SalesRep_Move") = DirectCast(WorkSheet.Cells(irow, 24), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Zone_Move") = DirectCast(WorkSheet.Cells(irow, 25), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("State_Move") = DirectCast(WorkSheet.Cells(irow, 26), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Segment_Move") = DirectCast(WorkSheet.Cells(irow, 27), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Category_Move") = DirectCast(WorkSheet.Cells(irow, 28), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("CLass_Move") = DirectCast(WorkSheet.Cells(irow, 29), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("HigherDealer") = DirectCast(WorkSheet.Cells(irow, 30), DevExpress.Spreadsheet.Cell).DisplayText
-                CurrRow("Dealer_Potential") = Val(DirectCast(WorkSheet.Cells(irow, 31), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("Joining_Date") = WorkSheet.Cells(irow, 20).DisplayText
+                CurrRow("DealerCode_Move") = WorkSheet.Cells(irow, 21).DisplayText
+                CurrRow("DealerName_Move") = WorkSheet.Cells(irow, 22).DisplayText
+                CurrRow("MOnth_Move") = WorkSheet.Cells(irow, 23).DisplayText.ToString
+                CurrRow("SalesRep_Move") = WorkSheet.Cells(irow, 24).DisplayText
+                CurrRow("Zone_Move") = WorkSheet.Cells(irow, 25).DisplayText
+                CurrRow("State_Move") = WorkSheet.Cells(irow, 26).DisplayText
+                CurrRow("Segment_Move") = WorkSheet.Cells(irow, 27).DisplayText
+                CurrRow("Category_Move") = WorkSheet.Cells(irow, 28).DisplayText
+                CurrRow("CLass_Move") = WorkSheet.Cells(irow, 29).DisplayText
+                CurrRow("HigherDealer") = WorkSheet.Cells(irow, 30).DisplayText
+                CurrRow("Dealer_Potential") = Val(WorkSheet.Cells(irow, 31).DisplayText)
 
-                CurrRow("MOnth_Move") = DirectCast(WorkSheet.Cells(irow, 34), DevExpress.Spreadsheet.Cell).DisplayText
+                CurrRow("MOnth_Move") = WorkSheet.Cells(irow, 34).DisplayText
                 ' These two columns use the raw cell value rather than its display text, so sheet
                 ' number formatting is not applied.
-                CurrRow("DSE_Emp_Code") = DirectCast(WorkSheet.Cells(irow, 35), DevExpress.Spreadsheet.Cell).Value.ToString()
-                CurrRow("DSE_Emp_Name") = DirectCast(WorkSheet.Cells(irow, 36), DevExpress.Spreadsheet.Cell).Value.ToString()
-                CurrRow("Mobile_No") = Val(DirectCast(WorkSheet.Cells(irow, 37), DevExpress.Spreadsheet.Cell).DisplayText)
+                CurrRow("DSE_Emp_Code") = WorkSheet.Cells(irow, 35).Value.ToString()
+                CurrRow("DSE_Emp_Name") = WorkSheet.Cells(irow, 36).Value.ToString()
+                CurrRow("Mobile_No") = Val(WorkSheet.Cells(irow, 37).DisplayText)
 
 
-                CurrRow("Normal_ProjectworkWeight") = Val(DirectCast(WorkSheet.Cells(irow, 38), DevExpress.Spreadsheet.Cell).DisplayText)
-                CurrRow("carry_forward") = Val(DirectCast(WorkSheet.Cells(irow, 39), DevExpress.Spreadsheet.Cell).DisplayText)
-                If DirectCast(WorkSheet.Cells(irow, 40), DevExpress.Spreadsheet.Cell).DisplayText.Trim.ToUpper() = "Dse" Or DirectCast(WorkSheet.Cells(irow, 40), DevExpress.Spreadsheet.Cell).DisplayText.Trim.ToUpper() = "DSE" Then
+                CurrRow("Normal_ProjectworkWeight") = Val(WorkSheet.Cells(irow, 38).DisplayText)
+                CurrRow("carry_forward") = Val(WorkSheet.Cells(irow, 39).DisplayText)
+                If WorkSheet.Cells(irow, 40).DisplayText.Trim.ToUpper() = "Dse" Or WorkSheet.Cells(irow, 40).DisplayText.Trim.ToUpper() = "DSE" Then
                     CurrRow("Designation_Info") = "DSE"
                 Else
                     CurrRow("Designation_Info") = "ASE"

@@ -33,12 +33,12 @@ Partial Public Class Frm_ExcelUtility
             Dim deducteecodeItem As Integer = rng.BottomRowIndex + rowthershold
             MappingDeducteeColumn = New Dictionary(Of String, Integer)
             For i As Integer = 3 To deducteecodeItem
-                If CType(ws_Mapping.Cells(i, 0), Global.DevExpress.Spreadsheet.Range).DisplayText = "" Then
+                If ws_Mapping.Cells(i, 0).DisplayText = "" Then
                     Exit For
                 End If
                 ' Keys are row indices turned into text, so they are always unique and Add never
                 ' meets a duplicate. Val gives 0 for text that does not start with a number.
-                MappingDeducteeColumn.Add(i, Val(CType(ws_Mapping.Cells(i, 0), Global.DevExpress.Spreadsheet.Range).DisplayText))
+                MappingDeducteeColumn.Add(i, Val(ws_Mapping.Cells(i, 0).DisplayText))
             Next
 
             rng = ws_queutility24.GetDataRange
@@ -49,11 +49,11 @@ Partial Public Class Frm_ExcelUtility
             ' all blank. That row is marked "Not Required" and is not counted. Example: data in
             ' rows 2 to 101 and a blank row 102 give 100.
             For RowTransItem = 2 To RowTransLast
-                If Trim(CType(ws_queutility24.Cells(RowTransItem, 0), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString) = "" _
-                    And Trim(CType(ws_queutility24.Cells(RowTransItem, 2), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString) = "" _
-                    And Trim(CType(ws_queutility24.Cells(RowTransItem, 3), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString) = "" Then
-                    CType(CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range), Global.DevExpress.Spreadsheet.Range).SetValue(vbLf & "   Not Required   ")
-                    CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Cyan
+                If Trim(ws_queutility24.Cells(RowTransItem, 0).DisplayText.ToString) = "" _
+                    And Trim(ws_queutility24.Cells(RowTransItem, 2).DisplayText.ToString) = "" _
+                    And Trim(ws_queutility24.Cells(RowTransItem, 3).DisplayText.ToString) = "" Then
+                    CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range).SetValue(vbLf & "   Not Required   ")
+                    ws_queutility24.Cells(RowTransItem, 1).FillColor = System.Drawing.Color.Cyan
                     Exit For
                 End If
                 disCountable_candidate = disCountable_candidate + 1
@@ -118,7 +118,7 @@ Partial Public Class Frm_ExcelUtility
             If Trim(ws_queutility24.Cells(3, 1).DisplayText.ToString()) = "" And Trim(ws_queutility24.Cells(4, 1).DisplayText.ToString()) <> "" Then
                 ws_queutility24.Cells(3, 1).Value = StrConstDeductorDetailsMissing
                 For temp As Integer = 1 To 5
-                    CType(ws_queutility24.Cells(3, temp), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
+                    ws_queutility24.Cells(3, temp).FillColor = System.Drawing.Color.Red
                 Next
                 SP_App.EndUpdate()
 
@@ -152,9 +152,9 @@ Partial Public Class Frm_ExcelUtility
                 ws_queutility24.Range(("N" & RowTransLast + 1)).NumberFormat = "dd-MMM-yyyy"
 
                 For RowTransItem = 2 To RowTransLast
-                    If Trim(CType(ws_queutility24.Cells(RowTransItem, 0), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString) = "" Then
-                        CType(CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range), Global.DevExpress.Spreadsheet.Range).SetValue(vbLf & "   Not Required   ")
-                        CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Cyan
+                    If Trim(ws_queutility24.Cells(RowTransItem, 0).DisplayText.ToString) = "" Then
+                        CType(ws_queutility24.Cells(RowTransItem, 1), Global.DevExpress.Spreadsheet.Range).SetValue(vbLf & "   Not Required   ")
+                        ws_queutility24.Cells(RowTransItem, 1).FillColor = System.Drawing.Color.Cyan
                         Exit For
                     Else
 
@@ -167,60 +167,60 @@ Partial Public Class Frm_ExcelUtility
                                     CheckPanRefSalary(RowTransItem, RowquField)
 
                                 Case 3
-                                    If CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    If ws_queutility24.Cells(RowTransItem, RowquField).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
                                     ' The length is taken before trimming, so surrounding spaces
                                     ' count toward the limit of 10.
-                                    If Len(UCase(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)) > 10 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
+                                    If Len(UCase(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)) > 10 Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
                                         ' The logged row number is one-based to match the sheet,
                                         ' while Cells uses zero-based indices.
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         DedNameMore10DigitsTDS24Excel, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
 
-                                    If Not IsStringWithoutSpecialChar(UCase(TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText))) Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If Not IsStringWithoutSpecialChar(UCase(TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText))) Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_ProvideResaon_Color_SplChar_D_Name, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
                                     ' The trimmed upper-case value is written back only after both
                                     ' checks have run on the text as entered. Case 15 later reads
                                     ' this column as the section code.
-                                    CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).SetValue(Trim(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString).ToUpper)
+                                    ws_queutility24.Cells(RowTransItem, RowquField).SetValue(Trim(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString).ToUpper)
 
                                 Case 4
-                                    If TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = "" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = "" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_SectionCode_Blank, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
 
                                 Case 5
-                                    If CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    If ws_queutility24.Cells(RowTransItem, RowquField).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
                                     CheckQuarterDate(RowTransItem, RowquField)
 
                                 Case 6
-                                    If TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = "" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = "" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_ProvideResaon_Color_Blank, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
                                     ' Negative amounts are left out of TotalAmountPaid; they are
                                     ' still passed to the amount checks.
-                                    If ValDouble(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) >= 0 Then
-                                        TotalAmountPaid = TotalAmountPaid + ValDouble(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    If ValDouble(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) >= 0 Then
+                                        TotalAmountPaid = TotalAmountPaid + ValDouble(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
                                     End If
                                     CheckAmount(RowTransItem, RowquField)
                                     CheckAmountPaid(RowTransItem, RowquField)
@@ -231,70 +231,70 @@ Partial Public Class Frm_ExcelUtility
                                     ' rather than this cell's text. It therefore depends on what
                                     ' the field holds after CheckAmount.
                                     If Val(StrCellValue) < 0 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_AmountPaid_Negative, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
-                                    dr.Item(conConstAmtPaid) = ValDecimal(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    dr.Item(conConstAmtPaid) = ValDecimal(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
 
                                 Case 8
                                     CheckAmount(RowTransItem, RowquField)
-                                    dr.Item(conConstTaxDeduct) = ValDecimal(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    dr.Item(conConstTaxDeduct) = ValDecimal(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
 
                                 Case 9
                                     CheckAmount(RowTransItem, RowquField)
-                                    dr.Item(conConstTaxDeposited) = ValDecimal(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    dr.Item(conConstTaxDeposited) = ValDecimal(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
 
                                 Case 10
                                     ' Columns are handled in ascending order, so this total is
                                     ' written before cases 11 and 13 read column 10 for the same
                                     ' row. Example: 500, 20 and 10 in columns 7, 8 and 9 give 530
                                     ' here, which is also what AssignedTotalTaxMonthly gains.
-                                    CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).SetValue(ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 7), Global.DevExpress.Spreadsheet.Range).DisplayText) + ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 8), Global.DevExpress.Spreadsheet.Range).DisplayText) + _
-                                        ValDecimal(CType(ws_queutility24.Cells(RowTransItem, 9), Global.DevExpress.Spreadsheet.Range).DisplayText))
+                                    ws_queutility24.Cells(RowTransItem, RowquField).SetValue(ValDecimal(ws_queutility24.Cells(RowTransItem, 7).DisplayText) + ValDecimal(ws_queutility24.Cells(RowTransItem, 8).DisplayText) + _
+                                        ValDecimal(ws_queutility24.Cells(RowTransItem, 9).DisplayText))
 
-                                    AssignedTotalTaxMonthly = AssignedTotalTaxMonthly + Val(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString)
+                                    AssignedTotalTaxMonthly = AssignedTotalTaxMonthly + Val(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString)
 
                                     CheckAmount(RowTransItem, RowquField)
                                     If Val(StrCellValue) < 0 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_TotalTaxDeposit_Negative, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
 
-                                    dr.Item(conConstTotalTaxDep) = ValDecimal(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    dr.Item(conConstTotalTaxDep) = ValDecimal(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
 
                                 Case 11
-                                    If CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    If ws_queutility24.Cells(RowTransItem, RowquField).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
                                     ' A code of 2 clears an earlier red, but the checks below can
                                     ' set red again.
-                                    If Val(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = 2 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    If Val(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = 2 Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
                                     ' Column 10 already holds this row's recomputed total from
                                     ' case 10, so a blank code is flagged for every row with a
                                     ' total of zero or more.
-                                    If Val(CType(ws_queutility24.Cells(RowTransItem, 10), Global.DevExpress.Spreadsheet.Range).DisplayText) >= 0 And TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = "" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If Val(ws_queutility24.Cells(RowTransItem, 10).DisplayText) >= 0 And TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = "" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_DeducteeCode_Invalid, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
                                     If Not IsValidDeducteeCode(RowTransItem, RowquField) Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_DeducteeCode_Invalid, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
-                                    dr.Item(conConstDeducte) = TextPad(Val(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText))
+                                    dr.Item(conConstDeducte) = TextPad(Val(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText))
 
                                 Case 12
                                     ' CheckAmount, CheckRefundAmount and the negative test below
@@ -302,38 +302,38 @@ Partial Public Class Frm_ExcelUtility
                                     CheckAmount(RowTransItem, RowquField)
                                     CheckRefundAmount(RowTransItem, RowquField)
                                     If Val(StrCellValue) < 0 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_RefundAmt_Negative, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
 
-                                    dr.Item(ConstKeyRefundAmt) = ValDecimal(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    dr.Item(ConstKeyRefundAmt) = ValDecimal(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText)
 
                                 Case 13
-                                    If CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    If ws_queutility24.Cells(RowTransItem, RowquField).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
 
-                                    If TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = "" And TextPad(CType(ws_queutility24.Cells(RowTransItem, 11), Global.DevExpress.Spreadsheet.Range).DisplayText) <> "" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = "" And TextPad(ws_queutility24.Cells(RowTransItem, 11).DisplayText) <> "" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_QTRDateDeductee_Invalid, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
                                     ' Val reads only the leading number of the text, so a date
                                     ' counts as zero only when it is blank or does not begin with
                                     ' a nonzero number.
-                                    If Val(CType(ws_queutility24.Cells(RowTransItem, 10), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString()) > 0 And Val(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString) = 0 Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If Val(ws_queutility24.Cells(RowTransItem, 10).DisplayText.ToString()) > 0 And Val(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString) = 0 Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_QTRDateDeductee_Invalid, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
 
-                                    ElseIf Val(CType(ws_queutility24.Cells(RowTransItem, 10), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString()) <> 0 Then
+                                    ElseIf Val(ws_queutility24.Cells(RowTransItem, 10).DisplayText.ToString()) <> 0 Then
 
                                         CheckQTRDateDeductee(RowTransItem, RowquField)
 
@@ -341,23 +341,23 @@ Partial Public Class Frm_ExcelUtility
                                     CheckQTRDateDeductee(RowTransItem, RowquField)
 
                                 Case 14
-                                    If TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) = "" And TextPad(CType(ws_queutility24.Cells(RowTransItem, 11), Global.DevExpress.Spreadsheet.Range).DisplayText) <> "" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                        SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                    If TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) = "" And TextPad(ws_queutility24.Cells(RowTransItem, 11).DisplayText) <> "" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                        SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                         CstErr_DeducteeAciveInActive_Blank, _
-                                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                        ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                         CstErr_ProvideResaon_Color)
                                     End If
 
                                 Case 15
-                                    Dim strSerialNo As String = TextPad(CType(ws_queutility24.Cells(RowTransItem, 0), Global.DevExpress.Spreadsheet.Range).DisplayText)
-                                    Dim strCode As String = TextPad(CType(ws_queutility24.Cells(RowTransItem, 3), Global.DevExpress.Spreadsheet.Range).DisplayText)
+                                    Dim strSerialNo As String = TextPad(ws_queutility24.Cells(RowTransItem, 0).DisplayText)
+                                    Dim strCode As String = TextPad(ws_queutility24.Cells(RowTransItem, 3).DisplayText)
                                     ' StrCellValue is overwritten here with the reason code.
                                     ' strCode reads column 3 after case 3 has already trimmed it
                                     ' and made it upper case.
-                                    StrCellValue = UCase(TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText))
-                                    If CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
-                                        CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.White
+                                    StrCellValue = UCase(TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText))
+                                    If ws_queutility24.Cells(RowTransItem, RowquField).FillColor.ToKnownColor().ToString().ToUpper() = "LIGHTSTYLE" Then
+                                        ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.White
                                     End If
                                     ' CDbl throws on a non-numeric assessment year, which ends the
                                     ' run through the Catch.
@@ -366,18 +366,18 @@ Partial Public Class Frm_ExcelUtility
                                         ' only ConstReasonCode3 is accepted.
                                         If strCode = ConstSectionReason1 Or strCode = ConstSectionReason2 Or strCode = ConstSectionReason3 Then
                                             If StrCellValue = "" Then
-                                                CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                                SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                                ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                                SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                                 CstErr_ReasonCode_Invalid, _
-                                                                CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                                ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                                 CstErr_ProvideResaon_Color)
                                             End If
                                             If StrCellValue <> "" Then
                                                 If StrCellValue <> ConstReasonCode3 Then
-                                                    CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                                    SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                                    ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                                    SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                                     CstErr_ReasonCode_Invalid, _
-                                                                    CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                                    ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                                     CstErr_ProvideResaon_Color)
                                                 End If
                                             End If
@@ -386,10 +386,10 @@ Partial Public Class Frm_ExcelUtility
                                             ' if it is filled, only AdvanceTaxPayment or
                                             ' ConstReasonCode2 is accepted.
                                             If Not (StrCellValue = AdvanceTaxPayment Or StrCellValue = ConstReasonCode2) Then
-                                                CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                                SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                                ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                                SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                                 CstErr_ReasonCode_Invalid, _
-                                                                CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                                ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                                 CstErr_ProvideResaon_Color)
                                             End If
                                         End If
@@ -398,22 +398,22 @@ Partial Public Class Frm_ExcelUtility
                                         ' filled one may be any of the three codes, whatever the
                                         ' section.
                                         If Not (StrCellValue = AdvanceTaxPayment Or StrCellValue = ConstReasonCode2 Or StrCellValue = ConstReasonCode3) Then
-                                            CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).FillColor = System.Drawing.Color.Red
-                                            SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                            ws_queutility24.Cells(RowTransItem, RowquField).FillColor = System.Drawing.Color.Red
+                                            SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                             CstErr_ReasonCode_Invalid, _
-                                                            CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                            ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                             CstErr_ProvideResaon_Color)
                                         End If
                                     End If
 
                                 Case 16
-                                    If TextPad(CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText) <> "" Then
+                                    If TextPad(ws_queutility24.Cells(RowTransItem, RowquField).DisplayText) <> "" Then
                                         ' For years up to 2012 a filled value is only logged; the
                                         ' cell is not coloured red.
                                         If Not (CDbl(StrAssessmentYear) > 2012) Then
-                                            SetColorFoColor("S24", RowTransItem + 1, CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).DisplayText.ToString, _
+                                            SetColorFoColor("S24", RowTransItem + 1, ws_queutility24.Cells(RowTransItem, RowquField).DisplayText.ToString, _
                                                             CstErr_NatureofRem_NotApplicable, _
-                                                            CType(ws_queutility24.Cells(RowTransItem, RowquField), Global.DevExpress.Spreadsheet.Range).GetReferenceA1.ToString, _
+                                                            ws_queutility24.Cells(RowTransItem, RowquField).GetReferenceA1.ToString, _
                                                             CstErr_ProvideResaon_Color)
                                         End If
                                     End If
@@ -448,7 +448,7 @@ Partial Public Class Frm_ExcelUtility
 
             ' Row and column are shown one-based to match the sheet, followed by the text in
             ' columns 4 and 2 of the failing row.
-            Dim dr As MsgBoxResult = MsgBox(("Error at Row <font id='Redtext'>") & RowTransItem + 1 & ("</font> Column <font id='Redtext'>") & RowquField + 1 & ("</font> ") & Trim(CType(ws_queutility24.Cells(RowTransItem, 4), Global.DevExpress.Spreadsheet.Range).DisplayText) & "-" & Trim(CType(ws_queutility24.Cells(RowTransItem, 2), Global.DevExpress.Spreadsheet.Range).DisplayText) & " " & ex.Message)
+            Dim dr As MsgBoxResult = MsgBox(("Error at Row <font id='Redtext'>") & RowTransItem + 1 & ("</font> Column <font id='Redtext'>") & RowquField + 1 & ("</font> ") & Trim(ws_queutility24.Cells(RowTransItem, 4).DisplayText) & "-" & Trim(ws_queutility24.Cells(RowTransItem, 2).DisplayText) & " " & ex.Message)
         End Try
 
 
