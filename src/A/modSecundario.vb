@@ -83,7 +83,7 @@ Module modSecundario
         Else
             ' On a failed parse result is 0, so bad text and a real zero look the same to the
             ' caller.
-            Dim parsed As Boolean = Decimal.TryParse(value.ToString, result)
+            Decimal.TryParse(value.ToString, result)
         End If
 
         Return result
@@ -102,7 +102,7 @@ Module modSecundario
             result = 0
         Else
             ' Text is trimmed first, so " 42 " parses to 42.
-            Dim parsed As Boolean = Long.TryParse(value.ToString.Trim(), result)
+            Long.TryParse(value.ToString.Trim(), result)
         End If
 
         Return result
@@ -122,7 +122,7 @@ Module modSecundario
                 ' Anything other than eight characters after removal returns 0.
                 If digits.Trim.Length = 8 Then
                     ' Reorders to yearmonthday, so "05032021" gives 20210305.
-                    Dim parsed As Boolean = Long.TryParse(digits.Substring(4, 4) & digits.Substring(2, 2) & digits.Substring(0, 2), result)
+                    Long.TryParse(digits.Substring(4, 4) & digits.Substring(2, 2) & digits.Substring(0, 2), result)
                 End If
 
             End If

@@ -295,7 +295,7 @@ Public Class FrmCertification
             If objSFD.ShowDialog() = DialogResult.OK Then
                 grid.Save(objSFD.FileName, FileFormat.Excel2007)
                 MessageBox.Show("File Saved Successfully.")
-                Dim p As Process = Process.Start(objSFD.FileName)
+                Process.Start(objSFD.FileName)
             End If
             grid.Dispose()
             objSFD.Dispose()

@@ -138,11 +138,11 @@ Public Class FrmReceiptno
             ' then needs exactly 15 characters, and txtReceipt's MaxLength of 15 already blocks
             ' longer input.
             If OptYes.Checked = True And txtReceipt.Text = "" Then
-                Dim YsesNo2 As MsgBoxResult = MsgBox("Please provide your receipt no or select Option No! ", MsgBoxStyle.Information)
+                MsgBox("Please provide your receipt no or select Option No! ", MsgBoxStyle.Information)
                 Exit Sub
             Else
                 If Len(txtReceipt.Text) <> 15 And OptNo.Checked = False Then
-                    Dim YsesNo1 As MsgBoxResult = MsgBox("Please provide 15 alphanumeric characters of Receipt no or select Option No! ", MsgBoxStyle.Information)
+                    MsgBox("Please provide 15 alphanumeric characters of Receipt no or select Option No! ", MsgBoxStyle.Information)
                     Exit Sub
                 End If
             End If

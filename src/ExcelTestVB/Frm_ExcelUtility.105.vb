@@ -150,7 +150,7 @@ Partial Public Class Frm_ExcelUtility
             If updateStarted Then Ssheet.EndUpdate()
             CloseConnection()
             Call MyErrorHandler(ex, Me.Name, "Results")
-            Dim result6 As MsgBoxResult = MsgBox(ex.Message.ToString())
+            MsgBox(ex.Message.ToString())
         End Try
     End Sub
 

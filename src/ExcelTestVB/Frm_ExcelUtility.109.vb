@@ -58,7 +58,7 @@ Partial Public Class Frm_ExcelUtility
     End Sub
     Private Sub Frm_ExcelUtility_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
         Me.BringToFront()
-        Dim focused As Boolean = Me.Focus()
+        Me.Focus()
     End Sub
 
     Private Sub Frm_ExcelUtility_MaximumSizeChanged(sender As System.Object, e As System.EventArgs) Handles MyBase.MaximumSizeChanged
@@ -69,7 +69,7 @@ Partial Public Class Frm_ExcelUtility
         ' Any change to the minimum size puts the window back to maximized and in front.
         WindowState = FormWindowState.Maximized
         Me.BringToFront()
-        Dim focused As Boolean = Me.Focus()
+        Me.Focus()
 
     End Sub
 

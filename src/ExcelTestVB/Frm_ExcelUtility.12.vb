@@ -61,7 +61,7 @@ Partial Public Class Frm_ExcelUtility
             End If
 
         Catch ex As Exception
-            Dim result As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -103,7 +103,7 @@ Partial Public Class Frm_ExcelUtility
                 GC.Collect()
             End If
         Catch ex As Exception
-            Dim result As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

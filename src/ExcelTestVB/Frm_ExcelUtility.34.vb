@@ -244,7 +244,7 @@ Partial Public Class Frm_ExcelUtility
         Catch ex As System.Exception
             Util.EndProgress()
             CatchExceptionFuncFrErr(ex, VariableHelper.vsostr, VariableHelper.SalVeriFunc)
-            Dim x As MsgBoxResult = MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message.ToString)
         End Try
 
 

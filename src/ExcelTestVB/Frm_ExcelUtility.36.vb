@@ -511,7 +511,7 @@ Partial Public Class Frm_ExcelUtility
             objStartInfo.WindowStyle = ProcessWindowStyle.Normal
             ' Process.Start returns once the process is launched; this method does not wait for it
             ' to finish or check its exit code.
-            Dim objProcess As Process = Process.Start(objStartInfo)
+            Process.Start(objStartInfo)
         End If
     End Sub
 

@@ -84,7 +84,7 @@ Partial Public Class Frm_ExcelUtility
                 issplitfileProcess = analysenfile
                 If analysenfile = False Then
                     If rowCountDeducteeEx > 100000 Then
-                        Dim reSplitecf As DialogResult = MessageBox.Show(clsDeducteeForm.SheetName(41608), clsDeducteeForm.SheetName(12459))
+                        MessageBox.Show(clsDeducteeForm.SheetName(41608), clsDeducteeForm.SheetName(12459))
                         SSExcelUtility.EndUpdate()
                         Exit Sub
                     End If
@@ -748,7 +748,7 @@ Partial Public Class Frm_ExcelUtility
             scrollTDSTextControlExcel()
             ' The message shows one-based positions. A failure at row index 4 and column index 9
             ' is reported as row 5, column 10, together with the row's column 4 and column 2 text.
-            Dim result1 As MsgBoxResult = MsgBox(clsDeducteeForm.SheetName(55784) + CStr(currentRowSummary + 1) + clsDeducteeForm.SheetName(55857) + CStr(colum + 1) + clsDeducteeForm.SheetName(55884) + Trim(worksheettds.Cells(currentRowSummary, 4).DisplayText) + clsDeducteeForm.SheetName(42858) + Trim(worksheettds.Cells(currentRowSummary, 2).DisplayText) + clsDeducteeForm.SheetName(42883) & excp.Message)
+            MsgBox(clsDeducteeForm.SheetName(55784) + CStr(currentRowSummary + 1) + clsDeducteeForm.SheetName(55857) + CStr(colum + 1) + clsDeducteeForm.SheetName(55884) + Trim(worksheettds.Cells(currentRowSummary, 4).DisplayText) + clsDeducteeForm.SheetName(42858) + Trim(worksheettds.Cells(currentRowSummary, 2).DisplayText) + clsDeducteeForm.SheetName(42883) & excp.Message)
         End Try
     End Sub
 

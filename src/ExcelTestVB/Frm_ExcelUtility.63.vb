@@ -188,7 +188,7 @@ Partial Public Class Frm_ExcelUtility
             Return csv.ToString
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message.ToString)
         End Try
     End Function
 End Class

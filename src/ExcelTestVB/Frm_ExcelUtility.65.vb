@@ -84,7 +84,7 @@ Partial Public Class Frm_ExcelUtility
             TotalTDSDeductee = tcount
 
         Catch ex As Exception
-            Dim msgstr As MsgBoxResult = MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message.ToString)
         End Try
     End Function
 

@@ -112,7 +112,7 @@ Partial Public Class Frm_ExcelUtility
         ' This runs on the UI thread, so the message box is shown here rather than in DoWork.
         ' MsgCount is never cleared, but End runs before that matters.
         If MsgCount = True Then
-            Dim result As MsgBoxResult = MsgBox("Process is stop..", MsgBoxStyle.OkOnly)
+            MsgBox("Process is stop..", MsgBoxStyle.OkOnly)
             End
         End If
     End Sub
@@ -163,7 +163,7 @@ Partial Public Class Frm_ExcelUtility
                 GC.Collect()
             End If
         Catch ex As Exception
-            Dim x As DialogResult = MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

@@ -125,7 +125,7 @@ Partial Public Class Frm_ExcelUtility
                         Dim sWriter As FileStream = File.Create(Application.StartupPath & Web_Utility.cSlsh & "config_patch_error.txt")
                     End If
 
-                    Dim p2 As System.Diagnostics.Process = Process.Start(Application.StartupPath & Web_Utility.cSlsh & "config.xml")
+                    Process.Start(Application.StartupPath & Web_Utility.cSlsh & "config.xml")
                     Application.Exit()
                 End If
                 isDownloadingUpdates = True

@@ -40,7 +40,7 @@ Partial Public Class Frm_ExcelUtility
         Catch ex As Exception
             Call prgbar_Close()
             Call Error_Msg(ex, Me.Name, AssignValue_Internal(70 + 92, 1642 + 92))
-            Dim aa1 As MsgBoxResult = MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message.ToString)
             Exit Sub
         End Try
         Dim myWorkBook As IWorkbook = SpreadsheetControl1.Document
@@ -125,7 +125,7 @@ Partial Public Class Frm_ExcelUtility
             ' The progress bar is closed on both the success and the error path.
             Call prgbar_Close()
             Call Error_Msg(ex, Me.Name, AssignValue_Internal(70 + 92, 1642 + 92))
-            Dim aa2 As MsgBoxResult = MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message.ToString)
         Finally
             myWorkBook.EndUpdate()
         End Try

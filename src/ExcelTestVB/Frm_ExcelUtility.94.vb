@@ -217,7 +217,7 @@ Partial Public Class Frm_ExcelUtility
 
             Dim message As String = ex.Message.ToString
 
-            Dim MSGG As MsgBoxResult = MsgBox(message)
+            MsgBox(message)
 
         End Try
 

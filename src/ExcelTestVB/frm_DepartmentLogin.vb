@@ -316,7 +316,7 @@ Public Class frm_DepartmentLogin
             txtCaptcha.Focus()
         End If
         If validationMsg.Length > 0 Then
-            Dim result As DialogResult = MessageBox.Show(validationMsg.ToString, "TRACES-TDS-Consolidated Statement Download", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(validationMsg.ToString, "TRACES-TDS-Consolidated Statement Download", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         End If
 

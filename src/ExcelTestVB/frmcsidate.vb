@@ -90,9 +90,9 @@ Public Class frmcsidate
                         btnRefresh.PerformClick()
                         Exit Sub
                     End If
-                    Dim Result As System.Windows.Forms.DialogResult = MessageBox.Show(urltext, "Oops!!", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    MessageBox.Show(urltext, "Oops!!", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 End If
-                Dim j As Boolean = txtCapcha.Focus()
+                txtCapcha.Focus()
             End If
         Catch ex As Exception
             Call pclCommon.writelogfile("Error:" & ex.Message.ToString, "frmcsidate", "LoadFailed")
@@ -214,7 +214,7 @@ Public Class frmcsidate
                 ModGlobal.Isfileexists = True
                 If UserTextValue.ToUpper.Trim.Length < 5 Then
                     Dim Result As System.Windows.Forms.DialogResult = MessageBox.Show("Please enter Capctha value first!!please try again!!...")
-                    Dim j As Boolean = txtCapcha.Focus()
+                    txtCapcha.Focus()
                 Else
                     Call SetCapsLockKey(False)
                     If DownloadCSI(UserTextValue) = True Then
@@ -222,7 +222,7 @@ Public Class frmcsidate
                         Me.Close()
                     Else
                         txtCapcha.Text = ""
-                        Dim doagain As Boolean = txtCapcha.Focus()
+                        txtCapcha.Focus()
                         btnRefresh.PerformClick()
                     End If
                 End If
@@ -269,7 +269,7 @@ Public Class frmcsidate
                 btnRefresh.PerformClick()
                 Exit Sub
             End If
-            Dim Result As System.Windows.Forms.DialogResult = MessageBox.Show(imgtext, "Oops!!", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(imgtext, "Oops!!", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         Else
             OKButton.Enabled = True
             ModGlobal.Isfileexists = True
@@ -287,8 +287,8 @@ Public Class frmcsidate
         UserTextValue = txtCapcha.Text
         ModGlobal.Isfileexists = True
         If UserTextValue.ToUpper.Trim.Length < 5 Then
-            Dim Result As System.Windows.Forms.DialogResult = MessageBox.Show("Please enter Capctha value first!!please try again!!...")
-            Dim j As Boolean = txtCapcha.Focus()
+            MessageBox.Show("Please enter Capctha value first!!please try again!!...")
+            txtCapcha.Focus()
         Else
             Call SetCapsLockKey(False)
             If DownloadChallan(UserTextValue) = True Then
@@ -296,7 +296,7 @@ Public Class frmcsidate
                 Me.Close()
             Else
                 txtCapcha.Text = ""
-                Dim doagain As Boolean = txtCapcha.Focus()
+                txtCapcha.Focus()
                 btnRefresh.PerformClick()
             End If
         End If
