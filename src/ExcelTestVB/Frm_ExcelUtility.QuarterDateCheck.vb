@@ -71,27 +71,27 @@ Partial Public Class Frm_ExcelUtility
                 Exit Sub
             End If
         Else
-            Dim NowDate As String
-            Dim NowDate2 As String
+            Dim QuarterStart As String
+            Dim QuarterEnd As String
             ' The quarter name comes from the parameters sheet, not MasterSheet. Any other text,
             ' including an empty cell, selects January to March.
             If UCase(Trim(Parameters_Sheet.Cells(31, 1).DisplayText.ToString)) = "APRIL-JUNE" Then
-                NowDate = "01-APR-" & BOOK_YEAR
-                NowDate2 = "30-JUN-" & BOOK_YEAR
+                QuarterStart = "01-APR-" & BOOK_YEAR
+                QuarterEnd = "30-JUN-" & BOOK_YEAR
             ElseIf UCase(Trim(Parameters_Sheet.Cells(31, 1).DisplayText.ToString)) = "JULY-SEPT" Then
-                NowDate = "01-JUL-" & BOOK_YEAR
-                NowDate2 = "30-SEP-" & BOOK_YEAR
+                QuarterStart = "01-JUL-" & BOOK_YEAR
+                QuarterEnd = "30-SEP-" & BOOK_YEAR
             ElseIf UCase(Trim(Parameters_Sheet.Cells(31, 1).DisplayText.ToString)) = "OCT-DEC" Then
-                NowDate = "01-OCT-" & BOOK_YEAR
-                NowDate2 = "31-DEC-" & BOOK_YEAR
+                QuarterStart = "01-OCT-" & BOOK_YEAR
+                QuarterEnd = "31-DEC-" & BOOK_YEAR
             Else
                 ' January to March is taken in the year after BOOK_YEAR. The other three quarters
                 ' use BOOK_YEAR itself.
-                NowDate = "01-JAN-" & Val(BOOK_YEAR) + 1
-                NowDate2 = "31-MAR-" & Val(BOOK_YEAR) + 1
+                QuarterStart = "01-JAN-" & Val(BOOK_YEAR) + 1
+                QuarterEnd = "31-MAR-" & Val(BOOK_YEAR) + 1
             End If
             If FORMNAME <> "ChalNo" Then
-                If DateDiff(DateInterval.Day, CDate(NowDate), CDate(DateToCheck)) < 0 Then
+                If DateDiff(DateInterval.Day, CDate(QuarterStart), CDate(DateToCheck)) < 0 Then
                     MasterSheet.Cells(r, c).FillColor = Color.Red
                     If FORMNAME = "Ledger Vouchering" Then
                         MasterSheet.Cells(r, c).FillColor = Color.Red
@@ -112,7 +112,7 @@ Partial Public Class Frm_ExcelUtility
             ' For ChalNo only the quarter start is enforced, so a date after the quarter end
             ' passes as long as it is not in the future.
             If FORMNAME = "ChalNo" Then
-                If DateDiff(DateInterval.Day, CDate(NowDate), CDate(DateToCheck)) >= 0 Then
+                If DateDiff(DateInterval.Day, CDate(QuarterStart), CDate(DateToCheck)) >= 0 Then
                     Exit Sub
                 Else
                     MasterSheet.Cells(r, c).FillColor = Color.Red
@@ -122,7 +122,7 @@ Partial Public Class Frm_ExcelUtility
             Else
 
                 ' Both ends of the quarter are inclusive, so its first and last day pass.
-                If ((DateDiff(DateInterval.Day, CDate(NowDate), CDate(DateToCheck)) >= 0) And (DateDiff(DateInterval.Day, CDate(NowDate2), CDate(DateToCheck)) <= 0)) Then
+                If ((DateDiff(DateInterval.Day, CDate(QuarterStart), CDate(DateToCheck)) >= 0) And (DateDiff(DateInterval.Day, CDate(QuarterEnd), CDate(DateToCheck)) <= 0)) Then
                     Exit Sub
                 Else
                     MasterSheet.Cells(r, c).FillColor = Color.Red

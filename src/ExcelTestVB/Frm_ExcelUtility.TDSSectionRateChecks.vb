@@ -207,7 +207,7 @@ Partial Public Class Frm_ExcelUtility
         End If
 
     End Sub
-    Dim aa As String
+    Dim panText As String
     Dim intCount As Integer
     ''' <summary>
     ''' The cell is marked red when its text is not empty and is not ten characters long, as a PAN
@@ -218,10 +218,10 @@ Partial Public Class Frm_ExcelUtility
 
         _r = row
         _c5 = col
-        ' This overwrites the shared field aa on every call.
-        aa = UCase(GetString(_worksheet.Cells(CInt(_r), CInt(_c5)).DisplayText))
+        ' This overwrites the shared field panText on every call.
+        panText = UCase(GetString(_worksheet.Cells(CInt(_r), CInt(_c5)).DisplayText))
 
-        If aa <> "" AndAlso Len(aa) <> 10 Then
+        If panText <> "" AndAlso Len(panText) <> 10 Then
             _worksheet.Cells(CInt(_r), CInt(_c5)).FillColor = Color.Red
         End If
     End Sub
