@@ -40,29 +40,29 @@ Partial Public Class Frm_ExcelUtility
 
         Else
 
-            Dim t1 As String
-            Dim t2 As String
+            Dim QtrFromDate As String
+            Dim QtrToDate As String
 
-            ' The bounds t1 and t2 depend on the text in cell (31, 1) of infoSheet, compared after
+            ' The bounds QtrFromDate and QtrToDate depend on the text in cell (31, 1) of infoSheet, compared after
             ' trimming and upper-casing.
             If UCase(Trim(infoSheet.Cells(31, 1).DisplayText.ToString())) = SheetInfo(22) Then
-                t1 = SheetInfo(23) + qtr
-                t2 = SheetInfo(24) + qtr
+                QtrFromDate = SheetInfo(23) + qtr
+                QtrToDate = SheetInfo(24) + qtr
             ElseIf UCase(Trim(infoSheet.Cells(31, 1).DisplayText.ToString())) = SheetInfo(25) Then
-                t1 = SheetInfo(26) + qtr
-                t2 = SheetInfo(27) + qtr
+                QtrFromDate = SheetInfo(26) + qtr
+                QtrToDate = SheetInfo(27) + qtr
             ElseIf UCase(Trim(infoSheet.Cells(31, 1).DisplayText.ToString())) = SheetInfo(28) Then
-                t1 = SheetInfo(29) + qtr
-                t2 = SheetInfo(30) + qtr
+                QtrFromDate = SheetInfo(29) + qtr
+                QtrToDate = SheetInfo(30) + qtr
             Else
                 ' & binds looser than +, so Val(qtr) + 1 is added first; qtr "3" gives
                 ' SheetInfo(31) & 4.
-                t1 = SheetInfo(31) & Val(qtr) + 1
-                t2 = SheetInfo(32) & Val(qtr) + 1
+                QtrFromDate = SheetInfo(31) & Val(qtr) + 1
+                QtrToDate = SheetInfo(32) & Val(qtr) + 1
             End If
 
-            ' A date before t1 is flagged in every release mode.
-            If DateDiff(SheetInfo(33), t1, DateCellText) < 0 Then
+            ' A date before QtrFromDate is flagged in every release mode.
+            If DateDiff(SheetInfo(33), QtrFromDate, DateCellText) < 0 Then
                 workSheet.Cells(r, c).FillColor = Color.Red
                 If PublicRelease = "REGULAR" Then
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).DisplayText.ToString(), SheetInfo(326), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
@@ -70,10 +70,10 @@ Partial Public Class Frm_ExcelUtility
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).DisplayText.ToString(), SheetInfo(325), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
                 End If
             Else
-                ' Outside REGULAR mode a date must fall within t1..t2, both ends inclusive. In
-                ' REGULAR mode any date on or after t1 passes.
+                ' Outside REGULAR mode a date must fall within QtrFromDate..QtrToDate, both ends inclusive. In
+                ' REGULAR mode any date on or after QtrFromDate passes.
                 If PublicRelease <> "REGULAR" Then
-                    If (DateDiff(SheetInfo(33), t1, DateCellText) >= 0 And DateDiff(SheetInfo(33), t2, DateCellText) <= 0) Then
+                    If (DateDiff(SheetInfo(33), QtrFromDate, DateCellText) >= 0 And DateDiff(SheetInfo(33), QtrToDate, DateCellText) <= 0) Then
                         Exit Sub
                     Else
                         workSheet.Cells(r, c).FillColor = Color.Red
@@ -84,7 +84,7 @@ Partial Public Class Frm_ExcelUtility
                         End If
                     End If
                 ElseIf PublicRelease = "RELEASE2" Then
-                    If (DateDiff(SheetInfo(33), t1, DateCellText) >= 0 And DateDiff(SheetInfo(33), t2, DateCellText) <= 0) Then
+                    If (DateDiff(SheetInfo(33), QtrFromDate, DateCellText) >= 0 And DateDiff(SheetInfo(33), QtrToDate, DateCellText) <= 0) Then
                         Exit Sub
                     End If
 
@@ -105,21 +105,21 @@ Partial Public Class Frm_ExcelUtility
     ''' characters, and other rows have it cleared.
     ''' </summary>
     Sub CheckPanRef(ByVal r As Double, ByVal c As Double)
-        Dim s1 As String = UCase(workSheet.Cells(r, c).DisplayText)
-        Dim s2 As String = UCase(workSheet.Cells(r, 2).DisplayText)
+        Dim panRef As String = UCase(workSheet.Cells(r, c).DisplayText)
+        Dim rowFlag As String = UCase(workSheet.Cells(r, 2).DisplayText)
 
         Try
-            If (s2 = SheetInfo(38) Or s2 = SheetInfo(39) Or s2 = SheetInfo(40)) Then
-                If s1 = "" Then
+            If (rowFlag = SheetInfo(38) Or rowFlag = SheetInfo(39) Or rowFlag = SheetInfo(40)) Then
+                If panRef = "" Then
                     workSheet.Cells(r, c).FillColor = Color.Red
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).Value.ToString(), SheetInfo(44), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
-                ElseIf Len(UCase(Trim(s1))) > 10 Then
+                ElseIf Len(UCase(Trim(panRef))) > 10 Then
                     workSheet.Cells(r, c).FillColor = Color.Red
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).Value.ToString(), SheetInfo(44), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
                 End If
             Else
                 ' Clears a reference left on a row whose flag does not call for one.
-                If s1 <> "" Then
+                If panRef <> "" Then
                     workSheet.Cells(r, c).Value = ""
                 End If
             End If
@@ -131,23 +131,23 @@ Partial Public Class Frm_ExcelUtility
     ''' CleanText first.
     ''' </summary>
     Sub CheckPanRefSalary(ByVal r As Double, ByVal c As Double)
-        Dim s1 As String = UCase(CleanText(workSheet.Cells(r, c).DisplayText))
-        Dim s2 As String = UCase(CleanText(workSheet.Cells(r, 3).DisplayText))
+        Dim panRef As String = UCase(CleanText(workSheet.Cells(r, c).DisplayText))
+        Dim rowFlag As String = UCase(CleanText(workSheet.Cells(r, 3).DisplayText))
 
         Try
-            If (s2 = SheetInfo(38) Or s2 = SheetInfo(39) Or s2 = SheetInfo(40)) Then
-                If s1 = "" Then
+            If (rowFlag = SheetInfo(38) Or rowFlag = SheetInfo(39) Or rowFlag = SheetInfo(40)) Then
+                If panRef = "" Then
                     workSheet.Cells(r, c).FillColor = Color.Red
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).Value.ToString(), SheetInfo(44), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
                 End If
                 ' An empty value cannot exceed 10 characters, so a row gets at most one error
                 ' here.
-                If (Len(s1) > 10) Then
+                If (Len(panRef) > 10) Then
                     workSheet.Cells(r, c).FillColor = Color.Red
                     AddError(Addinfo(24), r + 1, workSheet.Cells(r, c).Value.ToString(), SheetInfo(44), workSheet.Cells(r, c).GetReferenceA1().ToString(), Addinfo(45))
                 End If
             Else
-                If s1 <> "" Then
+                If panRef <> "" Then
                     workSheet.Cells(r, c).Value = ""
                 End If
             End If

@@ -13,7 +13,7 @@ Namespace ExcelTestVB
 Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
-    Private OldChallanCheckPan As String
+    Private HigherRatePanText As String
     Private currentIndex As Integer
 
     ''' <summary>
@@ -21,11 +21,11 @@ Partial Public Class Frm_ExcelUtility
     ''' exactly 10 characters, then as "T". sheetXver must convert to a number, or CDbl throws.
     ''' </summary>
     Sub CheckHigherRatePan(r As Double, c As Double)
-        OldChallanCheckPan = CStr(ConvertToExcel(CleanText(Range_Sheet1.Cells(r, c).DisplayText), "", Trim("")))
-        OldChallanCheckPan = CStr(ConvertToExcel(Trim(OldChallanCheckPan), "", Trim("")))
+        HigherRatePanText = CStr(ConvertToExcel(CleanText(Range_Sheet1.Cells(r, c).DisplayText), "", Trim("")))
+        HigherRatePanText = CStr(ConvertToExcel(Trim(HigherRatePanText), "", Trim("")))
         ' Uppercasing makes the placeholder comparison case-insensitive.
-        OldChallanCheckPan = UCase(OldChallanCheckPan)
-        If Len(OldChallanCheckPan) = 0 Then
+        HigherRatePanText = UCase(HigherRatePanText)
+        If Len(HigherRatePanText) = 0 Then
             ' An empty ID cell is overwritten with "T", so a later pass reads length 1 there.
             Range_Sheet1.Cells(r, c).SetValue("T")
             If (CDbl(sheetXver) >= 2018) Then
@@ -33,7 +33,7 @@ Partial Public Class Frm_ExcelUtility
             Else
                 Range_Sheet1.Cells(r, 29).SetValue("B")
             End If
-        ElseIf Len(OldChallanCheckPan) <> 10 AndAlso OldChallanCheckPan <> "T" AndAlso OldChallanCheckPan <> "T2" AndAlso OldChallanCheckPan <> "T3" Then
+        ElseIf Len(HigherRatePanText) <> 10 AndAlso HigherRatePanText <> "T" AndAlso HigherRatePanText <> "T2" AndAlso HigherRatePanText <> "T3" Then
             WriteLogServer("HigherRateMultiYearFillingIsInvalidat_row:", r + 1, Range_Sheet1.Cells(r, c).DisplayText.ToString(), "UsingForPAN", Range_Sheet1.Cells(r, c).GetReferenceA1().ToString, "HigherRateMultiYear")
             If (CDbl(sheetXver) >= 2018) Then
                 Range_Sheet1.Cells(r, 62).SetValue("B")
@@ -41,7 +41,7 @@ Partial Public Class Frm_ExcelUtility
                 Range_Sheet1.Cells(r, 29).SetValue("B")
             End If
         Else
-            If OldChallanCheckPan = "T" Or OldChallanCheckPan = "T2" Or OldChallanCheckPan = "T3" Then
+            If HigherRatePanText = "T" Or HigherRatePanText = "T2" Or HigherRatePanText = "T3" Then
                 If (CDbl(sheetXver) >= 2018) Then
                     Range_Sheet1.Cells(r, 62).SetValue("B")
                 Else
