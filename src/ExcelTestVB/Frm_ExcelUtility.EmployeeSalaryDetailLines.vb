@@ -22,9 +22,9 @@ Partial Public Class Frm_ExcelUtility
     Dim actTaxableAmt As String
     Dim grandTTL As String
     Dim Dob As String
-    Dim employeeID As String
-    Dim PanNo As String
-    Dim Desi As String
+    Dim totalIncome As String
+    Dim deductionAmt As String
+    Dim taxableIncome As String
     Dim TAN As String
     Dim OldpysTds As String
     Dim NewpysTds As String
@@ -94,9 +94,9 @@ Partial Public Class Frm_ExcelUtility
                 actTaxableAmt = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 grandTTL = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 Dob = "" & dil.vbCrLf
-                employeeID = FormatNumber(Val(GetTotalIncome(drs)), 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
-                PanNo = GetDeductionAmt(drs) & dil.vbCrLf
-                Desi = FormatNumber(Val(GetTaxableIncome(drs)) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
+                totalIncome = FormatNumber(Val(GetTotalIncome(drs)), 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
+                deductionAmt = GetDeductionAmt(drs) & dil.vbCrLf
+                taxableIncome = FormatNumber(Val(GetTaxableIncome(drs)) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 TAN = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 OldpysTds = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 NewpysTds = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
@@ -107,7 +107,7 @@ Partial Public Class Frm_ExcelUtility
                 medicalAtt = FormatNumber(Val(drs("")) & "", 2, TriState.True, TriState.False, TriState.False) & dil.vbCrLf
                 stbTaxded.Append(ReplaceText(ReplaceText(lineOfSaveData & valueOnScreenForReadFromFile & filterData & whole_data & temp_str & [let] &
                     strIncome & Lc & Emp_Name & grossAmt & cutDeduction & taxableAmt & actTaxable & actTaxableAmt & grandTTL & Dob &
-                    employeeID & PanNo & Desi & TAN & OldpysTds & NewpysTds & extDeduction & note & bsicbonsarrear & DAhra & medicalAtt, "", ""), "", "") & Environment.NewLine)
+                    totalIncome & deductionAmt & taxableIncome & TAN & OldpysTds & NewpysTds & extDeduction & note & bsicbonsarrear & DAhra & medicalAtt, "", ""), "", "") & Environment.NewLine)
                 ' whole_data passes this row's serial to the sub-records, linking them to the
                 ' detail line above.
                 stbTaxded.Append(SaveSalaryRecords(Y, dv1, whole_data, chr, drs))
