@@ -8,7 +8,7 @@ Partial Public Class Frm_ExcelUtility
 
 #Region "Declaration"
 
-    Dim bal As Double
+    Dim lastHsnSerial As Double
 
     Dim BillArray() As FullSalesData
 
@@ -25,7 +25,7 @@ Partial Public Class Frm_ExcelUtility
         Dim fsoDB As New Scripting.FileSystemObject
 
         Dim j As Double
-        Dim tmpSalesID, _GSTR2B_Date, _Bill_No_, _Supplier_Name, _Invoice_No, _Rate, _TXBLVL, _Column1
+        Dim tmpSalesID, _GSTR2B_Date, _Bill_No_, _Supplier_Name, _Line_No, _Rate, _TXBLVL, _Column1
         Dim dblAmount As Double
         Dim sb As New StringBuilder()
 
@@ -41,7 +41,7 @@ Partial Public Class Frm_ExcelUtility
             _GSTR2B_Date = "" & GetTab()
             _Bill_No_ = "" & GetTab()
             _Supplier_Name = strBuyer
-            _Invoice_No = j & GetTab()
+            _Line_No = j & GetTab()
             _Rate = "9" & GetTab()
             ' And evaluates both sides, so FinancialYear must convert with CDbl even for rows that
             ' are not returns. From 2020 on, a return keeps its line, but the amount is left
@@ -54,7 +54,7 @@ Partial Public Class Frm_ExcelUtility
                 _TXBLVL = FormatNumber(CStr(Val(BillArray(index).Amount9)), 2, TriState.True, TriState.False, TriState.False) & GetTab()
             End If
             _Column1 = ""
-            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Invoice_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
+            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Line_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
             j = j + 1
         End If
 
@@ -64,7 +64,7 @@ Partial Public Class Frm_ExcelUtility
             _GSTR2B_Date = "" & GetTab()
             _Bill_No_ = "" & GetTab()
             _Supplier_Name = strBuyer
-            _Invoice_No = j & GetTab()
+            _Line_No = j & GetTab()
             _Rate = "14" & GetTab()
             If BillArray(index).TransactionType.Trim().ToUpper() = "RETURN" And CDbl(FinancialYear) >= 2020 Then
                 _TXBLVL = "" & GetTab()
@@ -73,7 +73,7 @@ Partial Public Class Frm_ExcelUtility
             End If
             _Column1 = ""
             dblAmount = Val(BillArray(index).Amount9)
-            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Invoice_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
+            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Line_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
             j = j + 1
         End If
 
@@ -83,7 +83,7 @@ Partial Public Class Frm_ExcelUtility
             _GSTR2B_Date = "" & GetTab()
             _Bill_No_ = "" & GetTab()
             _Supplier_Name = strBuyer
-            _Invoice_No = j & GetTab()
+            _Line_No = j & GetTab()
             ' AmountOther is always written under rate 5.
             _Rate = "5" & GetTab()
             If BillArray(index).TransactionType.Trim().ToUpper() = "RETURN" And CDbl(FinancialYear) >= 2020 Then
@@ -93,13 +93,13 @@ Partial Public Class Frm_ExcelUtility
             End If
             _Column1 = ""
             dblAmount = Val(BillArray(index).AmountOther)
-            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Invoice_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
+            sb.Append(tmpSalesID & _GSTR2B_Date & _Bill_No_ & _Supplier_Name & _Line_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
         End If
 
-        ' i is passed ByVal, so the advanced serial reaches the caller only through bal. Starting
-        ' at i = 4 with Amount9 and AmountOther above zero writes serials 5 and 6 and leaves bal
+        ' i is passed ByVal, so the advanced serial reaches the caller only through lastHsnSerial. Starting
+        ' at i = 4 with Amount9 and AmountOther above zero writes serials 5 and 6 and leaves lastHsnSerial
         ' at 6.
-        bal = i
+        lastHsnSerial = i
         Purchase2314_GetHSNItems = sb.ToString()
     End Function
 
@@ -114,7 +114,7 @@ Partial Public Class Frm_ExcelUtility
 
         Dim strResult As String = Nothing
         Dim j As Double
-        Dim tmpSalesID, _GSTR2B_Date, _Supplier_GSTN, _Supplier_Name, _Invoice_No, _Rate, _TXBLVL, _Column1
+        Dim tmpSalesID, _GSTR2B_Date, _Supplier_GSTN, _Supplier_Name, _Line_No, _Rate, _TXBLVL, _Column1
         Dim dblAmount As Double
         Dim sb As New StringBuilder()
 
@@ -131,7 +131,7 @@ Partial Public Class Frm_ExcelUtility
                 _GSTR2B_Date = "" & GetTab()
                 _Supplier_GSTN = strBuyer_City & GetTab()
                 _Supplier_Name = strBuyer
-                _Invoice_No = CStr(j) & GetTab()
+                _Line_No = CStr(j) & GetTab()
                 _Rate = "14" & GetTab()
                 ' Trim runs on the field before the empty string is joined, so TransactionType
                 ' must hold a string here. Credit notes are blanked the same way as returns.
@@ -142,7 +142,7 @@ Partial Public Class Frm_ExcelUtility
                 End If
                 _Column1 = ""
                 dblAmount = Val("" & drRow("Amount14"))
-                sb.Append(tmpSalesID & _GSTR2B_Date & _Supplier_GSTN & _Supplier_Name & _Invoice_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
+                sb.Append(tmpSalesID & _GSTR2B_Date & _Supplier_GSTN & _Supplier_Name & _Line_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
                 j = j + 1
             End If
 #End Region
@@ -154,7 +154,7 @@ Partial Public Class Frm_ExcelUtility
                 _GSTR2B_Date = "" & GetTab()
                 _Supplier_GSTN = strBuyer_City & GetTab()
                 _Supplier_Name = strBuyer
-                _Invoice_No = CStr(j) & GetTab()
+                _Line_No = CStr(j) & GetTab()
                 _Rate = "5" & GetTab()
                 If (("" & drRow("TransactionType").Trim.ToUpper) = "RETURN" Or ("" & drRow("TransactionType").Trim.ToUpper) = "CREDIT NOTE") And CDbl(FinancialYear) >= 2020 Then
                     _TXBLVL = "" & GetTab()
@@ -163,17 +163,17 @@ Partial Public Class Frm_ExcelUtility
                 End If
                 _Column1 = ""
                 dblAmount = Val("" & drRow("AmountOther"))
-                sb.Append(tmpSalesID & _GSTR2B_Date & _Supplier_GSTN & _Supplier_Name & _Invoice_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
+                sb.Append(tmpSalesID & _GSTR2B_Date & _Supplier_GSTN & _Supplier_Name & _Line_No & _Rate & _TXBLVL & _Column1 & Environment.NewLine)
             End If
 #End Region
 
-            bal = i
+            lastHsnSerial = i
             strResult = sb.ToString()
         Catch ex As Exception
             Throw
         End Try
 
-        ' If any step throws, the exception reaches the caller instead of partial text, and bal
+        ' If any step throws, the exception reaches the caller instead of partial text, and lastHsnSerial
         ' keeps its earlier value.
         Return strResult
     End Function
