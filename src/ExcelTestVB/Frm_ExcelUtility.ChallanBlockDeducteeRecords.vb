@@ -19,9 +19,9 @@ Partial Public Class Frm_ExcelUtility
 
         Dim aSRNo As Object
         Dim aNatureDeduct As Object
-        Dim aTranDate As Object
-        Dim aAmtPaid As Object
-        Dim aTDSDeducted As Object
+        Dim aCustomerType As Object
+        Dim aChallanNumber As Object
+        Dim aSectionNo As Object
         Dim aSurcharge As Object
         Dim aEduCess As Object
         Dim aHSCess As Object
@@ -61,11 +61,11 @@ Partial Public Class Frm_ExcelUtility
             ' numbers after it.
             aSRNo = sradmPayIndNo & BlankString
             aNatureDeduct = "" & BlankString
-            aTranDate = sratmcustomerType & BlankString
+            aCustomerType = sratmcustomerType & BlankString
             ' The fourth field is the challan number. The same value is later stamped on each of
             ' this challan's deductee rows.
-            aAmtPaid = sradmTDSChnumber & BlankString
-            aTDSDeducted = getSectionNo(a_arrStrBlkNm(i - 1)) & BlankString
+            aChallanNumber = sradmTDSChnumber & BlankString
+            aSectionNo = getSectionNo(a_arrStrBlkNm(i - 1)) & BlankString
             aSurcharge = "0.00" & BlankString
             aEduCess = "" & BlankString
             aHSCess = "" & BlankString
@@ -143,9 +143,9 @@ Partial Public Class Frm_ExcelUtility
             ' 2010 and earlier write no challan record at all, but their deductee records are
             ' still appended.
             If CDbl(ComVar.ddtTDSREgYEAR) > 2011 Then
-                str.Append(aSRNo & aNatureDeduct & aTranDate & aAmtPaid & aTDSDeducted & aSurcharge & aEduCess & aHSCess & aIntCh & aOthCh & aTDSDeposit & aBSRCode & aChallanNo & aDateDeposit & aModeDeposit & aPayInd & aDeptCol1 & aDeptDate & aDeptCol2 & aDeptCol3 & aprcAddPayInd & aHeadCol1 & aHeadCol2 & aHeadCol3 & aHeadCol4 & aHeadCol5 & aHeadCol6 & aHeadCol7 & aHeadCol8 & aHeadCol9 & aHeadCol10 & aHeadCol11 & aHeadCol12 & aHeadCol13 & aHeadCol14 & prcAddNextLine22 & prcAddNextLine23 & prcAddNextLine24 & prcAddNextLine25 & prcAddNextLine26 & Environment.NewLine)
+                str.Append(aSRNo & aNatureDeduct & aCustomerType & aChallanNumber & aSectionNo & aSurcharge & aEduCess & aHSCess & aIntCh & aOthCh & aTDSDeposit & aBSRCode & aChallanNo & aDateDeposit & aModeDeposit & aPayInd & aDeptCol1 & aDeptDate & aDeptCol2 & aDeptCol3 & aprcAddPayInd & aHeadCol1 & aHeadCol2 & aHeadCol3 & aHeadCol4 & aHeadCol5 & aHeadCol6 & aHeadCol7 & aHeadCol8 & aHeadCol9 & aHeadCol10 & aHeadCol11 & aHeadCol12 & aHeadCol13 & aHeadCol14 & prcAddNextLine22 & prcAddNextLine23 & prcAddNextLine24 & prcAddNextLine25 & prcAddNextLine26 & Environment.NewLine)
             ElseIf CDbl(ComVar.ddtTDSREgYEAR) > 2010 And CDbl(ComVar.ddtTDSREgYEAR) < 2013 Then
-                str.Append(aSRNo & aNatureDeduct & aTranDate & aAmtPaid & aTDSDeducted & aSurcharge & aEduCess & aHSCess & aIntCh & aOthCh & aTDSDeposit & aBSRCode & aChallanNo & aDateDeposit & aModeDeposit & aPayInd & aDeptCol1 & aDeptDate & aDeptCol2 & aDeptCol3 & aprcAddPayInd & aHeadCol1 & aHeadCol2 & aHeadCol3 & aHeadCol4 & aHeadCol5 & aHeadCol6 & aHeadCol7 & aHeadCol8 & aHeadCol9 & aHeadCol10 & aHeadCol11 & aHeadCol12 & aHeadCol13 & aHeadCol14 & prcAddNextLine22 & prcAddNextLine23 & prcAddNextLine24 & prcAddNextLine25 & Environment.NewLine)
+                str.Append(aSRNo & aNatureDeduct & aCustomerType & aChallanNumber & aSectionNo & aSurcharge & aEduCess & aHSCess & aIntCh & aOthCh & aTDSDeposit & aBSRCode & aChallanNo & aDateDeposit & aModeDeposit & aPayInd & aDeptCol1 & aDeptDate & aDeptCol2 & aDeptCol3 & aprcAddPayInd & aHeadCol1 & aHeadCol2 & aHeadCol3 & aHeadCol4 & aHeadCol5 & aHeadCol6 & aHeadCol7 & aHeadCol8 & aHeadCol9 & aHeadCol10 & aHeadCol11 & aHeadCol12 & aHeadCol13 & aHeadCol14 & prcAddNextLine22 & prcAddNextLine23 & prcAddNextLine24 & prcAddNextLine25 & Environment.NewLine)
             End If
 
             Dim j As Double = 0
