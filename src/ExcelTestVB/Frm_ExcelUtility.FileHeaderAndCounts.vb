@@ -49,14 +49,14 @@ Partial Public Class Frm_ExcelUtility
     ''' </summary>
     Private Function TotalTDSDeductee() As Double
 
-        Dim ss(0) As String
+        Dim deducteePans(0) As String
 
         Try
             Dim ii As Integer = UBound(tc_Array)
 
             For iii = 0 To ii
-                ReDim Preserve ss(iii)
-                ss(iii) = UCase(Trim(tc_Array(iii).pan))
+                ReDim Preserve deducteePans(iii)
+                deducteePans(iii) = UCase(Trim(tc_Array(iii).pan))
             Next
 
             Dim tcount As Double = 0
@@ -66,11 +66,11 @@ Partial Public Class Frm_ExcelUtility
             ' counted.
             For iii = 0 To ii
                 For k = iii + 1 To UBound(tc_Array)
-                    If ss(k) = ss(iii) Then
+                    If deducteePans(k) = deducteePans(iii) Then
                         If k < UBound(tc_Array) Then
-                            ss(k) = ""
+                            deducteePans(k) = ""
                         Else
-                            ss(k) = ""
+                            deducteePans(k) = ""
                         End If
                     End If
                 Next
@@ -78,7 +78,7 @@ Partial Public Class Frm_ExcelUtility
 
 
             For iii = 0 To UBound(tc_Array)
-                If Len(ss(iii)) > 0 Then tcount = tcount + 1
+                If Len(deducteePans(iii)) > 0 Then tcount = tcount + 1
             Next
 
             TotalTDSDeductee = tcount
