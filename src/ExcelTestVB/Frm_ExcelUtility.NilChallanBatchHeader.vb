@@ -68,17 +68,17 @@ Partial Public Class Frm_ExcelUtility
         End If
 
         ' Builds the year and the year plus one, then splits them apart. For example, challanYear
-        ' "2012" gives b(0) = "2012" and b(1) = "2013".
-        Dim b() As String = Split(challanYear & "Action" & (Val(challanYear) + 1), "Action", -1, CompareMethod.Text)
-        Dim CHallanQ As String
-        Dim ChallanBatchnumber As String
-        CHallanQ = b(0)
-        ChallanBatchnumber = b(1)
+        ' "2012" gives YearPair(0) = "2012" and YearPair(1) = "2013".
+        Dim YearPair() As String = Split(challanYear & "Action" & (Val(challanYear) + 1), "Action", -1, CompareMethod.Text)
+        Dim YearFrom As String
+        Dim YearTo As String
+        YearFrom = YearPair(0)
+        YearTo = YearPair(1)
         ' For 2012 this writes 2013 & Right(2014, 2), giving "201314".
-        strCommandLine1.Append(Val(CHallanQ) + 1 & Microsoft.VisualBasic.Right(Val(ChallanBatchnumber) + 1, 2) & System.Environment.NewLine)
+        strCommandLine1.Append(Val(YearFrom) + 1 & Microsoft.VisualBasic.Right(Val(YearTo) + 1, 2) & System.Environment.NewLine)
 
         ' For 2012 this writes "2012" & "13", giving "201213".
-        strCommandLine1.Append(CHallanQ & Microsoft.VisualBasic.Right((ChallanBatchnumber), 2) & System.Environment.NewLine)
+        strCommandLine1.Append(YearFrom & Microsoft.VisualBasic.Right((YearTo), 2) & System.Environment.NewLine)
 
         ' Rows are written in record order, not sheet order, so row 31 comes before rows 2 to 8,
         ' and later row 13 comes before rows 11 and 12.
