@@ -14,7 +14,7 @@ Partial Public Class Frm_ExcelUtility
     Public Function CreateChallanDetails() As String
         Dim tallyLine As String = Nothing
         Try
-            Dim ageny As Integer = 0
+            Dim totalChallans As Integer = 0
             Dim StrLine As StringBuilder = New StringBuilder
             Dim ChallanSrNo As Double
             Dim inti As Integer = 0
@@ -114,10 +114,10 @@ Partial Public Class Frm_ExcelUtility
                     StrLine.Append("" & vbTab)
                     ' Assigning DBNull or a non-date value to a Date throws, which ends the run
                     ' through the Catch block.
-                    Dim vouchadate As Date = dr("CHLN_DP_DATE")
+                    Dim challanDepositDate As Date = dr("CHLN_DP_DATE")
                     ' For example, a deposit on 5 March 2014 becomes "050314".
-                    Dim vouchername As String = vouchadate.ToString("ddMMyy")
-                    StrLine.Append(ReplaceText(ReplaceText(ReplaceText(vouchername, ".", ""), "/", ""), "-", "") & vbTab)
+                    Dim challanDepositDateText As String = challanDepositDate.ToString("ddMMyy")
+                    StrLine.Append(ReplaceText(ReplaceText(ReplaceText(challanDepositDateText, ".", ""), "/", ""), "-", "") & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("" & vbTab)
                     ' Up to 2012 this field is "20b" when the deductor section in cell (15, 1)
@@ -198,7 +198,7 @@ Partial Public Class Frm_ExcelUtility
                     ' The challan line reaches fwCBC before the deductee-detail routine runs for
                     ' this challan.
                     fwCBC.Write(StrLine)
-                    StrLine.Append(CreateTcsDetailsSeriof264(dr("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp, vouchername))
+                    StrLine.Append(CreateTcsDetailsSeriof264(dr("CHLN_SR_NO"), "175", VouSrNo_cbc, challanCountCBC & vbTab, isAccNoEnter, DrTemp, challanDepositDateText))
                     ' Anything the detail call appended is cleared here, so it is not written by
                     ' this method.
                     StrLine.Clear()
@@ -212,12 +212,12 @@ Partial Public Class Frm_ExcelUtility
                 Next
             Else
                 '*********For Body Details********
-                ageny = TotalNochallan()
+                totalChallans = TotalNochallan()
                 For Each DR As DataRow In dvChallanDtl.ToTable(True).Rows
                     ' In this flow the challan number is a running 1-based count, not CHLN_SR_NO.
                     ' CHLN_SR_NO is still what the detail routine receives.
                     challanCountCBC = challanCountCBC + 1
-                    If challanCountCBC > ageny Then
+                    If challanCountCBC > totalChallans Then
                         Exit For
                     End If
                     StrLine.Append(VouSrNo_cbc & vbTab)
@@ -225,9 +225,9 @@ Partial Public Class Frm_ExcelUtility
                     StrLine.Append("175" & vbTab)
                     challanSrNoText = challanCountCBC & vbTab
                     StrLine.Append(challanCountCBC & vbTab)
-                    ' From 2013 on, only the last counted challan (count = ageny) includes nil
+                    ' From 2013 on, only the last counted challan (count = totalChallans) includes nil
                     ' records in its deductee total.
-                    If yearOfDeductionCBC > 2012 And challanCountCBC = ageny Then
+                    If yearOfDeductionCBC > 2012 And challanCountCBC = totalChallans Then
                         totalDeductee = GetTotalDeducteeWithNilRecord(challanCountCBC)
                         StrLine.Append(totalDeductee & vbTab)
                         Dim deducteeCounter As Double = Val(Replace(totalDeductee, "", ""))
@@ -274,10 +274,10 @@ Partial Public Class Frm_ExcelUtility
                     End If
 
                     StrLine.Append("" & vbTab)
-                    Dim chdate As Date = DR("CHLN_DP_DATE")
-                    Dim ch As String = chdate.ToString("ddMMyy")
+                    Dim challanDepositDate As Date = DR("CHLN_DP_DATE")
+                    Dim challanDepositDateText As String = challanDepositDate.ToString("ddMMyy")
 
-                    StrLine.Append(ReplaceText(ReplaceText(ReplaceText(ch, ".", ""), "/", ""), "-", "") & vbTab)
+                    StrLine.Append(ReplaceText(ReplaceText(ReplaceText(challanDepositDateText, ".", ""), "/", ""), "-", "") & vbTab)
                     StrLine.Append("" & vbTab)
                     StrLine.Append("" & vbTab)
                     If yearOfDeductionCBC > 2012 Then
