@@ -11,7 +11,7 @@ Partial Public Class Frm_ExcelUtility
     Private Function c1TimePad(ByVal ic_row As Integer, ByVal iC_Type As String, ByVal nSno As Integer, Optional ByVal iC_Fvou As String = "", Optional ByVal bTotalMatch As Boolean = False, Optional ByVal bjustOne As Boolean = False) As String
         Dim sResult As String
         Dim nFvou As Integer
-        Dim dTotalrecord As Double
+        Dim dDeducteeSrNo As Double
         Dim bFirstDone As Boolean
         Dim sPanNo, sName, sPan As String
         Dim sb As System.Text.StringBuilder
@@ -28,7 +28,7 @@ Partial Public Class Frm_ExcelUtility
             sPanNo = ""
             sb = New System.Text.StringBuilder
             ' The deductee serial restarts at 1 on every call.
-            dTotalrecord = 1
+            dDeducteeSrNo = 1
             nCountrecord = 0
             ' Numbering continues from nSno, so nSno = 4 makes this call's first line number 5.
             gnDeducteeNo = nSno + 1
@@ -76,7 +76,7 @@ Partial Public Class Frm_ExcelUtility
                         .sRecordType = "" & FieldSep()
                         .sType = iC_Type
                         .sVoucher = iC_Fvou & FieldSep()
-                        .sDeducteeSrNo = dTotalrecord & FieldSep()
+                        .sDeducteeSrNo = dDeducteeSrNo & FieldSep()
                         .sMode = "" & FieldSep()
                         .sBlank1 = FieldSep() & ""
                         .sDeducteeCode = Val(dr("")) & FieldSep()
@@ -233,7 +233,7 @@ Partial Public Class Frm_ExcelUtility
                         sRecordType = "" & FieldSep()
                         sType = iC_Type & FieldSep()
                         sVoucher = iC_Fvou & FieldSep()
-                        sDeducteeSrNo = dTotalrecord & FieldSep()
+                        sDeducteeSrNo = dDeducteeSrNo & FieldSep()
                         sMode = "" & FieldSep()
                         sBlank1 = FieldSep() & ""
                         sDeducteeCode = Val(dr("")) & FieldSep()
@@ -417,10 +417,10 @@ Partial Public Class Frm_ExcelUtility
                         End If
                         ' The counters advance only after a line is appended, so nLastSrNo is the
                         ' next serial, not the last one used. For example, after 3 lines
-                        ' dTotalrecord and nLastSrNo are both 4.
+                        ' dDeducteeSrNo and nLastSrNo are both 4.
                         gnDeducteeNo += 1
-                        dTotalrecord += 1
-                        nLastSrNo = dTotalrecord
+                        dDeducteeSrNo += 1
+                        nLastSrNo = dDeducteeSrNo
                         ' Lines go to swOutFile in batches. The test runs before the counter is
                         ' incremented, so the first write holds 50001 lines and each later one
                         ' 50000. Anything still in sb after the loop is written below.
