@@ -30,7 +30,7 @@ Partial Public Class Frm_ExcelUtility
 
 
         Dim td As String = ""
-        Dim tanno As String
+        Dim deducteeNameText As String
         Dim isfoundnext As Boolean
         Dim Marker As Double
         Dim Rate As String
@@ -120,11 +120,11 @@ Partial Public Class Frm_ExcelUtility
                         Dim stra() As String = Split(ReplaceString(ReplaceString(ReplaceString(Trim(CStr(p.Item(20822))), vbCr, ""), vbLf, ""), vbTab, ""), "/", , CompareMethod.Text)
                         td = ""
                         td = Trim(CStr(p.Item(20851))).ToUpper
-                        tanno = ""
-                        tanno = CleanText(Trim(CStr(p.Item(20822))))
+                        deducteeNameText = ""
+                        deducteeNameText = CleanText(Trim(CStr(p.Item(20822))))
                         ' CR, LF and tab are removed so a name typed over several cells or lines
                         ' cannot split the record across output lines.
-                        DeducteeName = ReplaceString(ReplaceString(ReplaceString(Trim(tanno), vbCr, ""), vbLf, ""), vbTab, "") & FieldSeparator()
+                        DeducteeName = ReplaceString(ReplaceString(ReplaceString(Trim(deducteeNameText), vbCr, ""), vbLf, ""), vbTab, "") & FieldSeparator()
 
                         ' Two decimals, leading zero kept, no parentheses and no thousands
                         ' grouping. For example "1234.5" becomes "1234.50" and ".5" becomes
@@ -368,7 +368,7 @@ Partial Public Class Frm_ExcelUtility
             ' After the message and the log entry, the function ends without a Return, so the
             ' caller receives Nothing.
             ProcessTerminate()
-            MsgBox("Error Creating Batch File On " & (ExcelRowIndex + 2) & "th Row : " & Trim(tanno) & " of " & Trim(td) & " : " & ex.Message)
+            MsgBox("Error Creating Batch File On " & (ExcelRowIndex + 2) & "th Row : " & Trim(deducteeNameText) & " of " & Trim(td) & " : " & ex.Message)
             ErrorToText(ex, Me.Name, "Row No : " & SrnoVal)
         End Try
 
