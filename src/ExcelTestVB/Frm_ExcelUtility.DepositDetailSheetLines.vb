@@ -67,10 +67,10 @@ Partial Public Class Frm_ExcelUtility
                         Dim BCName As String = ReplaceText(C1, C2, C3)
                         C4 = StripChar2()
                         C5 = ""
-                        Dim BCAddress As String = ReplaceText(BCName, C4, C5)
+                        Dim BCNameStripped As String = ReplaceText(BCName, C4, C5)
                         Dim C6 As String = StripChar3()
                         Dim C7 As String = ""
-                        Dim BCParts As String() = Split(ReplaceText(BCAddress, C6, C7), " ", -1, CompareMethod.Text)
+                        Dim BCParts As String() = Split(ReplaceText(BCNameStripped, C6, C7), " ", -1, CompareMethod.Text)
                         j = ""
                         j = LookupCode(ExcelSheet.Cells(iRw, 2).DisplayText)
                         Dim BCCode As String = ExtractCode(Trim(ExcelSheet.Cells(iRw, 4).DisplayText))
