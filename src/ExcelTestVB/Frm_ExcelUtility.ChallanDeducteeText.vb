@@ -28,9 +28,9 @@ Partial Public Class Frm_ExcelUtility
             Dim TransactionSectionCode As String = ""
             Dim payhead As String
             Dim TDSArrayStarted As Boolean
-            Dim FinancialyearArray
-            Dim FinancialyearString As String
-            Dim DeducteeDate As String
+            Dim DeducteeNameWords
+            Dim JoinedDeducteeName As String
+            Dim ArrayPaymentDate As String
             Dim DeductedDate As String
             Dim LinePaymentDate As String
             Dim LineDeductedDate As String
@@ -42,7 +42,7 @@ Partial Public Class Frm_ExcelUtility
             ' unused number.
             ModTDS.RowNumber = TASnumber + 1
             Dim FSObject As New Scripting.FileSystemObject
-            Dim InputTdsAmount As Double
+            Dim NameWordIndex As Double
             ' The loop counter is a shared global, so after the loop it holds the row where the
             ' scan stopped. Rows 0 and 1 are never read, and neither is the last row of the used
             ' range.
@@ -85,16 +85,16 @@ Partial Public Class Frm_ExcelUtility
 
                     ' The name is split on single spaces and joined again with one space between
                     ' pieces. For example, "A B" becomes ["A","B"] and then "A B" again.
-                    FinancialyearArray = Split(oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 4).DisplayText), "", ""), "", ""), "", ""), " ", -1, CompareMethod.Text)
+                    DeducteeNameWords = Split(oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 4).DisplayText), "", ""), "", ""), "", ""), " ", -1, CompareMethod.Text)
                     TransactionSectionCode = ""
                     ' This code feeds the 94I, 94IA and 94IB test further down.
                     TransactionSectionCode = ModTDS.GetSectionCode(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 0).DisplayText)
-                    FinancialyearString = ""
-                    For InputTdsAmount = 0 To UBound(FinancialyearArray)
-                        FinancialyearString = FinancialyearString & Space(1) & FinancialyearArray(InputTdsAmount)
+                    JoinedDeducteeName = ""
+                    For NameWordIndex = 0 To UBound(DeducteeNameWords)
+                        JoinedDeducteeName = JoinedDeducteeName & Space(1) & DeducteeNameWords(NameWordIndex)
                     Next
-                    FinancialyearString = Trim(FinancialyearString)
-                    arrayTDS(ITSectionCode).DeducteeName = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(FinancialyearString), "", ""), "", ""), "", "") & ByWCF.Delimiter()
+                    JoinedDeducteeName = Trim(JoinedDeducteeName)
+                    arrayTDS(ITSectionCode).DeducteeName = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(JoinedDeducteeName), "", ""), "", ""), "", "") & ByWCF.Delimiter()
 
                     ' Two decimals, a leading zero, no parentheses and no digit grouping, so
                     ' "1234.5" becomes "1234.50". Text that is not numeric, including a blank
@@ -112,8 +112,8 @@ Partial Public Class Frm_ExcelUtility
                     ' CDate throws on a blank or unparsable payment date, which stops the export
                     ' at this row.
                     date1 = CDate(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 6).DisplayText)
-                    DeducteeDate = date1.ToString("")
-                    arrayTDS(ITSectionCode).PaymentDate = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(DeducteeDate, "", ""), "", ""), "", "") & ByWCF.Delimiter()
+                    ArrayPaymentDate = date1.ToString("")
+                    arrayTDS(ITSectionCode).PaymentDate = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(ArrayPaymentDate, "", ""), "", ""), "", "") & ByWCF.Delimiter()
 
                     ' The deduction date may be blank here, and then it is written as an empty
                     ' field.
@@ -263,13 +263,13 @@ Partial Public Class Frm_ExcelUtility
                         LastPANRefNo = "" + ByWCF.Delimiter()
                         DedudateeRefNo = oDataGrid.PadText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 3).DisplayText), 10) + ByWCF.Delimiter()
 
-                        FinancialyearArray = Split(oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 4).DisplayText), "", ""), "", ""), "", ""), " ", -1, CompareMethod.Text)
-                        FinancialyearString = ""
-                        For InputTdsAmount = 0 To UBound(FinancialyearArray)
-                            FinancialyearString = FinancialyearString & Space(1) & FinancialyearArray(InputTdsAmount)
+                        DeducteeNameWords = Split(oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 4).DisplayText), "", ""), "", ""), "", ""), " ", -1, CompareMethod.Text)
+                        JoinedDeducteeName = ""
+                        For NameWordIndex = 0 To UBound(DeducteeNameWords)
+                            JoinedDeducteeName = JoinedDeducteeName & Space(1) & DeducteeNameWords(NameWordIndex)
                         Next
-                        FinancialyearString = Trim(FinancialyearString)
-                        DeducteeName = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(FinancialyearString), "", ""), "", ""), "", "") & ByWCF.Delimiter()
+                        JoinedDeducteeName = Trim(JoinedDeducteeName)
+                        DeducteeName = oDataGrid.ReplaceText(oDataGrid.ReplaceText(oDataGrid.ReplaceText(Trim(JoinedDeducteeName), "", ""), "", ""), "", "") & ByWCF.Delimiter()
 
                         TDSAmount = FormatNumber(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 10).DisplayText), 2, TriState.True, TriState.False, TriState.False) + ByWCF.Delimiter()
                         Surcharge = FormatNumber(Trim(oDataGrid.DataSheet.Cells(GlobalVars.outcount, 11).DisplayText), 2, TriState.True, TriState.False, TriState.False) + ByWCF.Delimiter()
