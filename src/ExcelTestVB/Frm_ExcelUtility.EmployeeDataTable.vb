@@ -54,37 +54,37 @@ Partial Public Class Frm_ExcelUtility
             Dim empCode As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.ENCRYPTED_IDENTIFICATION_NUMBER, GetType(Decimal))
             Dim empHRMSCode As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.ENCRYPTED_EMPLOYEE_REFERENCE_NO, GetType(Decimal))
 
-            Dim empFatherName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_First_Name, GetType(String))
-            Dim empUnitName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Middle_Name, GetType(String))
-            Dim empDepartmentName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Last_Name, GetType(String))
-            Dim empDesignationName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Father_First_Name, GetType(String))
+            Dim firstNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_First_Name, GetType(String))
+            Dim middleNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Middle_Name, GetType(String))
+            Dim lastNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Last_Name, GetType(String))
+            Dim fatherFirstNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Father_First_Name, GetType(String))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Father_Middle_Name, GetType(String))
-            Dim empDOB As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Father_Last_Name, GetType(String))
+            Dim fatherLastNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Father_Last_Name, GetType(String))
             ' Decimal columns take only values that convert to Decimal. Assigning non-numeric text
             ' to one of these columns throws when the row value is set, not here.
-            Dim empDOJ As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Is_Senior_Citizen, GetType(Decimal))
-            Dim empDOR As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No1, GetType(Decimal))
+            Dim seniorCitizenColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Is_Senior_Citizen, GetType(Decimal))
+            Dim certificateNo1Column As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No1, GetType(Decimal))
 
-            Dim empDOL As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No2, GetType(Decimal))
-            Dim empEmployeeStatus As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No3, GetType(Decimal))
-            Dim empGender As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Residential_Status, GetType(Decimal))
+            Dim certificateNo2Column As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No2, GetType(Decimal))
+            Dim certificateNo3Column As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Certificate_No3, GetType(Decimal))
+            Dim residentialStatusColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Residential_Status, GetType(Decimal))
 
-            Dim empEmailAddress As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Bsr_Code, GetType(Decimal))
-            Dim empFirstName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_No, GetType(Decimal))
-            Dim empMiddleName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_Date, GetType(Decimal))
+            Dim bsrCodeColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Bsr_Code, GetType(Decimal))
+            Dim challanNoColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_No, GetType(Decimal))
+            Dim challanDateColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Challan_Date, GetType(Decimal))
             Dim empEmployerCategory As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employer_Category, GetType(Decimal))
-            Dim empLastName As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Deductor_Email_Address, GetType(String))
-            Dim empLogBookBarCodeNo As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Serial_No, GetType(Decimal))
-            Dim empOuCode As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Voucher_Serial_No, GetType(Decimal))
-            Dim EmpApointmentDate As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Entry_Date, GetType(Decimal))
-            Dim Office As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_First_Name, GetType(String))
+            Dim deductorEmailColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Deductor_Email_Address, GetType(String))
+            Dim bookSerialNoColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Serial_No, GetType(Decimal))
+            Dim voucherSerialNoColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Voucher_Serial_No, GetType(Decimal))
+            Dim bookEntryDateColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Entry_Date, GetType(Decimal))
+            Dim employeeFirstNameColumn As DataColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_First_Name, GetType(String))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Middle_Name, GetType(String))
-            Dim EmployeeFirstName As DataColumn
-            EmployeeFirstName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Last_Name, GetType(String))
-            Dim EmployeeMiddleName As DataColumn
-            EmployeeMiddleName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Email_Address, GetType(String))
-            Dim EmployeeLastName As DataColumn
-            EmployeeLastName = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Main_Scheme, GetType(Decimal))
+            Dim employeeLastNameColumn As DataColumn
+            employeeLastNameColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Employee_Last_Name, GetType(String))
+            Dim emailAddressColumn As DataColumn
+            emailAddressColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Email_Address, GetType(String))
+            Dim mainSchemeColumn As DataColumn
+            mainSchemeColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Main_Scheme, GetType(Decimal))
             Dim empstartDate As DataColumn
             empstartDate = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_POSB_Account_no, GetType(Decimal))
             Dim empEndDate As DataColumn
@@ -98,23 +98,23 @@ Partial Public Class Frm_ExcelUtility
             SerialNumber = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Taxable_Employee, GetType(Decimal))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Ceritificate_No, GetType(Decimal))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Ceritificate_No_Series, GetType(Decimal))
-            Dim ChallanNumber As DataColumn
-            ChallanNumber = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Ceritificate_Option, GetType(Decimal))
-            Dim ChallanDate As Data.DataColumn
-            ChallanDate = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Key_No, GetType(Decimal))
+            Dim certificateOptionColumn As DataColumn
+            certificateOptionColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Ceritificate_Option, GetType(Decimal))
+            Dim keyNoColumn As Data.DataColumn
+            keyNoColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Key_No, GetType(Decimal))
 
             Dim EmployeeNameOnCertificate As DataColumn
             EmployeeNameOnCertificate = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Reference_No, GetType(Decimal))
-            Dim TAN_Of_Employer As DataColumn
-            TAN_Of_Employer = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Serial_No_TDS, GetType(Decimal))
-            Dim AddressOfEmployer As DataColumn
-            AddressOfEmployer = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Voucher_No_TDS, GetType(Decimal))
+            Dim bookSerialNoTdsColumn As DataColumn
+            bookSerialNoTdsColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Serial_No_TDS, GetType(Decimal))
+            Dim voucherNoTdsColumn As DataColumn
+            voucherNoTdsColumn = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Voucher_No_TDS, GetType(Decimal))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.Utility_Book_Entry_Date_TDS, GetType(Decimal))
 
-            Dim TANOfEmployerOrDeductor As DataColumn
-            TANOfEmployerOrDeductor = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Month_Deducted1, GetType(Decimal))
-            Dim NameOfEmployerOrDeductor As DataColumn
-            NameOfEmployerOrDeductor = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Month_Deducted2, GetType(Decimal))
+            Dim monthDeducted1Column As DataColumn
+            monthDeducted1Column = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Month_Deducted1, GetType(Decimal))
+            Dim monthDeducted2Column As DataColumn
+            monthDeducted2Column = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Month_Deducted2, GetType(Decimal))
             dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Month_Deducted3, GetType(Decimal))
             Dim GovService As DataColumn
             GovService = dtbEmployee.Columns.Add(clsExcel.clsExcelConstants.UTILITY_Date_Of_Tds_Deposited1, GetType(Decimal))
