@@ -16,11 +16,11 @@ Partial Public Class Frm_ExcelUtility
     Private Function ImportforX(ByVal dtx As DateTime) As String
         ' Implicit Date-to-String conversion needs Option Strict Off and follows the current
         ' culture's format.
-        Dim x As String = dtx
+        Dim dateText As String = dtx
 
         ' Removes every literal "T00:00:00" occurrence, so non-midnight times are left untouched.
-        Dim z = Replace(Replace(x, "T00:00:00", ""), "T00:00:00.000", "")
-        Return z
+        Dim dateWithoutTime = Replace(Replace(dateText, "T00:00:00", ""), "T00:00:00.000", "")
+        Return dateWithoutTime
     End Function
 
 End Class
