@@ -9,14 +9,14 @@ Namespace ExcelTestVB
         ''' printhdr is only ever set to True here, never reset.
         ''' </summary>
         Private Function GenerateZipInsert(lrBalTot As Double, lrCntr As Double, Optional ByVal PBLNO As String = "", Optional ByVal lrLRNo As String = "", Optional ByVal Zipinvno As Double = 0, Optional ByRef printhdr As Boolean = False, Optional ByVal blnchk As Boolean = False) As String
-            Dim chk1 As Boolean
+            Dim zeroRateStarted As Boolean
             Try
                 Dim lrNoValue As Integer = CInt(Val(Replace(lrLRNo, "", "")))
                 Dim ordr As Integer = 0
                 Dim rowLine As String
                 Dim crDrType As String = ""
                 Dim partyName As String
-                Dim aa As New System.Text.StringBuilder
+                Dim insertLines As New System.Text.StringBuilder
                 ' slNo is the serial number written into each line. It starts at lrBalTot and goes
                 ' up by one per written line, e.g. lrBalTot 5 and three lines give 5, 6 and 7.
                 Dim slNo As Double = 1
@@ -30,17 +30,17 @@ Namespace ExcelTestVB
                 ' Row indices 0 and 1 are never read.
                 For lr As Integer = 2 To lastRow
                     Dim dtVal As Date
-                    ' Blank column 8 text gives Val 0, so it takes this branch. chk1 is only set
+                    ' Blank column 8 text gives Val 0, so it takes this branch. zeroRateStarted is only set
                     ' inside this branch, so passing blnchk = True keeps this branch from running
                     ' at all.
-                    If Val(grd_finsheet.Cells(lr, 8).DisplayText & "") <= 0 AndAlso (blnchk = False Or chk1 = True) Then
+                    If Val(grd_finsheet.Cells(lr, 8).DisplayText & "") <= 0 AndAlso (blnchk = False Or zeroRateStarted = True) Then
                         ' Both columns 0 and 4 blank ends the whole loop, so any rows after it are
                         ' ignored.
                         If grd_finsheet.Cells(lr, 0).DisplayText.Trim = "" And grd_finsheet.Cells(lr, 4).DisplayText.Trim = "" Then Exit For
                         ' flgdch is only raised here, once at least one such row is reached, and
                         ' is not cleared in this function.
                         flgdch = True
-                        chk1 = True
+                        zeroRateStarted = True
                         ' The marker goes out through write_to_file before the row is stored, so
                         ' it stays written even if this row later throws.
                         write_to_file(("******" & "St. No. " & CStr(ordr)))
@@ -255,7 +255,7 @@ Namespace ExcelTestVB
                             zp(CInt(ZippedInvIndex)).ZLorRmks & zp(CInt(ZippedInvIndex)).Zremrk & zp(CInt(ZippedInvIndex)).ZLRREM & zp(CInt(ZippedInvIndex)).zletter &
                             zp(CInt(ZippedInvIndex)).ZPMt & zp(CInt(ZippedInvIndex)).ZADt & zp(CInt(ZippedInvIndex)).ZPD & zp(CInt(ZippedInvIndex)).ZLRRem1 &
                             zp(CInt(ZippedInvIndex)).ZDtlsnderadd & Environment.NewLine
-                        aa.Append(rowLine)
+                        insertLines.Append(rowLine)
                         ' Invoice number, serial and zp index move on only for lines actually
                         ' appended.
                         Zipinvno += 1
@@ -398,7 +398,7 @@ Namespace ExcelTestVB
                             End If
                             ' Unlike the zp lines, the whole joined line goes through fn4excln
                             ' again before the newline is added.
-                            aa.Append(fn4excln(fn4excln(fn4excln(ZNarr & ZParty & ZCRDR & ZAmnt & ZStDate & ZRecMode & ZBlank1 & ZChlNo & ZBlank2 & ZChlDt & ZBlank3 & ZSeqNo & ZLSNo & ZAddcrg & ZTotal &
+                            insertLines.Append(fn4excln(fn4excln(fn4excln(ZNarr & ZParty & ZCRDR & ZAmnt & ZStDate & ZRecMode & ZBlank1 & ZChlNo & ZBlank2 & ZChlDt & ZBlank3 & ZSeqNo & ZLSNo & ZAddcrg & ZTotal &
                                 ZHamali & ZErrExp & ZStax & Zothr & ZOthVal & Zletcharge & ZPkg & ZDTyp & ZBillDate & ZCrdt & Zcsrn & ZADTyp & ZDteChk & ZBillName & ZBilDesc &
                                 ZConsgn & ZCSrNa & HDBill & ZBrkgnname & ZBrokno & Ztype & ZDeclVal & ZLorryHire & ZLorRmks & Zremrk & ZLRREM & zletter & ZPMt & ZADt & ZPD & ZLRRem1 & ZDtlsnderadd,
                                 "INOV", ""), " ", ""), "", "") & Environment.NewLine)
@@ -419,7 +419,7 @@ Namespace ExcelTestVB
                 ' This is the only place the result is set. If anything throws before here, the
                 ' function returns Nothing and every line built so far is dropped. Markers already
                 ' written, zp slots and counters stay as they were.
-                GenerateZipInsert = aa.ToString
+                GenerateZipInsert = insertLines.ToString
             Catch ex As Exception
                 ' The error is shown to the user and not rethrown, so callers must expect Nothing
                 ' as the result.
