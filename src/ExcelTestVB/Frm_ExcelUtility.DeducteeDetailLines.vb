@@ -23,7 +23,7 @@ Partial Public Class Frm_ExcelUtility
             dRefSLNo = dStartRefSLNo
             Dim FSO As New Scripting.FileSystemObject
             Core.ModMain.DataSheet.GetDataRange()
-            Dim query1 = (From infor000 In Core.ModMain.DeducteeTable).Where(Function(infor000 As DataRow)
+            Dim deducteeRowsUpToDate = (From infor000 In Core.ModMain.DeducteeTable).Where(Function(infor000 As DataRow)
                                                                                  ' A row is kept when either of two date columns is
                                                                                  ' on or before UptoDate. Each date becomes three
                                                                                  ' formatted parts joined as text, with month and
@@ -39,8 +39,8 @@ Partial Public Class Frm_ExcelUtility
                                                                                                   End Function)
             ' The query is deferred, so Count runs the date filter once and For Each runs it
             ' again.
-            Dim tcnt As Integer = query1.Count()
-            For Each infor00 As DataRow In query1
+            Dim tcnt As Integer = deducteeRowsUpToDate.Count()
+            For Each infor00 As DataRow In deducteeRowsUpToDate
                 ' Setting blnStopRead does not leave this loop. The current and later rows are
                 ' still processed.
                 If Core.AppState.ProcessCode = 5376 Then
