@@ -26,7 +26,7 @@ Partial Public Class Frm_ExcelUtility
             ' Only the number after the fixed prefix is kept, so a row number of 12 at the end of
             ' AlertText gives 12. Text that does not start with digits after the prefix is removed
             ' gives 0.
-            Dim xx As Integer = Val(Replace(AlertText, ". Assessee details will be downloaded from row ", ""))
+            Dim assesseeRowNo As Integer = Val(Replace(AlertText, ". Assessee details will be downloaded from row ", ""))
             Dim exptRowNumber As Integer = 0
             Dim stwXMLAsseeDtlFromExcel As New System.Text.StringBuilder
             Dim countrw As Double = 1
@@ -34,8 +34,8 @@ Partial Public Class Frm_ExcelUtility
             ' record 5. exptRowNumber starts at the same value but counts only logged rows.
             ItemIndex = InitialItrPart + 1
             exptRowNumber = ItemIndex
-            Dim str As Object
-            Dim totals As String
+            Dim deducteeNameParts As Object
+            Dim deducteeFullName As String
             Dim boolNotExported As Boolean
             Dim iCount As Double
             Dim Year, Month As String
@@ -53,7 +53,7 @@ Partial Public Class Frm_ExcelUtility
                 If Val("" & row(StringTable.GetString(21003))) <= 0 AndAlso (Not boolAccountBanksAedNotExported Or boolNotExported) Then
                     boolAccountBanksAedNotExported = True
                     boolNotExported = True
-                    SaveDetails("Account Banks data has not been exported for Assessee No " & xx & " Row " & exptRowNumber)
+                    SaveDetails("Account Banks data has not been exported for Assessee No " & assesseeRowNo & " Row " & exptRowNumber)
                     exptRowNumber += 1
                     ReDim Preserve arrDXC(DXCIndex)
                     arrDXC(DXCIndex).AssNo = ItemIndex & GetSeparator()
@@ -69,7 +69,7 @@ Partial Public Class Frm_ExcelUtility
                     arrDXC(DXCIndex).CompanyAddress = Trim(row(StringTable.GetString(20851))) & GetSeparator()
                     arrDXC(DXCIndex).Reference = "" & GetSeparator()
                     arrDXC(DXCIndex).DeducteeCode = PreAddZero(Trim(row(StringTable.GetString(64733))), 10) & GetSeparator()
-                    totals = Trim(row(StringTable.GetString(20822)))
+                    deducteeFullName = Trim(row(StringTable.GetString(20822)))
                     arrDXC(DXCIndex).DeducteeName = FormatXMLStr(Trim(row(StringTable.GetString(20822)))) & GetSeparator()
                     arrDXC(DXCIndex).AmountPaid = FormatNumber(Trim(row(StringTable.GetString(14266))), 2, TriState.True, TriState.False, TriState.False) & GetSeparator()
                     arrDXC(DXCIndex).BookedExpenses = FormatNumber(Trim(row(StringTable.GetString(23944))), 2, TriState.True, TriState.False, TriState.False) & GetSeparator()
@@ -194,13 +194,13 @@ Partial Public Class Frm_ExcelUtility
                         ' The split has no limit and compares case-insensitively. The pieces are
                         ' rejoined with single spaces, so "A", "B" becomes "A B". Two delimiters
                         ' in a row leave an empty piece and a double space.
-                        str = Split(ReplaceString(ReplaceString(ReplaceString(Trim(MyTDSSheet.Cells(ExcelRowIndex, 4).DisplayText), StringTable.GetString(49181), ""), StringTable.GetString(49184), ""), StringTable.GetString(49187), ""), StringTable.GetString(21415), -1, CompareMethod.Text)
-                        totals = ""
-                        For iCount = 0 To UBound(str)
-                            totals = totals & Space(1) & str(iCount)
+                        deducteeNameParts = Split(ReplaceString(ReplaceString(ReplaceString(Trim(MyTDSSheet.Cells(ExcelRowIndex, 4).DisplayText), StringTable.GetString(49181), ""), StringTable.GetString(49184), ""), StringTable.GetString(49187), ""), StringTable.GetString(21415), -1, CompareMethod.Text)
+                        deducteeFullName = ""
+                        For iCount = 0 To UBound(deducteeNameParts)
+                            deducteeFullName = deducteeFullName & Space(1) & deducteeNameParts(iCount)
                         Next
-                        totals = Trim(totals)
-                        DeducteeName = ReplaceString(ReplaceString(ReplaceString(Trim(totals), StringTable.GetString(49181), ""), StringTable.GetString(49184), ""), StringTable.GetString(49187), "") & GetSeparator()
+                        deducteeFullName = Trim(deducteeFullName)
+                        DeducteeName = ReplaceString(ReplaceString(ReplaceString(Trim(deducteeFullName), StringTable.GetString(49181), ""), StringTable.GetString(49184), ""), StringTable.GetString(49187), "") & GetSeparator()
 
                         ' Two decimals, leading zero kept, negatives without parentheses, and no
                         ' digit grouping, so "1234.5" becomes "1234.50". Non-numeric cell text
