@@ -16,7 +16,7 @@ Partial Public Class Frm_ExcelUtility
                                           Optional challanNo As String = "", Optional DeductorTAN As String = "",
                                           Optional RecCount As Double = 0, Optional ByRef blnEndOfData As Boolean = False,
                                           Optional isQ1 As Boolean = False) As String
-        Dim IsBlank As Boolean
+        Dim firstLayoutStarted As Boolean
         ' Counts records written by the first layout since the last batch write. The second layout
         ' never increments it.
         Dim recCnt As Double
@@ -44,14 +44,14 @@ Partial Public Class Frm_ExcelUtility
             Dim strTAN As String = DeductorTAN.Replace("#", "")
 
             For Each row As DataRow In qyCreditData
-                Dim strTDSDate As String
+                Dim strPaymentDate As String
                 Dim strDateText As String
                 Dim dt1 As Date
 
                 ' Prefixing "" turns a DBNull into an empty string, so Val reads a missing
                 ' PANSTATUS as 0 and the row enters this branch. When isQ1 is True this branch is
-                ' never entered, because IsBlank only becomes True inside it.
-                If Val("" & row.Item("PANSTATUS")) <= 0 AndAlso (Not isQ1 Or IsBlank) Then
+                ' never entered, because firstLayoutStarted only becomes True inside it.
+                If Val("" & row.Item("PANSTATUS")) <= 0 AndAlso (Not isQ1 Or firstLayoutStarted) Then
 
                     ' A blank deductee name ends the whole loop, so no later rows are written, not
                     ' even those of the second layout.
@@ -62,7 +62,7 @@ Partial Public Class Frm_ExcelUtility
                     End If
 
                     blnDataFound = True
-                    IsBlank = True
+                    firstLayoutStarted = True
 
                     ' ReDim Preserve copies the array and grows it by one slot per written record.
                     ' AckFileIndex must point at the next free slot, and the increment below keeps
@@ -110,8 +110,8 @@ Partial Public Class Frm_ExcelUtility
                     ' separators are stripped. For example, 5 March 2024 becomes "05-Mar-2024" and
                     ' then "05Mar2024" under an English culture.
                     dt1 = CDate(row.Item("DATEPAYMENTCREDIT"))
-                    strTDSDate = dt1.ToString("dd-MMM-yyyy")
-                    acknofile(AckFileIndex).Ack22 = ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(strTDSDate, "-", ""), "/", ""), " ", "") & Newline()
+                    strPaymentDate = dt1.ToString("dd-MMM-yyyy")
+                    acknofile(AckFileIndex).Ack22 = ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(strPaymentDate, "-", ""), "/", ""), " ", "") & Newline()
 
                     ' ToString of a DBNull is "", so a missing remittance date gives an empty
                     ' field instead of a CDate error.
