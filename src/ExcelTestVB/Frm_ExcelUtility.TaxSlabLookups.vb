@@ -73,23 +73,23 @@ Partial Public Class Frm_ExcelUtility
     Private Function padding(ByVal strPan As String) As String
         On Error Resume Next
 
-        Dim strAdd As String = ""
+        Dim zeroPrefix As String = ""
 
         ' An empty input, or Nothing, returns an empty string.
         If Len(strPan) > 0 Then
 
             ' Pads on the left to ten characters, so "12345" becomes "0000012345". A longer input
             ' skips the loop and comes back unchanged.
-            Dim lenTodotPass As Integer = 10 - Len(strPan)
+            Dim zerosNeeded As Integer = 10 - Len(strPan)
 
-            For j As Integer = 1 To lenTodotPass
-                strAdd = strAdd & "0"
+            For j As Integer = 1 To zerosNeeded
+                zeroPrefix = zeroPrefix & "0"
             Next
         Else
-            strAdd = ""
+            zeroPrefix = ""
         End If
 
-        padding = strAdd & strPan
+        padding = zeroPrefix & strPan
 
     End Function
 
