@@ -125,14 +125,14 @@ Partial Public Class Frm_ExcelUtility
     ''' leading number, so a blank cell counts as 0 and matches serial 0.
     ''' </summary>
     Public Function GetTotalDeducteeWithNilRecord(ByVal ChallanSerialNo As Double) As Double
-        Dim NoOfRowsInChallan As Double
+        Dim LastSheetRowIndex As Double
         Dim NoOfRows As Double = 0
 
-        NoOfRowsInChallan = GetData.GetDataRange.BottomRowIndex
+        LastSheetRowIndex = GetData.GetDataRange.BottomRowIndex
 
-        Dim SectionWiseRows = From Rows In DeducteeDataTable.AsEnumerable() Where Val(Rows("S. No.")) = ChallanSerialNo Select Rows
+        Dim ChallanDeducteeRows = From Rows In DeducteeDataTable.AsEnumerable() Where Val(Rows("S. No.")) = ChallanSerialNo Select Rows
 
-        NoOfRows = Val(SectionWiseRows.Count())
+        NoOfRows = Val(ChallanDeducteeRows.Count())
         Return NoOfRows
     End Function
 
