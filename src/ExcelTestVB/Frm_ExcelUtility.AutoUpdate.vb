@@ -68,7 +68,7 @@ Partial Public Class Frm_ExcelUtility
 
                 Dim destinationFolder As String = IO.Path.GetDirectoryName(PublicVariable.currentFile)
                 Dim name As String = IO.Path.GetFileName(PublicVariable.currentFile)
-                Dim removeContain = IO.Path.GetFileNameWithoutExtension(PublicVariable.currentFile)
+                Dim currentFileBaseName = IO.Path.GetFileNameWithoutExtension(PublicVariable.currentFile)
                 Dim RlibFs As Scripting.FileSystemObject = New Scripting.FileSystemObject
                 If Not RlibFs.FolderExists(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete) Then
                     ' Create a folder.
@@ -82,25 +82,25 @@ Partial Public Class Frm_ExcelUtility
                 Else
                     If (System.IO.Directory.GetFiles(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete)).Count > 0 Then
                         If (System.IO.Directory.GetFiles(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete)).Count = 1 Then
-                            File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & removeContain & ".bak")
+                            File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & currentFileBaseName & ".bak")
                         Else
                             Dim i As Integer = 0
                             Dim dirInfo As New DirectoryInfo(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete)
                             Dim diar1 As IO.FileInfo() = dirInfo.GetFiles()
                             Dim dra As IO.FileInfo
-                            Dim istaken As Boolean = False
+                            Dim backupCopied As Boolean = False
                             For Each dra In diar1
                                 i += 1
-                                Dim removeContent As String = System.IO.Path.GetFileNameWithoutExtension(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & dra.ToString())
-                                If Not RlibFs.FileExists(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & removeContent & i & ".bak") Then
-                                    File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & removeContent & i & ".bak")
-                                    istaken = True
+                                Dim backupBaseName As String = System.IO.Path.GetFileNameWithoutExtension(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & dra.ToString())
+                                If Not RlibFs.FileExists(destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & backupBaseName & i & ".bak") Then
+                                    File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & backupBaseName & i & ".bak")
+                                    backupCopied = True
                                     Exit For
                                 End If
                             Next
-                            If istaken = False Then
-                                File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & removeContain & (i + 1) & ".bak")
-                                istaken = True
+                            If backupCopied = False Then
+                                File.Copy(PublicVariable.currentFile, destinationFolder & Web_Utility.cSlsh & Web_Utility.cDoNotDelete & Web_Utility.cSlsh & currentFileBaseName & (i + 1) & ".bak")
+                                backupCopied = True
                             End If
 
                         End If
