@@ -24,7 +24,7 @@ Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
     Dim tblAdd As DataTable
-    Dim i_response As Double
+    Dim directorRowsAdded As Double
 
     ''' <summary>
     ''' Copies the worksheet's rows into tblAdd, from the third row down to the first row whose
@@ -32,7 +32,7 @@ Partial Public Class Frm_ExcelUtility
     ''' </summary>
     Private Sub LoadSAPUpload_DirectorXBRL()
         Call prgbar_Open()
-        i_response = 0
+        directorRowsAdded = 0
         ' Takes the first four characters of row 31, column B of the other sheet, so that cell's
         ' text must be at least four characters long.
         Try
@@ -50,7 +50,7 @@ Partial Public Class Frm_ExcelUtility
         myWorkBook.BeginUpdate()
         Call Error_Msg(AssignValue_Internal(238 + 92, 483 + 92), AssignValue_Internal(70 + 92, 33273), AssignValue_Internal(70 + 92, 1642 + 92))
         Call status_mast_update("")
-        i_response = 0
+        directorRowsAdded = 0
         Try
 
 
@@ -64,8 +64,8 @@ Partial Public Class Frm_ExcelUtility
                     Exit For
                 Else
                     ' The addition runs before the joins, so a maxRows of 120 shows 121.
-                    ' i_response counts the rows already added, not including this one.
-                    Call status_mast_update(AssignValue_Internal(70 + 92, 1504) & maxRows + 1 & AssignValue_Internal(70 + 92, 1562) & i_response)
+                    ' directorRowsAdded counts the rows already added, not including this one.
+                    Call status_mast_update(AssignValue_Internal(70 + 92, 1504) & maxRows + 1 & AssignValue_Internal(70 + 92, 1562) & directorRowsAdded)
                 End If
 
                 Dim ROW1 As DataRow = tblAdd.NewRow()
@@ -107,12 +107,12 @@ Partial Public Class Frm_ExcelUtility
 
 
                 tblAdd.Rows.Add(ROW1)
-                i_response += 1
+                directorRowsAdded += 1
             Next i
 
             ' AcceptChanges marks the added rows as unchanged, so they no longer count as new rows
             ' in later change tracking.
-            If i_response > 0 Then
+            If directorRowsAdded > 0 Then
 
                 tblAdd.AcceptChanges()
 

@@ -6,7 +6,7 @@ Partial Public Class Frm_ExcelUtility
 
     Private EIC As String
     Dim _dtReturn As DataTable
-    Dim toPeriodNum As Double, fromPeriodNum As Double, loopCount As Integer
+    Dim scheduleRowsRead As Double, fromPeriodNum As Double, loopCount As Integer
 
     ''' <summary>
     ''' Reads the schedule sheet into _dtReturn, one table row per sheet row, and stamps each row
@@ -19,7 +19,7 @@ Partial Public Class Frm_ExcelUtility
         ' Declared outside the loop so the Catch block can still report the row that failed.
         Dim _tmpRow As Double = 2
         fromPeriodNum = 0
-        toPeriodNum = 0
+        scheduleRowsRead = 0
         Dim RangeOfCells As Range
 
         With SAppMngr_ExcelUtility
@@ -100,11 +100,11 @@ Partial Public Class Frm_ExcelUtility
                     drow(TAXDEDUCTEDAT_ISSPANHOLDEROTHR) = Val(If(.CurrentWorksheet.Cells.Item(_tmpRow, 23).DisplayText, "")) ' COLUMN X
 
                     _dtReturn.Rows.Add(drow)
-                    toPeriodNum += 1
+                    scheduleRowsRead += 1
                 Next _tmpRow
                 .CurrentWorkbook.EndUpdate()
                 ' Marks the added rows as Unchanged, and only when at least one row was read.
-                If toPeriodNum > 0 Then _dtReturn.AcceptChanges()
+                If scheduleRowsRead > 0 Then _dtReturn.AcceptChanges()
 
                 .UpdateStatus(LogFillFinished, LogSource, LogDetail)
             Catch ex As Exception
