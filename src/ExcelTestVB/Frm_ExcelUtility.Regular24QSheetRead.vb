@@ -27,12 +27,12 @@ Partial Public Class Frm_ExcelUtility
         ' throws here, outside the Try below.
         gstrFiscalYear = gWorksheet.Cells(30, 1).DisplayText.ToString.Substring(0, 4)
         Dim LRowCount As Double
-        Dim worksheet As IWorkbook = SpreadsheetControl1.Document
-        dmworksheet = worksheet.Worksheets(gstrSheetTDSRegular)
+        Dim document24Q As IWorkbook = SpreadsheetControl1.Document
+        dmworksheet = document24Q.Worksheets(gstrSheetTDSRegular)
         ' This is a zero-based index. If it is below 2, the loop never runs and RowCnt stays 0.
         Dim LLastRow As Integer = dmworksheet.GetDataRange.BottomRowIndex
 
-        worksheet.BeginUpdate()
+        document24Q.BeginUpdate()
         Dim updateEnded As Boolean = False
         Try
         Call SetAllBorderTypeNone(SheetNameTDSXlsxFileRegular, "A:BN", "")
@@ -161,7 +161,7 @@ Partial Public Class Frm_ExcelUtility
             Next
             ' This closes the BeginUpdate above and is reached only when the loop finishes without
             ' an exception.
-            worksheet.EndUpdate()
+            document24Q.EndUpdate()
             updateEnded = True
 
             ' AcceptChanges changes the added rows from Added to Unchanged. Rows added before an
@@ -173,7 +173,7 @@ Partial Public Class Frm_ExcelUtility
             Call SetAllBorderTypeNone(SheetNameTDSXlsxFileRegular, "A:BN", "")
         Catch EX As Exception
             If Not updateEnded Then
-                worksheet.EndUpdate()
+                document24Q.EndUpdate()
             End If
             Call ErrorDetails(EX, Me.Name, "")
             MsgBox(EX.Message.ToString)

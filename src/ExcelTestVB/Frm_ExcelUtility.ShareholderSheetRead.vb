@@ -65,7 +65,7 @@ Partial Public Class Frm_ExcelUtility
 
                 Dim this_row As DataRow
                 this_row = Dt_TDS_Share.NewRow()
-                Dim ComboBox_TARCS_Status As String = ws1.Cells(I, 4).DisplayText.Trim.ToUpper()
+                Dim panStatusText As String = ws1.Cells(I, 4).DisplayText.Trim.ToUpper()
 
                 ' Val reads only the leading number of the displayed text. For example "1,250.50"
                 ' gives 1 and a blank cell gives 0.
