@@ -130,8 +130,8 @@ Partial Public Class Frm_ExcelUtility
         End If
 
         Dim strADPFile As String = gstrADPFileName
-        Dim freg As String = strADPFile
-        Dim strADPFile23 As String = "Text Files"
+        Dim incomeRegFolder As String = strADPFile
+        Dim adpFileMode As String = "Text Files"
         ' The dialog is shown only when the stored ADP file is missing. In that case the mode
         ' stays "Text Files", whatever stadpADPFileWithOrWithoutValue holds.
         If Not File.Exists(strADPFile) Then
@@ -151,9 +151,9 @@ Partial Public Class Frm_ExcelUtility
             End If
 
         ElseIf (CBool(stadpADPFileWithOrWithoutValue) = False) Then
-            strADPFile23 = "Text Files"
+            adpFileMode = "Text Files"
         Else
-            strADPFile23 = "Text Files With Value"
+            adpFileMode = "Text Files With Value"
         End If
         Dim processStartInfo As System.Diagnostics.ProcessStartInfo =
                         New System.Diagnostics.ProcessStartInfo()
@@ -162,8 +162,8 @@ Partial Public Class Frm_ExcelUtility
 
             ' Keeps the text before the last backslash (that backslash is dropped), lower-cases it
             ' and appends "IncomeReg\". For example, "C:\Data\Q1.txt" gives "c:\dataIncomeReg\".
-            ' When the length is zero, freg keeps the earlier value.
-            freg = LCase(Microsoft.VisualBasic.Left(strADPFile, (Microsoft.VisualBasic.Len(strADPFile) -
+            ' When the length is zero, incomeRegFolder keeps the earlier value.
+            incomeRegFolder = LCase(Microsoft.VisualBasic.Left(strADPFile, (Microsoft.VisualBasic.Len(strADPFile) -
                                                                   Microsoft.VisualBasic.InStr(1,
                                                                   StrReverse(strADPFile),
                                                                   "\")))) + "IncomeReg\"
@@ -177,7 +177,7 @@ Partial Public Class Frm_ExcelUtility
             ' Arguments are joined with commas and nothing is quoted. Years after 2009 pass 2017
             ' and the CSV 2009 directory. Process.Start returns without waiting, so the buttons
             ' below are enabled while the program is still running.
-            processStartInfo.Arguments = 0 & "," & 2017 & "," & 0 & "," & strADPFile & "," & freg & "," & strADPFile & "," & strVerifyDirPath & "," & strADPFile23
+            processStartInfo.Arguments = 0 & "," & 2017 & "," & 0 & "," & strADPFile & "," & incomeRegFolder & "," & strADPFile & "," & strVerifyDirPath & "," & adpFileMode
             processStartInfo.WindowStyle = ProcessWindowStyle.Normal
 
             Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
@@ -185,7 +185,7 @@ Partial Public Class Frm_ExcelUtility
         Else
             processStartInfo.FileName = strPath1 + "Income_Reg.exe"
             ' Years up to 2009 pass 2009 and the ADP 2009 directory instead.
-            processStartInfo.Arguments = 0 & "," & 2009 & "," & 0 & "," & strADPFile & "," & freg & "," & strADPFile & "," & stadpFileDirname & "," & strADPFile23
+            processStartInfo.Arguments = 0 & "," & 2009 & "," & 0 & "," & strADPFile & "," & incomeRegFolder & "," & strADPFile & "," & stadpFileDirname & "," & adpFileMode
             processStartInfo.WindowStyle = ProcessWindowStyle.Normal
 
             Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
