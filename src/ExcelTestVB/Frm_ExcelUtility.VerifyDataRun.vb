@@ -56,7 +56,7 @@ Partial Public Class Frm_ExcelUtility
             ModGlobal.UpdateStatus(StringTable.Lookup(14318), StringTable.Lookup(68019), StringTable.Lookup(68068))
             ModGlobal.ShowProgress()
 
-            Dim x As String = SystemDriveRoot()
+            Dim systemDrive As String = SystemDriveRoot()
 
             If Not ModFlags.continueValidation Then
                 Exit Sub
