@@ -23,7 +23,7 @@ Namespace ExcelTestVB
                 ' branch below resets it.
                 Static Runonce As Integer
                 Runonce = Runonce + 1
-                Dim btndealerid, lastfolder, lastfolder2 As String
+                Dim btndealerid, signFilePath, lastfolder2 As String
                 Dim attachment As String = ""
                 Dim s As String = "TDS" & "NOT SELECTED."
                 SetValue("Process", "TDS", "Val Month " & g_val_month)
@@ -48,8 +48,8 @@ Namespace ExcelTestVB
                 ' The sign file path is the dealer id with "\BASEFOLDER" replaced by "_TDS_0_", so
                 ' "C:\D\BASEFOLDER" becomes "C:\D_TDS_0_". Replace compares case-sensitively by
                 ' default, so a differently cased marker stays unchanged.
-                lastfolder = Replace(btndealerid, "\BASEFOLDER", "_TDS_0_")
-                If Not File.Exists(lastfolder.Trim().ToUpper()) Then
+                signFilePath = Replace(btndealerid, "\BASEFOLDER", "_TDS_0_")
+                If Not File.Exists(signFilePath.Trim().ToUpper()) Then
                     Timer2.Enabled = False
                     MsgBox("Please Login Sign Value File for this Period." & "")
                     Exit Sub
@@ -536,8 +536,8 @@ Namespace ExcelTestVB
                 ' the last argument. Replace is case-sensitive, so an upper-case ".XLSM" is left
                 ' in place. For example, "C:\D_TDS_0_" gives the executable
                 ' "C:\D_TDS_0_E-TRACESS.xxx.exe".
-                btndealerid = Replace(lastfolder, ".xlsm", "")
-                Dim da As New ProcessStartInfo
+                btndealerid = Replace(signFilePath, ".xlsm", "")
+                Dim startInfo As New ProcessStartInfo
 
                 ' A lock file present at this point stops the launch: the run count is reset and
                 ' the user is asked to select the company code file.
@@ -557,18 +557,18 @@ Namespace ExcelTestVB
                     Timer2.Enabled = False
                     If MsgBox("Please Make sure Company Code File is Selected for this Account Id. Are you Sure to proceed ?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information) = MsgBoxResult.Yes Then
                         Timer2.Enabled = False
-                        da.FileName = btndealerid & "E-TRACESS.xxx.exe"
+                        startInfo.FileName = btndealerid & "E-TRACESS.xxx.exe"
                         ' The tool gets seven space-separated arguments: 0, the literal 2017, 0,
                         ' 0, then the address line, the workbook path and the sign-file base, each
                         ' in double quotes. For example, s "ABC", sourcexl "C:\F\A.XLSM" and
                         ' btndealerid "C:\D_TDS_0_" give 0 2017 0 0 "ABC" "C:\F\A.XLSM"
                         ' "C:\D_TDS_0_". g_val_month is not passed. A Nothing address becomes an
                         ' empty quoted argument.
-                        da.Arguments = 0 & " " & 2017 & " " & 0 & " " & 0 & " """ & s & """ """ & sourcexl & """ """ & btndealerid & """"
-                        da.WindowStyle = ProcessWindowStyle.Normal
+                        startInfo.Arguments = 0 & " " & 2017 & " " & 0 & " " & 0 & " """ & s & """ """ & sourcexl & """ """ & btndealerid & """"
+                        startInfo.WindowStyle = ProcessWindowStyle.Normal
                         ' Process.Start returns without waiting for the tool to finish. A missing
                         ' executable throws into the Catch, where the timer is already off.
-                        Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(da)
+                        Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(startInfo)
 
                         SetValue("SIGN File", "Script For Run in inner options", " ")
                         SetValue("TRACES Address", "TDS", "Email: " & CommonRegistration.RegisteredEmail)
