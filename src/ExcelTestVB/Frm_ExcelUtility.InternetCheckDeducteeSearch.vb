@@ -102,13 +102,13 @@ Partial Public Class Frm_ExcelUtility
                 End If
 
                 Try
-                    Dim NetworkName As String = ""
-                    Dim NetworkPort As Integer = 0
-                    getproxySetting(Application.StartupPath, NetworkName, NetworkPort)
+                    Dim proxyName As String = ""
+                    Dim proxyPort As Integer = 0
+                    getproxySetting(Application.StartupPath, proxyName, proxyPort)
                     ' A proxy is applied only when both a name and a positive port were read.
                     ' Otherwise WebClient keeps its default proxy.
-                    If NetworkName.Length > 0 And NetworkPort > 0 Then
-                        Dim myproxy As New System.Net.WebProxy("http://" & NetworkName & ":" & NetworkPort)
+                    If proxyName.Length > 0 And proxyPort > 0 Then
+                        Dim myproxy As New System.Net.WebProxy("http://" & proxyName & ":" & proxyPort)
                         myproxy.Credentials = System.Net.CredentialCache.DefaultCredentials
                         wc.Proxy = myproxy
                     End If
@@ -121,8 +121,8 @@ Partial Public Class Frm_ExcelUtility
                 End Try
                 GC.Collect()
                 If File.Exists(Application.StartupPath & "\temp\Update.zip") Then
-                    Dim DFileInfos As New IO.FileInfo(Application.StartupPath & "\temp\Update.zip")
-                    If DFileInfos.Length > 0 Then
+                    Dim updateZipInfo As New IO.FileInfo(Application.StartupPath & "\temp\Update.zip")
+                    If updateZipInfo.Length > 0 Then
                         blnIsInternet = True
                     Else
                         blnIsInternet = False
@@ -294,8 +294,8 @@ Partial Public Class Frm_ExcelUtility
 #Region "RecentFileList"
     Private Sub RecentFilesToolStripMenuItem1_Click_1(sender As Object, e As EventArgs) Handles RecentFilesToolStripMenuItem1.Click
 
-        Dim Temp As New RecentFileList()
-        Dim Result As DialogResult = Temp.ShowDialog()
+        Dim RecentFilesDialog As New RecentFileList()
+        Dim Result As DialogResult = RecentFilesDialog.ShowDialog()
 
     End Sub
 
