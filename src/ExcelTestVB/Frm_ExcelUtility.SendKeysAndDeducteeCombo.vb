@@ -19,7 +19,7 @@ Partial Public Class Frm_ExcelUtility
 
     Dim strAssessYear As String
     Dim dtDeducteeTAN As DataTable
-    Dim MsgCount As Boolean
+    Dim blnProcessStopped As Boolean
     Dim intIndex As Integer
 
     ''' <summary>
@@ -99,7 +99,7 @@ Partial Public Class Frm_ExcelUtility
             ' DoWork runs on a pool thread and only sets a flag. Any exception during the check is
             ' swallowed, so a failed check counts as not stopped.
             If ProcessStop.IsStopped(ProcessStop.StopPath) Then
-                MsgCount = True
+                blnProcessStopped = True
             End If
 
         Catch ex As Exception
@@ -110,8 +110,8 @@ Partial Public Class Frm_ExcelUtility
 
     Private Sub BkgdworkerBlockCd_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BkgdworkerBlockCd.RunWorkerCompleted
         ' This runs on the UI thread, so the message box is shown here rather than in DoWork.
-        ' MsgCount is never cleared, but End runs before that matters.
-        If MsgCount = True Then
+        ' blnProcessStopped is never cleared, but End runs before that matters.
+        If blnProcessStopped = True Then
             MsgBox("Process is stop..", MsgBoxStyle.OkOnly)
             End
         End If
@@ -134,7 +134,7 @@ Partial Public Class Frm_ExcelUtility
             Dim dts As New DataTable()
             Using ExcelConnect As New OleDbConnection()
                 Dim ExcelExtension As String = System.IO.Path.GetExtension(CommonClass.Filename)
-                Dim pathSheet As String = "DeducteeInput"
+                Dim deducteeSheetName As String = "DeducteeInput"
                 ' Needs the ACE OLEDB 12.0 provider. HDR=YES makes the first sheet row the column
                 ' names.
                 ExcelConnect.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" + CommonClass.Filename + ";Extended Properties=""Excel 12.0;HDR=YES"";"
@@ -147,7 +147,7 @@ Partial Public Class Frm_ExcelUtility
                 If deducteeRows.Exists(Function(row) row IsNot Nothing) Then
                     Using dCmd As New OleDbCommand()
                         ' OLE DB addresses a whole worksheet as [SheetName$].
-                        dCmd.CommandText = "Select * from [" + pathSheet + "$]"
+                        dCmd.CommandText = "Select * from [" + deducteeSheetName + "$]"
                         dCmd.Connection = ExcelConnect
                         Using exceldataAdapter As New OleDbDataAdapter()
                             exceldataAdapter.SelectCommand = dCmd
@@ -215,8 +215,8 @@ Partial Public Class Frm_ExcelUtility
             dtExcel.AcceptChanges()
 
             ' Repeated names collapse to one entry.
-            Dim dateList = dtExcel.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
-            cboChallan.DataSource = dateList
+            Dim nameList = dtExcel.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
+            cboChallan.DataSource = nameList
 
         Else
             CommonClass.shtScalarG = CommonClass.wb16BABACE.Worksheets("28G")
@@ -235,8 +235,8 @@ Partial Public Class Frm_ExcelUtility
             Next
             dtexcelg.AcceptChanges()
 
-            Dim dateListg = dtexcelg.AsEnumerable().Select(Function(r) r.Field(Of Integer)("No")).Distinct().ToList()
-            cboChallan.DataSource = dateListg
+            Dim noList28G = dtexcelg.AsEnumerable().Select(Function(r) r.Field(Of Integer)("No")).Distinct().ToList()
+            cboChallan.DataSource = noList28G
         End If
         Return cboChallan
     End Function
@@ -278,8 +278,8 @@ Partial Public Class Frm_ExcelUtility
             Next
             dtCmbDeductee.AcceptChanges()
 
-            Dim dateList = dtCmbDeductee.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
-            cboDeductee.DataSource = dateList
+            Dim deducteeNameList = dtCmbDeductee.AsEnumerable().Select(Function(r) r.Field(Of String)("Name")).Distinct().ToList()
+            cboDeductee.DataSource = deducteeNameList
             ' No entry stays selected, so that picking the first one selects it.
             cboDeductee.SelectedIndex = -1
             ' Set after binding so the box shows "Select" without a matching list entry.
