@@ -26,7 +26,7 @@ Partial Public Class Frm_ExcelUtility
     Public Sub SearchDeducteebyFilter(ByVal searchvalue As String, ByVal Columnvalue As String)
 
         Dim UsedRange As Range
-        Dim sort_position As String = ""
+        Dim focusCellAddress As String = ""
 
         ' Drops any earlier filter so that criteria from a previous search on another column are
         ' not left in force when the new filter is applied.
@@ -43,7 +43,7 @@ Partial Public Class Frm_ExcelUtility
             DeducteeWorksheet.AutoFilter.Apply(UsedRange)
 
             If Columnvalue = cVendor Then
-                sort_position = "C6"
+                focusCellAddress = "C6"
                 ' Filter column indexes count from the first column of the range applied just
                 ' above. Changing that range's start column shifts which sheet column each index
                 ' reaches.
@@ -56,13 +56,13 @@ Partial Public Class Frm_ExcelUtility
                 Vendor.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cTAN Then
-                sort_position = "B6"
+                focusCellAddress = "B6"
                 Dim TAN As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(3)
                 searchvalue = """" + searchvalue + """"
                 TAN.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cPAN Then
-                sort_position = "L6"
+                focusCellAddress = "L6"
                 ' Same OR-with-blank rule as the vendor branch, on the PAN column of this layout.
                 DeducteeWorksheet.AutoFilter.Columns(11).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
@@ -77,19 +77,19 @@ Partial Public Class Frm_ExcelUtility
 
 
             If Columnvalue = cVendor Then
-                sort_position = "C6"
+                focusCellAddress = "C6"
                 Dim Vendor As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(4)
                 searchvalue = """" + searchvalue + """"
                 Vendor.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cTAN Then
-                sort_position = "B6"
+                focusCellAddress = "B6"
                 Dim TAN As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(2)
                 searchvalue = """" + searchvalue + """"
                 TAN.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cPAN Then
-                sort_position = "R6"
+                focusCellAddress = "R6"
                 DeducteeWorksheet.AutoFilter.Columns(16).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
@@ -103,19 +103,19 @@ Partial Public Class Frm_ExcelUtility
             DeducteeWorksheet.AutoFilter.Apply(UsedRange)
 
             If Columnvalue = cVendor Then
-                sort_position = "C6"
+                focusCellAddress = "C6"
                 Dim Vendor As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(4)
                 searchvalue = """" + searchvalue + """"
                 Vendor.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cTAN Then
-                sort_position = "B6"
+                focusCellAddress = "B6"
                 Dim TAN As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(2)
                 searchvalue = """" + searchvalue + """"
                 TAN.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cPAN Then
-                sort_position = "R6"
+                focusCellAddress = "R6"
                 DeducteeWorksheet.AutoFilter.Columns(16).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
@@ -128,19 +128,19 @@ Partial Public Class Frm_ExcelUtility
             DeducteeWorksheet.AutoFilter.Apply(UsedRange)
 
             If Columnvalue = cVendor Then
-                sort_position = "C6"
+                focusCellAddress = "C6"
                 Dim Vendor As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(4)
                 searchvalue = """" + searchvalue + """"
                 Vendor.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cTAN Then
-                sort_position = "B6"
+                focusCellAddress = "B6"
                 Dim TAN As AutoFilterColumn = DeducteeWorksheet.AutoFilter.Columns(2)
                 searchvalue = """" + searchvalue + """"
                 TAN.ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
 
             ElseIf Columnvalue = cPAN Then
-                sort_position = "T6"
+                focusCellAddress = "T6"
                 DeducteeWorksheet.AutoFilter.Columns(17).ApplyCustomFilter(searchvalue, FilterComparisonOperator.Equal, FilterValue.FilterByBlank, FilterComparisonOperator.Equal, False)
             End If
 
@@ -148,9 +148,9 @@ Partial Public Class Frm_ExcelUtility
 
         SpreadsheetControl1.ActiveWorksheet.FreezeRows(0)
 
-        ' sort_position is used only to choose the cell selected and scrolled to. No sort is done
+        ' focusCellAddress is used only to choose the cell selected and scrolled to. No sort is done
         ' here.
-        SpreadsheetControl1.ActiveWorksheet.SelectedCell = SpreadsheetControl1.ActiveWorksheet.Cells(sort_position)
+        SpreadsheetControl1.ActiveWorksheet.SelectedCell = SpreadsheetControl1.ActiveWorksheet.Cells(focusCellAddress)
         SpreadsheetControl1.ActiveWorksheet.ScrollTo(SpreadsheetControl1.ActiveWorksheet.SelectedCell)
 
         ' The search text is cleared only after the filter has been applied.
