@@ -26,10 +26,10 @@ Partial Public Class Frm_ExcelUtility
 
             Dim ColumnIndex As Integer
 
-            Dim ChallanColumnIndex As Integer = 0
+            Dim FilledRowCount As Integer = 0
             ' First pass: counts data rows from index 3 until the first row where columns 0, 2 and
             ' 3 are all blank. That row gets the end marker in column 1. Example: data in rows 3
-            ' to 7 gives ChallanColumnIndex = 5 and puts the marker on row 8. The count is the
+            ' to 7 gives FilledRowCount = 5 and puts the marker on row 8. The count is the
             ' upper bound for serial numbers in column 0.
             For r1 = 3 To Used_Range.BottomRowIndex + 2
                 If [Trim](Thswip.Worksheets_Grid.Cells(r1, 0).DisplayText.ToString()) = "" And [Trim](Thswip.Worksheets_Grid.Cells(r1, 2).DisplayText.ToString()) = "" And [Trim](Thswip.Worksheets_Grid.Cells(r1, 3).DisplayText.ToString()) = "" Then
@@ -37,7 +37,7 @@ Partial Public Class Frm_ExcelUtility
                     Thswip.Worksheets_Grid.Cells(r1, 1).FillColor = Color.Cyan
                     Exit For
                 End If
-                ChallanColumnIndex = ChallanColumnIndex + 1
+                FilledRowCount = FilledRowCount + 1
             Next
             Dim ChallanNotFoundRowIndex As Integer = 0
             ' Second pass: scans from row 0 to the first row that is blank in columns 0 and 1, or
@@ -95,7 +95,7 @@ Partial Public Class Frm_ExcelUtility
                                 ' Val returns 0 for non-numeric text, so only a blank or a number
                                 ' above the row count is rejected here. Return skips the end
                                 ' log entry and adding this row.
-                                If Val(Sno) > ChallanColumnIndex Then
+                                If Val(Sno) > FilledRowCount Then
                                     Thswip.Worksheets_Grid.Cells(r1, c1).FillColor = Color.Red
                                     ErrorMessage2(ExcelUtility_Work_Sheet(29630), r1 + 1, Thswip.Worksheets_Grid.Cells(r1, c1).DisplayText.ToString(), ExcelUtility_Work_Sheet(32179), Thswip.Worksheets_Grid.Cells(r1, c1).GetReferenceA1().ToString(), ExcelUtility_Work_Sheet(17711))
                                     Return

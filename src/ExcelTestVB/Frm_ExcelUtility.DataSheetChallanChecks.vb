@@ -23,19 +23,19 @@ Partial Public Class Frm_ExcelUtility
         Dim datarange As Range
         datarange = ExcelWS.GetDataRange
 
-        Dim irc As Integer = 0
+        Dim filledRowCount As Integer = 0
 
-        ' irc counts the filled rows from index 3 down to the first row whose columns 0, 2 and 3
+        ' filledRowCount counts the filled rows from index 3 down to the first row whose columns 0, 2 and 3
         ' are all blank. It sets the upper bound for roll numbers, so with 40 filled rows a roll
         ' number of 41 is rejected.
         For I = 3 To ExcelWS.Rows.LastUsedIndex
             If (Trim(ExcelWS.Cells(I, 0).DisplayText.ToString) = "") And (Trim(ExcelWS.Cells(I, 2).DisplayText.ToString) = "") And (Trim(ExcelWS.Cells(I, 3).DisplayText.ToString) = "") Then
                 Exit For
             End If
-            irc = irc + 1
+            filledRowCount = filledRowCount + 1
         Next
 
-        ' The main scan runs to the bottom of the used range, not just to irc, so rows below a gap
+        ' The main scan runs to the bottom of the used range, not just to filledRowCount, so rows below a gap
         ' are still reached unless a blank row stops the scan first.
         n = datarange.BottomRowIndex
         ' Batches the many fill and value changes so the sheet redraws once, at EndUpdate below.
@@ -86,7 +86,7 @@ Partial Public Class Frm_ExcelUtility
                                     ' and an empty cell gives 0, which needs the separate blank
                                     ' test below. Either failure ends the whole check at this row,
                                     ' and the row is not added.
-                                    If (Val(tcnt) > irc) Then
+                                    If (Val(tcnt) > filledRowCount) Then
                                         ExcelWS.Cells(I, J).FillColor = Color.Red
                                         UserError("Data", I + 1, ExcelWS.Cells(I, J).DisplayText.ToString, "Roll no is miss filling.", ExcelWS.Cells(I, J).GetReferenceA1.ToString, "")
                                         exwb.EndUpdate()

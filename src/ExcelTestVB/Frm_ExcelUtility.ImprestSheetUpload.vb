@@ -23,19 +23,19 @@ Partial Public Class Frm_ExcelUtility
             ' active before either pass starts.
             spd.ActiveWorksheet = spd.Workbook.Worksheets(ImprestSheetName)
             Dim r As DevExpress.Spreadsheet.Range = spd.ActiveWorksheet.GetDataRange()
-            Dim last_row As Integer = 0
+            Dim filled_row_count As Integer = 0
             ' The table is rebuilt empty here, so each run starts without rows from an earlier
             ' upload.
             CreatedDataTable("dtImprestTemplate", "dtImprestTemplate", "dtImprestTemplate")
             ' First pass counts rows from index 3 (sheet row 4) until columns 0, 2 and 3 are all
             ' blank. The blank row that stops it is not counted: data in indices 3 to 5 and a
-            ' blank index 6 give last_row = 3.
+            ' blank index 6 give filled_row_count = 3.
             For rownum = 3 To r.BottomRowIndex
                 If Trim(spd.ActiveWorksheet.Cells(rownum, 0).DisplayText.ToString()) = "" And Trim(spd.ActiveWorksheet.Cells(rownum, 2).DisplayText.ToString()) = "" And Trim(spd.ActiveWorksheet.Cells(rownum, 3).DisplayText.ToString()) = "" Then Exit For
-                last_row = last_row + 1
+                filled_row_count = filled_row_count + 1
             Next
             ' This count is the upper limit for serial numbers checked in column 0.
-            TotalRow_Import = last_row
+            TotalRow_Import = filled_row_count
             Dim lastrow1 As Integer
             lastrow1 = r.BottomRowIndex
             For rownum = 3 To lastrow1
@@ -58,7 +58,7 @@ Partial Public Class Frm_ExcelUtility
                             itemfctrs = spd.ActiveWorksheet.Cells(rownum, columnno).DisplayText.ToString()
                             ' Val turns non-numeric text into 0, so such a serial passes this
                             ' limit check.
-                            If Val(itemfctrs) > last_row Then
+                            If Val(itemfctrs) > filled_row_count Then
                                 CType(spd.ActiveWorksheet.Cells(rownum, columnno), DevExpress.Spreadsheet.Range).FillColor = Color.Red
                                 ' Cell indexes are zero-based, so rownum + 1 is the row number the
                                 ' user sees: index 3 is reported as row 4.
