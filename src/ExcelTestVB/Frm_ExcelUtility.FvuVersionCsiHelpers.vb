@@ -89,24 +89,24 @@ Partial Public Class Frm_ExcelUtility
     ''' otherwise.
     ''' </summary>
     Public Function IsneeddownloadCSI() As Boolean
-        Dim TDS32GridAddress As Integer
+        Dim GridRow As Integer
         ' The extra 100 rows let the scan go past the used range to reach a blank row.
         Dim TotalRows As Integer = Worksheet.GetDataRange().BottomRowIndex + 100
         If FormWizMode = "FORMCD" Then
-            For TDS32GridAddress = 2 To TotalRows
-                If Worksheet.Cells(TDS32GridAddress, 0).DisplayText = "" Then
+            For GridRow = 2 To TotalRows
+                If Worksheet.Cells(GridRow, 0).DisplayText = "" Then
                     Return False
-                ElseIf Trim(Worksheet.Cells(TDS32GridAddress, 11).DisplayText.ToString.ToUpper) = "CERTIFIED SATISFIED LOWER DEDUCTION" Then
+                ElseIf Trim(Worksheet.Cells(GridRow, 11).DisplayText.ToString.ToUpper) = "CERTIFIED SATISFIED LOWER DEDUCTION" Then
                     Return True
                 Else
                     IsneeddownloadCSI = False
                 End If
             Next
         Else
-            For TDS32GridAddress = 2 To TotalRows
-                If Worksheet.Cells(TDS32GridAddress, 0).DisplayText = "" Then
+            For GridRow = 2 To TotalRows
+                If Worksheet.Cells(GridRow, 0).DisplayText = "" Then
                     Return False
-                ElseIf Trim(Worksheet.Cells(TDS32GridAddress, 12).DisplayText.ToString.ToUpper) = "CERTIFIED SATISFIED LOWER DEDUCTION" Then
+                ElseIf Trim(Worksheet.Cells(GridRow, 12).DisplayText.ToString.ToUpper) = "CERTIFIED SATISFIED LOWER DEDUCTION" Then
                     Return True
                 Else
                     IsneeddownloadCSI = False
@@ -116,11 +116,11 @@ Partial Public Class Frm_ExcelUtility
 
     End Function
     Public Sub CompareCompanyName(ByVal TDSCSIFile As String)
-        Dim spreadSheetControl As IWorkbook = SpreadsheetControl1.Document
+        Dim FormWorkbook As IWorkbook = SpreadsheetControl1.Document
         If FormWizMode = "FORM16" Then
-            CurrentSheet = spreadSheetControl.Worksheets("Form 16")
+            CurrentSheet = FormWorkbook.Worksheets("Form 16")
         Else
-            CurrentSheet = spreadSheetControl.Worksheets("Form27")
+            CurrentSheet = FormWorkbook.Worksheets("Form27")
         End If
         Dim CompName As String = UCase(CurrentSheet.Cells(2, 1).DisplayText.ToString)
         Dim reader As New System.IO.StreamReader(TDSCSIFile)
@@ -136,9 +136,9 @@ Partial Public Class Frm_ExcelUtility
                         If MsgBox("Existing CSI file compay name is same as Form16/Form27 Compay name = " + Trim(CompName) + ".CSI company name is = " + Trim(line(2)) + vbNewLine +
                                   "Do you want to modify?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                             ' The batch update wraps the single cell write.
-                            DirectCast(spreadSheetControl, DevExpress.Utils.IBatchUpdateable).BeginUpdate()
+                            DirectCast(FormWorkbook, DevExpress.Utils.IBatchUpdateable).BeginUpdate()
                             CurrentSheet.Cells(2, 1).SetValue(line(2))
-                            DirectCast(spreadSheetControl, DevExpress.Utils.IBatchUpdateable).EndUpdate()
+                            DirectCast(FormWorkbook, DevExpress.Utils.IBatchUpdateable).EndUpdate()
                         End If
                     End If
                 End If
