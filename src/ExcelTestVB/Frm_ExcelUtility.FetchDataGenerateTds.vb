@@ -287,29 +287,29 @@ Namespace ExcelTestVB
                     ' so conn must end with "TDSSetup.ini" for these paths to point beside it.
                     Dim filepath As String = Replace(conn, "TDSSetup.ini", "TDS.Xlsx")
                     Dim filepath_Arc As String = Replace(conn, "TDSSetup.ini", "Excel\TDS_Archive.xlsx")
-                    Dim TDS_Email_Addrs As String = "TDS.Xlsx"
+                    Dim TDS_File_Name As String = "TDS.Xlsx"
                     ' Takes the folder part of the chosen save path, without a trailing backslash.
                     ' For example, "C:\Out\TDS_24Q_BOB.xls" has 22 characters and its reversed
                     ' form has the first backslash at position 16, so Left keeps 22 - 16 = 6
                     ' characters, giving "C:\Out". This is why the copies below add "\"
                     ' themselves.
                     Convertedfile = Microsoft.VisualBasic.Left(TDS_SaveName, Len(TDS_SaveName) - InStr(1, StrReverse(TDS_SaveName), "\", CompareMethod.Binary))
-                    Dim srcpath As Object = Microsoft.VisualBasic.Left(TDS_SaveName, Len(TDS_SaveName) - InStr(1, StrReverse(TDS_SaveName), "\", CompareMethod.Binary))
+                    Dim saveFolder As Object = Microsoft.VisualBasic.Left(TDS_SaveName, Len(TDS_SaveName) - InStr(1, StrReverse(TDS_SaveName), "\", CompareMethod.Binary))
                     WriteintoLogFile("End: checking file exists", Me.Name, "Info")
                     If objfsos.FileExists(filepath) Then
-                        objfsos.CopyFile(filepath, srcpath & "\" & TDS_Email_Addrs, True)
+                        objfsos.CopyFile(filepath, saveFolder & "\" & TDS_File_Name, True)
                         WriteintoLogFile("file copied and renamed", Me.Name, "Info")
                     Else
                         WriteintoLogFile("file not copied and renamed", Me.Name, "Info")
-                        filepath = Replace(conn, "TDSSetup.ini", TDS_Email_Addrs)
-                        objfsos.CopyFile(filepath, srcpath & "\" & TDS_Email_Addrs, True)
+                        filepath = Replace(conn, "TDSSetup.ini", TDS_File_Name)
+                        objfsos.CopyFile(filepath, saveFolder & "\" & TDS_File_Name, True)
                     End If
                     WriteintoLogFile("completed Rename file", Me.Name, "Info")
                     ' This runs after the template copy and writes to the same target name, so
                     ' when the archive workbook exists it replaces the copy just made. Keep this
                     ' order.
                     If objfsos.FileExists(filepath_Arc) Then
-                        objfsos.CopyFile(filepath_Arc, srcpath & "\TDS.Xlsx", True)
+                        objfsos.CopyFile(filepath_Arc, saveFolder & "\TDS.Xlsx", True)
                     End If
                     WriteintoLogFile("getting Required file file", Me.Name, "Info")
 
@@ -332,7 +332,7 @@ Namespace ExcelTestVB
                         Dim startInfo As New ProcessStartInfo()
                         cerNumber = shtTDSws.Cells.Item(0, 1).DisplayText.ToString()
                         If drCSIFILE = Windows.Forms.DialogResult.Yes Then
-                            CSIFILESAVENAME = srcpath & "CSITDS.txt"
+                            CSIFILESAVENAME = saveFolder & "CSITDS.txt"
                             conn = GetCurrentDirectory()
                             WriteintoLogFile("savedailog - values recieved", "CurrentDirectory", "Info")
                             Dim str1 As String = Replace(conn, "TDSSetup.ini", "")
@@ -358,7 +358,7 @@ Namespace ExcelTestVB
                                 startInfo.Arguments = 0 & ", 1, " & 2017 & ", 1, " & 0 & ", " & cerNumber & ", " & CSIFILESAVENAME & "', '"
 
                                 startInfo.WindowStyle = ProcessWindowStyle.Normal
-                                Dim ctClosingTimeSheet = Process.Start(startInfo)
+                                Dim csiProcess = Process.Start(startInfo)
 
                                 CSIFILESAVENAME = CSIFILESAVENAME + "CSITDS.txt"
                                 ' After a fixed 10-second wait, these loops spin with no sleep
@@ -377,7 +377,7 @@ Namespace ExcelTestVB
                                 Loop While ctExists = True
                             End If
 
-                            CSIFILESAVENAME = srcpath & "\CSITDS.txt"
+                            CSIFILESAVENAME = saveFolder & "\CSITDS.txt"
                             WriteintoLogFile("CSI", "CSI file updated", "Info")
                         Else
                             CSIFILESAVENAME = ""
@@ -416,8 +416,8 @@ Namespace ExcelTestVB
                     ' If this run produced no CSI file, a CSITDS.txt already in the output
                     ' location is used instead.
                     If CSIFILESAVENAME = "" Then
-                        If System.IO.File.Exists(srcpath & "\CSITDS.txt") Then
-                            CSIFILESAVENAME = srcpath & "\CSITDS.txt"
+                        If System.IO.File.Exists(saveFolder & "\CSITDS.txt") Then
+                            CSIFILESAVENAME = saveFolder & "\CSITDS.txt"
                         End If
                     End If
                     Dim CSIFILENAMES As String
