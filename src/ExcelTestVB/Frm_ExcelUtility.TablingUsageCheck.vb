@@ -18,14 +18,14 @@ Partial Public Class Frm_ExcelUtility
     ''' </summary>
     Private Sub tabling_Usage_plastic(ByVal y As Double, ByVal x As Double)
         Try
-            Dim A As String
+            Dim UsageValue As String
 
             ' Only leading and trailing spaces are trimmed, so inner spacing must match exactly.
             ' For example, "YES  W/ AWARD" with two spaces is listed separately.
-            A = UCase(Trim(spdata.Cells(y, x).Value.ToString))
+            UsageValue = UCase(Trim(spdata.Cells(y, x).Value.ToString))
 
             If sFormName = "PMV_26Q_Quarterly_EmployerScheme" Then
-                If Not (A = "YES" Or A = "NO" Or A = "YESD" Or A = "YESW" Or A = "YES W/ AWARD" Or A = "YES W/ WAIVER" Or A = "YES  W/ AWARD" Or A = "YES  W/ WAIVER" Or A = "YES  W/WAIVER" Or A = "YESW/AWARD" Or A = "YESW/ WAIVER" Or A = "YES( W/ AWARD)" Or A = "YES ( W/WAIVER)" Or A = "YES  (W/ AWARD)" Or A = "YESW/ WAIVER)" Or A = "YES ( W/AWARD)" Or A = "YESW/WAIVER)" And A <> "") Then
+                If Not (UsageValue = "YES" Or UsageValue = "NO" Or UsageValue = "YESD" Or UsageValue = "YESW" Or UsageValue = "YES W/ AWARD" Or UsageValue = "YES W/ WAIVER" Or UsageValue = "YES  W/ AWARD" Or UsageValue = "YES  W/ WAIVER" Or UsageValue = "YES  W/WAIVER" Or UsageValue = "YESW/AWARD" Or UsageValue = "YESW/ WAIVER" Or UsageValue = "YES( W/ AWARD)" Or UsageValue = "YES ( W/WAIVER)" Or UsageValue = "YES  (W/ AWARD)" Or UsageValue = "YESW/ WAIVER)" Or UsageValue = "YES ( W/AWARD)" Or UsageValue = "YESW/WAIVER)" And UsageValue <> "") Then
                     spdata.Cells(y, x).FillColor = Color.Red
                     ' Logs the raw text from spdataOriginal, and y + 1 gives the one-based row
                     ' number.
@@ -33,13 +33,13 @@ Partial Public Class Frm_ExcelUtility
                 End If
             ElseIf sFormName = "GSTR-1" Then
                 'GSTR-1
-                If Not (A = "YES" Or A = "NO" Or A = "NIL" Or A = "NIL RETURN" Or A = "Y" Or A = "N") Then
+                If Not (UsageValue = "YES" Or UsageValue = "NO" Or UsageValue = "NIL" Or UsageValue = "NIL RETURN" Or UsageValue = "Y" Or UsageValue = "N") Then
                     spdata.Cells(y, x).FillColor = Color.Red
                     Call tabling_Usage_Error_sheet("Error Sheet", y + 1, spdataOriginal.Cells(y, x).Value.ToString, "Enter Proper value", spdata.Cells(y, x).GetReferenceA1.ToString, "Tabling Usage")
                 End If
-            ElseIf A <> "DEPOSITOR" Then
+            ElseIf UsageValue <> "DEPOSITOR" Then
                 ' In other forms a blank cell gets the default instead of being flagged.
-                If A = "" Then
+                If UsageValue = "" Then
                     spdata.Cells(y, x).SetValue("DEPOSITOR")
                 Else
                     spdata.Cells(y, x).FillColor = Color.Red
