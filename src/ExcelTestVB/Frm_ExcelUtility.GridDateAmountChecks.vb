@@ -14,7 +14,7 @@ Partial Public Class Frm_ExcelUtility
     Inherits System.Windows.Forms.Form
 
     Private Dt_State_Name As DataTable
-    Private Row As String
+    Private CellDisplayText As String
     Private i As Integer
 
     ''' <summary>
@@ -23,14 +23,14 @@ Partial Public Class Frm_ExcelUtility
     ''' </summary>
     Public Sub CheckDate(ByVal r As Double, ByVal c As Double)
         Dim bv2007 As Boolean = False
-        Row = Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString)
+        CellDisplayText = Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString)
         Try
-            If IsDate(Row) = False Then
+            If IsDate(CellDisplayText) = False Then
                 SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red
             Else
-                If DateDiff(DateInterval.Day, Date.Today, CDate(Row)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(Row)) < 0 Then
+                If DateDiff(DateInterval.Day, Date.Today, CDate(CellDisplayText)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(CellDisplayText)) < 0 Then
                 ElseIf bv2007 Then
-                    If DateDiff(DateInterval.Day, CDate("" & CStr(CDbl(SpreadSheetContainer.FinancialYear) + 1)), CDate(Row)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(Row)) < 0 Then
+                    If DateDiff(DateInterval.Day, CDate("" & CStr(CDbl(SpreadSheetContainer.FinancialYear) + 1)), CDate(CellDisplayText)) > 0 Or DateDiff(DateInterval.Day, CDate("" & SpreadSheetContainer.FinancialYear), CDate(CellDisplayText)) < 0 Then
                         SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.White
                     End If
                 End If
@@ -92,14 +92,14 @@ Partial Public Class Frm_ExcelUtility
         ' Any failing statement below is skipped, and execution continues with the next one.
         On Error Resume Next
         ifValueIsZeroChallan(r, c)
-        Row = Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString)
+        CellDisplayText = Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString)
         ' Val reduces the text to its leading number, so "12.50 Rs" becomes "12.5" and blank text
         ' becomes "0".
-        Row = Val(Row)
-        If Len(Row) > 0 Then
-            Row = Val(Row)
-            If Len(Row) = 0 Then Row = 0
-            If IsNumeric(Row) = False Then
+        CellDisplayText = Val(CellDisplayText)
+        If Len(CellDisplayText) > 0 Then
+            CellDisplayText = Val(CellDisplayText)
+            If Len(CellDisplayText) = 0 Then CellDisplayText = 0
+            If IsNumeric(CellDisplayText) = False Then
                 SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red
                 AppendRowError(TotalRows, r + 1, SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString(), "Reason: Values for this field should be numeric.", SpreadSheetContainer.grid.Cells(r, c).GetReferenceA1().ToString(), "-")
             End If
