@@ -270,15 +270,15 @@ Partial Public Class Frm_ExcelUtility
                         ' Index 0 is not compared. In every other case a non-blank value goes to
                         ' fnSetCitizenStatusSR.
                         If Trim(WorksheetTDS.Cells(dc, 2).DisplayText.ToString) <> "" Then
-                            Dim abc As String = WorksheetTDS.Cells(dc, 2).DisplayText.ToString
-                            If (Trim(abc) <> "" And (M1 = "")) Then
+                            Dim columnCText As String = WorksheetTDS.Cells(dc, 2).DisplayText.ToString
+                            If (Trim(columnCText) <> "" And (M1 = "")) Then
                                 WorksheetTDS.Cells(dc, 2).FillColor = Color.Red
                             Else
                                 If (Trim(WorksheetTDS.Cells(dc, 2).DisplayText.ToString) <> "" And (M1 = Form26ANNFor180_287_3233(1) Or M1 = Form26ANNFor180_287_3233(2) Or M1 = Form26ANNFor180_287_3233(3) Or M1 = Form26ANNFor180_287_3233(4))) Then
                                     WorksheetTDS.Cells(dc, 2).FillColor = Color.Red
                                 Else
-                                    Dim cdf As String = Trim(WorksheetTDS.Cells(dc, 2).DisplayText.ToString)
-                                    If cdf <> "" And (M1 <> "") Then
+                                    Dim trimmedColumnCText As String = Trim(WorksheetTDS.Cells(dc, 2).DisplayText.ToString)
+                                    If trimmedColumnCText <> "" And (M1 <> "") Then
                                         fnSetCitizenStatusSR(dc, 2)
                                     End If
                                 End If
