@@ -30,9 +30,9 @@ Partial Public Class Frm_ExcelUtility
 
             ' The scan stops at the first blank cell in column 0, or 100 rows past the data range,
             ' whichever comes first.
-            Dim deducteecodeItem As Integer = rng.BottomRowIndex + rowthershold
+            Dim lastMappingRow As Integer = rng.BottomRowIndex + rowthershold
             MappingDeducteeColumn = New Dictionary(Of String, Integer)
-            For i As Integer = 3 To deducteecodeItem
+            For i As Integer = 3 To lastMappingRow
                 If ws_Mapping.Cells(i, 0).DisplayText = "" Then
                     Exit For
                 End If
@@ -43,7 +43,7 @@ Partial Public Class Frm_ExcelUtility
 
             rng = ws_queutility24.GetDataRange
 
-            Dim disCountable_candidate As Integer = 0
+            Dim filledRowCount As Integer = 0
             Dim RowTransLast As Integer = rng.BottomRowIndex
             ' Counting starts at row index 2 and stops at the first row with columns 0, 2 and 3
             ' all blank. That row is marked "Not Required" and is not counted. Example: data in
@@ -56,9 +56,9 @@ Partial Public Class Frm_ExcelUtility
                     ws_queutility24.Cells(RowTransItem, 1).FillColor = System.Drawing.Color.Cyan
                     Exit For
                 End If
-                disCountable_candidate = disCountable_candidate + 1
+                filledRowCount = filledRowCount + 1
             Next
-            TransactionRowCount = disCountable_candidate
+            TransactionRowCount = filledRowCount
             TotalNoofTransRow = TransactionRowCount
             IsApplyValidation = True
             ' Above 50,000 rows an approval is needed, first from the local file and then from
@@ -117,8 +117,8 @@ Partial Public Class Frm_ExcelUtility
             ' of row 3 are marked, and no row is validated and dt_24 is not built.
             If Trim(ws_queutility24.Cells(3, 1).DisplayText.ToString()) = "" And Trim(ws_queutility24.Cells(4, 1).DisplayText.ToString()) <> "" Then
                 ws_queutility24.Cells(3, 1).Value = StrConstDeductorDetailsMissing
-                For temp As Integer = 1 To 5
-                    ws_queutility24.Cells(3, temp).FillColor = System.Drawing.Color.Red
+                For colIndex As Integer = 1 To 5
+                    ws_queutility24.Cells(3, colIndex).FillColor = System.Drawing.Color.Red
                 Next
                 SP_App.EndUpdate()
 
@@ -135,7 +135,7 @@ Partial Public Class Frm_ExcelUtility
                     ' Serial, surcharge and cess columns are never set in this method, so they
                     ' stay DBNull in every row.
                     Dim idCol As DataColumn = dt_24.Columns.Add(conConstSerial, GetType(Integer))
-                    Dim NameCol As DataColumn = dt_24.Columns.Add(conConstDeducte, GetType(String))
+                    Dim DeducteeCol As DataColumn = dt_24.Columns.Add(conConstDeducte, GetType(String))
                     Dim AmtPayered As DataColumn = dt_24.Columns.Add(conConstAmtPaid, GetType(Decimal))
                     Dim TaxDed As DataColumn = dt_24.Columns.Add(conConstTaxDeduct, GetType(Decimal))
                     Dim TaxDeposited As DataColumn = dt_24.Columns.Add(conConstTaxDeposited, GetType(Decimal))
