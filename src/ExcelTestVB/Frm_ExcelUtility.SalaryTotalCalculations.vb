@@ -34,18 +34,18 @@ Partial Public Class Frm_ExcelUtility
     Function CalculateSubstractNew(ByVal r As Double, ByVal c As Double, ByVal Columns As String) As Double
         ''ON ERROR 
         On Error Resume Next
-        Dim str As Double
+        Dim difference As Double
         Dim Arr As Object
-        Dim a1 As Double, a2 As Double
+        Dim deductionSum As Double, a2 As Double
         Dim i As Double
         Arr = Split(Columns, StringResources.GetText(49150))
         If book_datatable.Version >= 2018 Then
-            a1 = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(1)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(2)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(3)).DisplayText)))
+            deductionSum = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(1)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(2)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(3)).DisplayText)))
         Else
-            a1 = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(1)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(2)).DisplayText)))
+            deductionSum = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(1)).DisplayText))) + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(2)).DisplayText)))
         End If
-        str = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(0)).DisplayText))) - Val(a1)
-        CalculateSubstractNew = str
+        difference = Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(0)).DisplayText))) - Val(deductionSum)
+        CalculateSubstractNew = difference
     End Function
 
     ''' <summary>
@@ -54,14 +54,14 @@ Partial Public Class Frm_ExcelUtility
     Function CalculateTotal(ByVal r As Double, ByVal c As Double, ByVal Columns As String) As Double
         ''ON ERROR 
         On Error Resume Next
-        Dim str As Double
+        Dim total As Double
         Dim Arr As Object
         Dim i As Double
         Arr = Split(Columns, StringResources.GetText(49150))
         For i = 0 To UBound(Arr)
-            str = str + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(i)).DisplayText)))
+            total = total + Val(rag.formatnumber((book_datatable.sheet_datatable.Cells(r, Arr(i)).DisplayText)))
         Next
-        CalculateTotal = str
+        CalculateTotal = total
     End Function
     ''' <summary>
     ''' Same sum as CalculateTotal, but read from sheet_194j_P.
@@ -69,14 +69,14 @@ Partial Public Class Frm_ExcelUtility
     Function CalculateTotal194P(ByVal r As Double, ByVal c As Double, ByVal Columns As String) As Double
         ''ON ERROR 
         On Error Resume Next
-        Dim str As Double
+        Dim total As Double
         Dim Arr As Object
         Dim i As Double
         Arr = Split(Columns, StringResources.GetText(49150))
         For i = 0 To UBound(Arr)
-            str = str + Val(rag.formatnumber((book_datatable.sheet_194j_P.Cells(r, Arr(i)).DisplayText)))
+            total = total + Val(rag.formatnumber((book_datatable.sheet_194j_P.Cells(r, Arr(i)).DisplayText)))
         Next
-        CalculateTotal194P = str
+        CalculateTotal194P = total
     End Function
     Private Sub isDateRange(ByVal Row As Double, ByVal Column As Double)
 
