@@ -16,8 +16,8 @@ Namespace ExcelTestVB
             Dim nm_str As String = ""
             Dim cellVal As String = ""
             Dim new_str As Integer = 0
-            Dim deductRate As Double = 0
-            Dim AggregRate As Double = 0
+            Dim rangeTotal As Double = 0
+            Dim columnAmount As Double = 0
             Dim Year As Integer = 0
             totCount = 0
             count_Log = 0
@@ -163,14 +163,14 @@ Namespace ExcelTestVB
 
                             Case 12 'IncomeCapital
                                 CheckAmountSalary(i, j)
-                                deductRate = 0
-                                deductRate = CalculateTotal(i, j, "G1:I1")
+                                rangeTotal = 0
+                                rangeTotal = CalculateTotal(i, j, "G1:I1")
                                 ' Column 9 was overwritten earlier in this same row, so this reads
                                 ' the computed figure, not the entered one. Example: column 9
                                 ' showing 50000 and a G1:I1 result of 20000 stores 30000.
-                                AggregRate = Val(CleanText(tmpWorksheet.Cells.Item(i, 9).DisplayText))
+                                columnAmount = Val(CleanText(tmpWorksheet.Cells.Item(i, 9).DisplayText))
 
-                                tmpWorksheet.Cells.Item(i, j).SetValue(Val(AggregRate - deductRate))
+                                tmpWorksheet.Cells.Item(i, j).SetValue(Val(columnAmount - rangeTotal))
 
                             ' This column gets no check and no calculation.
                             Case 13 'Gross Total Income
@@ -225,13 +225,13 @@ Namespace ExcelTestVB
                                 CheckAmountSalary(i, j)
 
                             Case 24 'Aggregate Amount exempted
-                                deductRate = 0
-                                deductRate = CalculateTotal(i, j, "W1:w1")
+                                rangeTotal = 0
+                                rangeTotal = CalculateTotal(i, j, "W1:w1")
                                 ' Column 23 was checked but not rewritten earlier in this row, so
                                 ' its entered value is subtracted from the W1 result. Example: a
                                 ' result of 40000 with 10000 in column 23 stores 30000.
-                                AggregRate = Val(CleanText(tmpWorksheet.Cells.Item(i, 23).DisplayText))
-                                tmpWorksheet.Cells.Item(i, j).SetValue(Val(deductRate - AggregRate))
+                                columnAmount = Val(CleanText(tmpWorksheet.Cells.Item(i, 23).DisplayText))
+                                tmpWorksheet.Cells.Item(i, j).SetValue(Val(rangeTotal - columnAmount))
 
                             Case 25
                                 CheckAmountSalary(i, j)
