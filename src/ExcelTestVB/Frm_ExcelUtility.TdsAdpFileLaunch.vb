@@ -33,7 +33,7 @@ Partial Public Class Frm_ExcelUtility
 
         Dim StrDirname, StrSalaryFilePath, StrAdpFilePath, StrCheck_Path As String
         Dim StrPANNumber = ""
-        Dim Str_EmployeeName As String
+        Dim Str_CompanyExeName As String
         ' Default quarter; each lookup chain below also ends by setting "Q2" when none of its
         ' files exist.
         Dim Quarter As String = "Q2"
@@ -115,14 +115,14 @@ Partial Public Class Frm_ExcelUtility
             ' Exact, case-sensitive match; only the "AP" company goes through the exe-name and
             ' worksheet-name checks, and every other company uses the folder-flag lookup below.
             If strTDSADPCompName = "AP" Then
-                Str_EmployeeName = Read_CompanyExeName(StrDirname)
-                blnRenameStatus = ExistRenameCheck(Str_EmployeeName, "[text 7]", StrDirname)
+                Str_CompanyExeName = Read_CompanyExeName(StrDirname)
+                blnRenameStatus = ExistRenameCheck(Str_CompanyExeName, "[text 7]", StrDirname)
                 LogData("ORI file exists", "TDSADP", "[text 8]" + CStr(blnRenameStatus))
                 LogData("End of delete TDSADP file ", "TDSADP", "[text 9]")
                 ' Case-insensitive comparison; when the worksheet name does not match the exe
                 ' name, the quarter comes from Read_Quarter instead of the files.
-                If UCase(DestinationWorksheet.Name) = UCase(Str_EmployeeName) Then
-                    LogData("[text 10]", "TDSADP", "[text 11]" + Str_EmployeeName + "[text 12]" + UCase(DestinationWorksheet.Name))
+                If UCase(DestinationWorksheet.Name) = UCase(Str_CompanyExeName) Then
+                    LogData("[text 10]", "TDSADP", "[text 11]" + Str_CompanyExeName + "[text 12]" + UCase(DestinationWorksheet.Name))
                     ' Search order matters because the first existing file wins: names under the
                     ' exe folder are tried before the same names under StrDirname, and the
                     ' StrDirname list has two more names tried last.
