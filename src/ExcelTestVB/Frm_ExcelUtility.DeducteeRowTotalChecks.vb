@@ -19,7 +19,7 @@ Partial Public Class Frm_ExcelUtility
         ' run does not add to the figures from the first.
         cellValueTDSonSal = 0
         Dim latestTDSdate As String = ""
-        Dim latestchallandate As Double = 0
+        Dim followingYear As Double = 0
         Dim currentRowSummary As Integer = 0
         Dim colum As Integer = 0
         Dim panNumber As String = ""
@@ -241,8 +241,8 @@ Partial Public Class Frm_ExcelUtility
                                     ' fixed prefix. latestTDSdate is set only when column 15 has
                                     ' text, and the CDate comparison below is reached only in that
                                     ' case.
-                                    latestchallandate = Val(assessmentyear) + 1
-                                    latestTDSdate = clsDeducteeForm.SheetName(12077) & latestchallandate
+                                    followingYear = Val(assessmentyear) + 1
+                                    latestTDSdate = clsDeducteeForm.SheetName(12077) & followingYear
                                 End If
                                 latestchallantsdonsal = Val(worksheettds.Cells(currentRowSummary, 11).DisplayText.ToString)
                                 If ConvertToStringValue(worksheettds.Cells(currentRowSummary, colum).DisplayText) = "" Then
@@ -511,7 +511,7 @@ Partial Public Class Frm_ExcelUtility
                                 If worksheettds.Cells(currentRowSummary, colum).FillColor.ToKnownColor().ToString().ToUpper = clsDeducteeForm.SheetName(39562) Then
                                     worksheettds.Cells(currentRowSummary, colum).FillColor = Color.White
                                 End If
-                                ' TypeOfDeductee here holds column 30, panno holds column 0 and
+                                ' TypeOfDeductee here holds column 30, rowSection holds column 0 and
                                 ' panNumber holds column 2. sno is Val of column 11 converted to
                                 ' Integer, so an amount below 0.5 gives 0.
                                 Dim TypeOfDeductee As String = UCase(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 30).DisplayText))
@@ -519,7 +519,7 @@ Partial Public Class Frm_ExcelUtility
                                     worksheettds.Cells(currentRowSummary, colum).FillColor = Color.White
                                 End If
                                 Dim sno As Integer = Val(worksheettds.Cells(currentRowSummary, 11).DisplayText)
-                                Dim panno = ConvertToStringValue(worksheettds.Cells(currentRowSummary, 0).DisplayText)
+                                Dim rowSection = ConvertToStringValue(worksheettds.Cells(currentRowSummary, 0).DisplayText)
                                 panNumber = ConvertToStringValue(worksheettds.Cells(currentRowSummary, 2).DisplayText)
                                 Call ConcernedPerson(currentRowSummary, colum)
                                 strConcernedPerson = UCase(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 20).DisplayText))
@@ -546,16 +546,16 @@ Partial Public Class Frm_ExcelUtility
                                     If TypeOfDeductee.ToUpper = clsDeducteeForm.SheetName(18211) And strConcernedPerson = clsDeducteeForm.SheetName(53909) Then
                                         worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                         Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(42480), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
-                                    ElseIf strConcernedPerson <> clsDeducteeForm.SheetName(29911) And strConcernedPerson <> clsDeducteeForm.SheetName(53909) And panno.Trim().ToUpper() <> clsDeducteeForm.SheetName(50836) And sno > 0 Then
+                                    ElseIf strConcernedPerson <> clsDeducteeForm.SheetName(29911) And strConcernedPerson <> clsDeducteeForm.SheetName(53909) And rowSection.Trim().ToUpper() <> clsDeducteeForm.SheetName(50836) And sno > 0 Then
                                         worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                         Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(42480), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
                                     End If
-                                    If panno.Trim().ToUpper = clsDeducteeForm.SheetName(44079) Or panno.Trim().ToUpper = clsDeducteeForm.SheetName(38272) Or panno.Trim().ToUpper = clsDeducteeForm.SheetName(38284) Then
+                                    If rowSection.Trim().ToUpper = clsDeducteeForm.SheetName(44079) Or rowSection.Trim().ToUpper = clsDeducteeForm.SheetName(38272) Or rowSection.Trim().ToUpper = clsDeducteeForm.SheetName(38284) Then
                                         If Not (strConcernedPerson = clsDeducteeForm.SheetName(38483) Or strConcernedPerson = clsDeducteeForm.SheetName(38486) Or strConcernedPerson = clsDeducteeForm.SheetName(38287) Or strConcernedPerson = clsDeducteeForm.SheetName(42567)) Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                             Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(42480), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
                                         End If
-                                    ElseIf panno.Trim().ToUpper = clsDeducteeForm.SheetName(50836) Then
+                                    ElseIf rowSection.Trim().ToUpper = clsDeducteeForm.SheetName(50836) Then
                                         If (Val(worksheettds.Cells(currentRowSummary, 6).DisplayText) > 5000000) And sno = 0 Then
                                             If Not (strConcernedPerson = clsDeducteeForm.SheetName(38489) Or strConcernedPerson = clsDeducteeForm.SheetName(38492)) Then
                                                 worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
@@ -571,7 +571,7 @@ Partial Public Class Frm_ExcelUtility
                                 ' its threshold is 500000 against 5000000 in the earlier branch.
                                 ' An amount of 600000 is caught only here. An amount of 6000000
                                 ' with a non-blank code is caught by both blocks and logged twice.
-                                If panno.Trim().ToUpper() = clsDeducteeForm.SheetName(50836) Then
+                                If rowSection.Trim().ToUpper() = clsDeducteeForm.SheetName(50836) Then
                                     If (Val(worksheettds.Cells(currentRowSummary, 6).DisplayText) > 500000) And sno = 0 Then
                                         If Not (strConcernedPerson = clsDeducteeForm.SheetName(38489) Or strConcernedPerson = clsDeducteeForm.SheetName(38492)) Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
