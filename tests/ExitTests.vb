@@ -19,8 +19,8 @@ Public Class ExitTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub ExitAsksToSaveThenSavesAndEndsTheProgram()
+    ''' <summary>Starts the program on a copy of the sample, chooses File > Exit and answers as given; returns whether the copy was saved.</summary>
+    Private Shared Function ExitAnswering(ParamArray answers As String()) As Boolean
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsm")
         IO.File.Copy(AppStart.SampleWorkbook, file)
         Dim written = IO.File.GetLastWriteTimeUtc(file)
@@ -31,14 +31,21 @@ Public Class ExitTests
                 Do While Run("xdotool", "search --name ""Sample Traders""").Trim() = "" AndAlso Date.Now < until
                     Threading.Thread.Sleep(500)
                 Loop
-                ' File > Exit; Yes to saving the sheet; Yes to saving the changes; OK to the message that it is saved.
-                Keys("alt+f", "x", "Return", "Return", "Return")
+                Keys({"alt+f", "x"}.Concat(answers).ToArray())
                 Assert.True(program.WaitForExit(30000))
                 Assert.True(program.ExitCode = 0, program.StandardError.ReadToEnd())
-                Assert.True(IO.File.GetLastWriteTimeUtc(file) > written)
+                Return IO.File.GetLastWriteTimeUtc(file) > written
             Finally
                 If Not program.HasExited Then program.Kill()
             End Try
         End Using
+    End Function
+
+    <Fact>
+    Public Sub ExitAsksToSaveThenSavesOnYesAndEndsTheProgramEitherWay()
+        ' Yes to saving the sheet; Yes to saving the changes; OK to the message that it is saved.
+        Assert.True(ExitAnswering("Return", "Return", "Return"))
+        ' No (the second button) ends the program without saving.
+        Assert.False(ExitAnswering("Tab", "Return"))
     End Sub
 End Class

@@ -30,6 +30,15 @@ Public Class ValidateAndAdpTests
             Assert.Contains("Error,5,Line number is 6", lines)
             Assert.Contains("Error,3,Challan declares 2 deductee lines; 1 follow", lines)
             Assert.Contains("Error,3,Challan amount 8500.00 is not the deductees' tax 500.00", lines)
+
+            ' Cancel in the file dialog starts no validator; a blank year stops before the dialog.
+            Dim notFound = Path.Combine(ValidatorFolder, "Income_Reg.err")
+            File.Delete(notFound)
+            AppStart.AnswerDialogs(Sub() form.btnReValidate.PerformClick(), DialogResult.Cancel)
+            AppStart.Pump(3000)
+            Assert.False(File.Exists(notFound))
+            form.SpreadsheetControl1.Document.Worksheets("Sheet2714QC").Cells("B30").Value = ""
+            Assert.Equal({"PLEASE CHECK FINANCIAL YEAR"}, AppStart.AnswerDialogs(Sub() form.btnReValidate.PerformClick(), DialogResult.OK))
         Finally
             form.Dispose()
             File.Delete(workbook)

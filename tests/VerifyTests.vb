@@ -24,14 +24,18 @@ End Class
 Public Class VerifyRulesTests
 
     <Fact>
-    Public Sub ABsrCodeOfSixDigitsInTheChallanSheetIsListedAndTurnsRed()
-        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.CleanWorkbook, Sub(book) book.Worksheet("29630").Cell("K4").Value = "051003"))
+    Public Sub ABsrCodeOfSixDigitsAndAnAmountInWordsInTheChallanSheetAreListedAndTurnRed()
+        Dim form = AppStart.OpenWorkbook(AppStart.CopyOf(AppStart.CleanWorkbook, Sub(book)
+                                                                                     book.Worksheet("29630").Cell("K4").Value = "051003"
+                                                                                     book.Worksheet("29630").Cell("D4").Value = "ten"
+                                                                                 End Sub))
         Try
             form.BtnVerifyData.PerformClick()
             AppStart.Pump(300)
             Dim rows = form.LVErrorList.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
-            Assert.Equal({"1|29630|4|051003|BSR code must be 7 digits|K4|"}, rows)
+            Assert.Equal({"1|29630|4|ten|Reason: Values for this field should be numeric.|D4|-", "2|29630|4|051003|BSR code must be 7 digits|K4|"}, rows)
             Assert.Equal(Drawing.Color.Red.ToArgb(), form.SpreadsheetControl1.Document.Worksheets("29630").Cells("K4").FillColor.ToArgb())
+            Assert.Equal(Drawing.Color.Red.ToArgb(), form.SpreadsheetControl1.Document.Worksheets("29630").Cells("D4").FillColor.ToArgb())
         Finally
             form.Dispose()
         End Try

@@ -233,7 +233,7 @@ Partial Module CommonFunctions
 
             ' Convert Zero Datetime=True makes Connector/NET return zero MySQL dates as
             ' DateTime.MinValue instead of throwing.
-            connectionString = "Data Source=" & ServerName & ";database=" & DatabaseName & ";user id=" & hostValue & ";password=" & databaseValue & ";port=" & userValue & ";Convert Zero Datetime=True"
+            connectionString = "Data Source=" & ServerName & ";database=" & DatabaseName & ";user id=" & userValue & ";Convert Zero Datetime=True"
             Dim importConnection As MySql.Data.MySqlClient.MySqlConnection = New MySql.Data.MySqlClient.MySqlConnection(connectionString)
             If importConnection.State = ConnectionState.Closed Then
                 importConnection.Open()
@@ -324,7 +324,7 @@ Partial Module CommonFunctions
                     connectionServer = ConnectionSettings.GetServerName(folderPath)
                     DatabaseName = ConnectionSettings.GetDatabaseName(folderPath)
                     userValue = "root"
-                    connectionString = "Data Source=" & connectionServer & ";database=" & DatabaseName & ";user id=" & hostValue & ";password=" & databaseValue & ";port=" & userValue & ";Convert Zero Datetime=True"
+                    connectionString = "Data Source=" & connectionServer & ";database=" & DatabaseName & ";user id=" & userValue & ";Convert Zero Datetime=True"
                     Dim testConnection As MySql.Data.MySqlClient.MySqlConnection = New MySql.Data.MySqlClient.MySqlConnection(connectionString)
                     If (testConnection.State = ConnectionState.Closed) Then
                         ' Opening the connection is the test itself; any failure jumps to the

@@ -177,7 +177,7 @@ Partial Module DbCaller
     Public Function cInsertNewRowinCatalog(ByVal qry As String, ByVal compId As Integer, ByVal dbName As String) As Boolean
         ' The result stays True unless a step below throws.
         cInsertNewRowinCatalog = True
-        Dim provider As String = ""
+        Dim provider As String = cNewConnPwd(dbName)
         Dim CmdToExecute As OleDb.OleDbCommand = New OleDb.OleDbCommand
         Dim accessConnection As OleDb.OleDbConnection = New OleDb.OleDbConnection(provider)
         Try

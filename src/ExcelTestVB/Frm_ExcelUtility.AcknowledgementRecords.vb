@@ -407,14 +407,12 @@ Partial Public Class Frm_ExcelUtility
                             End If
                         End If
 
-                        ' Removing "." from the whole record also removes the decimal points of
-                        ' the formatted amounts. For example, 1234.50 is written as 123450 and a
-                        ' RATE of 10.0000 as 100000.
-                        SBFile.Append(ReplaceCharactorsInLine(ReplaceCharactorsInLine(ReplaceCharactorsInLine(
+                        ' The formatted amounts keep their decimal points, as in the first layout.
+                        SBFile.Append(ReplaceCharactorsInLine(ReplaceCharactorsInLine(
                             ACKData + Ack1 + Ack2 + Ack3 + Ack4 + Ack5 + Ack6 + Ack7 + Ack8 + Ack9 + Ack10 + Ack11 + Ack12 + Ack13 + Ack14 +
                             Ack15 + Ack16 + Ack17 + Ack18 + Ack19 + Ack20 + Ack21 + Ack22 + Ack23 + Ack24 + Ack25 + Ack26 + Ack27 + Ack28 +
                             Ack29 + Ack30 + Ack31 + Ack32 + Ack33 + Ack34 + Ack35 + Ack36 + Ack37 + Ack38 + Ack39 + Ack40 + Ack41,
-                            ".", ""), ";", ""), "'", "") & Environment.NewLine)
+                            ";", ""), "'", "") & Environment.NewLine)
 
                         If FinYear > 2012 And AckNoTo = LastRowNo - 2 Then
                             ExtraRecordCount += 1

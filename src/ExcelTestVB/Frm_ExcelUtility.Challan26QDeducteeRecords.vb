@@ -115,8 +115,8 @@ Partial Public Class Frm_ExcelUtility
                         ' ObjClsRecord.str33.
                         str33 = ""
                         ' Every year branch below overwrites str44 except 2013 to 2015. Only in
-                        ' those years does this value, which has no CRLF, reach the line.
-                        .str44 = Trim(row2.Item("")) & ""
+                        ' those years does this value reach the line.
+                        .str44 = Trim(row2.Item("")) & CRLF()
                         .str54 = Trim(row2.Item("")) & ""
                         ' This and the strAssessmentYear < 2013 block below split the years with
                         ' no gap or overlap, so each row takes exactly one of them.

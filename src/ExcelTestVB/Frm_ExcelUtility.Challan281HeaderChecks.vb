@@ -678,7 +678,7 @@ Partial Public Class Frm_ExcelUtility
             NewPrintingIntegratedEXCEL1(enumRegularService180("LastNEXTTestCell"), strForm26AddrSheet, selectedfile)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString())
         End Try
 
     End Sub

@@ -250,6 +250,7 @@ Inherits System.Windows.Forms.Form
                             lastSerialNo = serialNo
                         Catch ex As Exception
                             Modules.MainModule.WriteLog(ex, Me.Name, Modules.StringTable.GetString(66409))
+                            MsgBox(Modules.StringTable.GetString(42725) & CStr(rowIndex + 2) & Modules.StringTable.GetString(42823) & Trim(deducteeName) & Modules.StringTable.GetString(42858) & Trim(deducteePan) & Modules.StringTable.GetString(42883) & ex.Message)
                         End Try
                         ' Checked before the increment, so the first write happens on the 50,001st
                         ' row of this challan and carries 50,001 lines; later chunks carry 50,000.

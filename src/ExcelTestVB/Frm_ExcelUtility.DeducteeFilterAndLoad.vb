@@ -204,9 +204,9 @@ Partial Public Class Frm_ExcelUtility
 
         VendorWorksheet.AutoFilter.Apply(UsedRange_Vendor)
 
-        ' The second argument selects the sort direction. It is run after the filter because it
-        ' acts on the filter just applied.
-        DeducteeWorksheet.AutoFilter.SortState.Sort(18, False)
+        ' Sorts on the last column of the deductee range; the second argument selects the sort
+        ' direction. It is run after the filter because it acts on the filter just applied.
+        DeducteeWorksheet.AutoFilter.SortState.Sort(UsedRange.RightColumnIndex - UsedRange.LeftColumnIndex, False)
 
     End Sub
 

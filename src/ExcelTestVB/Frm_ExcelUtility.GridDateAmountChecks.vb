@@ -79,7 +79,7 @@ Partial Public Class Frm_ExcelUtility
  ) + Val(SpreadSheetContainer.grid.Cells(r, 7).DisplayText.ToString)))
         End If
         If Trim(SpreadSheetContainer.grid.Cells(r, 2).DisplayText.ToString()) <> "" Then
-            If Dt_State_Name.Select("ExcelG" & Replace(SpreadSheetContainer.grid.Cells(r, 0).DisplayText, "'", "''") & "'").Length > 0 Then
+            If Dt_State_Name.Select("ExcelG = '" & Replace(SpreadSheetContainer.grid.Cells(r, 0).DisplayText, "'", "''") & "'").Length > 0 Then
                 ' A zero total is reported only when column 2 is not blank.
                 If (Val(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString) = 0) Then
                     SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red
@@ -93,11 +93,7 @@ Partial Public Class Frm_ExcelUtility
         On Error Resume Next
         ifValueIsZeroChallan(r, c)
         CellDisplayText = Trim(SpreadSheetContainer.grid.Cells(r, c).DisplayText.ToString)
-        ' Val reduces the text to its leading number, so "12.50 Rs" becomes "12.5" and blank text
-        ' becomes "0".
-        CellDisplayText = Val(CellDisplayText)
         If Len(CellDisplayText) > 0 Then
-            CellDisplayText = Val(CellDisplayText)
             If Len(CellDisplayText) = 0 Then CellDisplayText = 0
             If IsNumeric(CellDisplayText) = False Then
                 SpreadSheetContainer.grid.Cells(r, c).FillColor = Color.Red

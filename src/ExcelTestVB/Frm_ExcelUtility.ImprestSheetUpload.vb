@@ -107,7 +107,7 @@ Partial Public Class Frm_ExcelUtility
                                     ' This compares text, not numbers, so it matches numeric order
                                     ' only while both values have the same number of digits.
                                     If MG_ActivationType >= "2018" Then
-                                        Assign_Red_PointRange_toCommApp_Excel(ImprestSheetName, rownum + 1, (spd.ActiveWorksheet.Cells(rownum, columnno).DisplayText.ToString()), "Selection of challan identification in ImportType is MANUALLY then challan serial number should be blank.", spd.ActiveWorksheet.Cells(rownum, columnno).GetReferenceA1.ToString(), "Upload Imprest")
+                                        Assign_Red_PointRange_toCommApp_Excel(ImprestSheetName, rownum + 1, (spd.ActiveWorksheet.Cells(rownum, columnno).DisplayText.ToString()), "Selection of challan identification in ImportType is MANUALLY then challan serial number should not be blank.", spd.ActiveWorksheet.Cells(rownum, columnno).GetReferenceA1.ToString(), "Upload Imprest")
                                     End If
                                 Else
                                     CheckChallanserial(rownum, columnno)

@@ -66,21 +66,20 @@ Partial Public Class Frm_ExcelUtility
                 row(GetString(59984)) = CurrentWorksheet.Cells(R, 5).DisplayText.ToString()
                 row(GetString(60016)) = CurrentWorksheet.Cells(R, 6).DisplayText.ToString()
 
-                ' Val reads only the leading number and yields 0 for blank or non-numeric text, so
-                ' an empty cell stores 0 rather than failing. For example, Val("12abc") = 12 and
-                ' Val("1,234") = 1, because the comma ends the number.
-                row(GetString(62424)) = Val(CurrentWorksheet.Cells(R, 7).DisplayText.ToString())
-                row(GetString(62481)) = Val(CurrentWorksheet.Cells(R, 8).DisplayText.ToString())
-                row(GetString(62532)) = Val(CurrentWorksheet.Cells(R, 9).DisplayText.ToString())
+                ' Val reads the cell's value, not its displayed text, so separators and currency signs
+                ' in the format do not cut the amount short; a blank cell stores 0.
+                row(GetString(62424)) = Val(CurrentWorksheet.Cells(R, 7).Value.ToString())
+                row(GetString(62481)) = Val(CurrentWorksheet.Cells(R, 8).Value.ToString())
+                row(GetString(62532)) = Val(CurrentWorksheet.Cells(R, 9).Value.ToString())
 
                 ' The cells are parsed again rather than read back from the row. With 100, 50 and
                 ' 25 in columns 7 to 9 the total is 175.
-                row(GetString(70714)) = Val(CurrentWorksheet.Cells(R, 7).DisplayText.ToString()) + Val(CurrentWorksheet.Cells(R, 8).DisplayText.ToString()) + Val(CurrentWorksheet.Cells(R, 9).DisplayText.ToString())
+                row(GetString(70714)) = Val(CurrentWorksheet.Cells(R, 7).Value.ToString()) + Val(CurrentWorksheet.Cells(R, 8).Value.ToString()) + Val(CurrentWorksheet.Cells(R, 9).Value.ToString())
 
                 row(GetString(70797)) = Val(row(GetString(70714)))
 
                 ' Column index 10 is never read; the next amount comes from column 11.
-                row(GetString(60474)) = Val(CurrentWorksheet.Cells(R, 11).DisplayText.ToString())
+                row(GetString(60474)) = Val(CurrentWorksheet.Cells(R, 11).Value.ToString())
                 ' Builds on the value stored just above. For example, 175 + 20 gives 195.
                 row(GetString(60027)) = Val(row(GetString(70797))) + Val(row(GetString(60474)))
 

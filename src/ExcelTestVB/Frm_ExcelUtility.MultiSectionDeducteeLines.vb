@@ -394,6 +394,7 @@ Partial Public Class Frm_ExcelUtility
             ' each line receives.
             c = vRecord.ToString
         Catch ex As Exception
+            MsgBox(ex.Message.ToString())
         End Try
 
         Return c

@@ -90,10 +90,9 @@ out:
                 catchmessage("Yes", "btn_close_Click", "")
 
                 btn_Save_Click(sender, e)
-                ' The process ends only after a Yes and the save. On No, the handler returns and
-                ' the form stays open.
-                Environment.Exit(0)
             End If
+            ' The process ends after the save on Yes, and without saving on No.
+            Environment.Exit(0)
         Catch ex As Exception
             Dim iReturn As MsgBoxResult = MsgBox(ex.Message.ToString)
         End Try

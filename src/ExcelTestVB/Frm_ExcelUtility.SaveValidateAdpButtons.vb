@@ -121,12 +121,16 @@ Partial Public Class Frm_ExcelUtility
         End If
 
         If enumSheettype = "TDS24Q" Then
-            ' Substring throws when the text is shorter than four characters. Left on the other
-            ' branch returns the shorter text instead.
-            strTDSYEAR = (CType(sheet2714QC.Cells(30, 1), DevExpress.Spreadsheet.Range)).DisplayText.ToString.Substring(0, 4)
+            ' Left returns a shorter text as it stands.
+            strTDSYEAR = Microsoft.VisualBasic.Left((CType(sheet2714QC.Cells(30, 1), DevExpress.Spreadsheet.Range)).DisplayText.ToString, 4)
             strPANo = (CType(sheet2714QC.Cells(31, 1), DevExpress.Spreadsheet.Range)).DisplayText.ToString
         Else
             strTDSYEAR = Microsoft.VisualBasic.Left((CType(sheet2714QC.Cells(29, 1), DevExpress.Spreadsheet.Range)).DisplayText.ToString, 4)
+        End If
+        If Not IsNumeric(strTDSYEAR) Then
+            MsgBox("PLEASE CHECK FINANCIAL YEAR")
+            dialog.Dispose()
+            Exit Sub
         End If
 
         Dim strADPFile As String = gstrADPFileName
@@ -148,6 +152,9 @@ Partial Public Class Frm_ExcelUtility
 
             If dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 strADPFile = dialog.FileName
+            Else
+                dialog.Dispose()
+                Exit Sub
             End If
 
         ElseIf (CBool(stadpADPFileWithOrWithoutValue) = False) Then
@@ -169,8 +176,7 @@ Partial Public Class Frm_ExcelUtility
                                                                   "\")))) + "IncomeReg\"
         End If
 
-        ' CDbl throws if the first four characters are not numeric, and this handler has no Try,
-        ' so the error leaves the click handler.
+        ' The year was checked to be numeric above.
         If (CDbl(strTDSYEAR) > 2009) Then
 
             processStartInfo.FileName = strPath1 + "Income_Reg.exe"

@@ -33,9 +33,9 @@ Partial Public Class Frm_ExcelUtility
                 ' Blocks the calling thread for one second before typing the download path.
                 System.Threading.Thread.Sleep(1000)
 
-                ' SendKeys treats + ^ % ~ ( ) [ ] { } as commands, so the path is typed literally
-                ' only when it contains none of them.
-                SendKeys.Send(LCase(CommonClass.DownPath))
+                ' SendKeys treats + ^ % ~ ( ) [ ] { } as commands, so each is sent in braces to be
+                ' typed as it stands.
+                SendKeys.Send(System.Text.RegularExpressions.Regex.Replace(LCase(CommonClass.DownPath), "[+^%~(){}\[\]]", "{$0}"))
                 CommonClass.Insertvisit("Key seted " + "enter" + LCase(CommonClass.DownPath), Me.Name, "")
             ElseIf i = 2 Then
                 SendKeys.Send("%s")
@@ -46,7 +46,7 @@ Partial Public Class Frm_ExcelUtility
                 CommonClass.Insertvisit("Key seted " + LCase(FileModule.Filename), Me.Name, "")
                 ' If the file is missing, nothing is typed.
                 If System.IO.File.Exists(FileModule.Filename) Then
-                    SendKeys.Send(FileModule.Filename)
+                    SendKeys.Send(System.Text.RegularExpressions.Regex.Replace(FileModule.Filename, "[+^%~(){}\[\]]", "{$0}"))
                 Else
                     SendKeys.Send("")
                 End If

@@ -57,6 +57,7 @@ Partial Public Class Frm_ExcelUtility
             Dim LastRowGet = ws1.GetDataRange.BottomRowIndex
 
             Document.BeginUpdate()
+            Try
             ' Starts at index 2, the third sheet row, so the first two rows are never loaded.
             For I As Double = 2 To LastRowGet
                 ' Stops at the first row where both column A and the PAN column D are blank. A row
@@ -75,93 +76,95 @@ Partial Public Class Frm_ExcelUtility
                 this_row("PanNo") = ws1.Cells(I, 3).DisplayText.ToString()
                 this_row("PanStatus") = ws1.Cells(I, 4).DisplayText.ToString()
                 this_row("DeductionRate") = Val(ws1.Cells(I, 5).DisplayText.ToString())
-                this_row("ResidentialStatus") = Val(ws1.Cells(I, 6).DisplayText.ToString())
+                this_row("ResidentialStatus") = ws1.Cells(I, 6).DisplayText.ToString()
 
 
-                this_row("IT_Total") = Val(ws1.Cells(I, 7).DisplayText.ToString())
-                this_row("VAT_Total") = Val(ws1.Cells(I, 8).DisplayText.ToString())
+                this_row("IT_Total") = Val(ws1.Cells(I, 7).Value.ToString())
+                this_row("VAT_Total") = Val(ws1.Cells(I, 8).Value.ToString())
                 ' Sum of the two cells stored above. For example 1500 + 250 = 1750.
-                this_row("PAN_Total") = Val(ws1.Cells(I, 7).DisplayText.ToString()) + Val(ws1.Cells(I, 8).DisplayText.ToString())
-                this_row("SHBN_Total") = Val(ws1.Cells(I, 10).DisplayText.ToString())
+                this_row("PAN_Total") = Val(ws1.Cells(I, 7).Value.ToString()) + Val(ws1.Cells(I, 8).Value.ToString())
+                this_row("SHBN_Total") = Val(ws1.Cells(I, 10).Value.ToString())
 
-                this_row("Gross_Interest") = Val(ws1.Cells(I, 11).DisplayText.ToString())
-                this_row("TDS_Deduction") = Val(ws1.Cells(I, 12).DisplayText.ToString())
-                this_row("Remark1") = Val(ws1.Cells(I, 13).DisplayText.ToString())
-                this_row("Remark2") = Val(ws1.Cells(I, 14).DisplayText.ToString())
-                this_row("Bill_no") = Val(ws1.Cells(I, 15).DisplayText.ToString())
-
-
-                this_row("Cn1") = Val(ws1.Cells(I, 16).DisplayText.ToString())
-                this_row("Cn2") = Val(ws1.Cells(I, 17).DisplayText.ToString())
-                this_row("Cn3") = Val(ws1.Cells(I, 18).DisplayText.ToString())
-                this_row("CN4") = Val(ws1.Cells(I, 19).DisplayText.ToString())
-                this_row("Cn5") = Val(ws1.Cells(I, 20).DisplayText.ToString())
-                this_row("Cn6") = Val(ws1.Cells(I, 21).DisplayText.ToString())
-                this_row("Cn7") = Val(ws1.Cells(I, 22).DisplayText.ToString())
-                this_row("Cn8") = Val(ws1.Cells(I, 23).DisplayText.ToString())
+                this_row("Gross_Interest") = Val(ws1.Cells(I, 11).Value.ToString())
+                this_row("TDS_Deduction") = Val(ws1.Cells(I, 12).Value.ToString())
+                this_row("Remark1") = ws1.Cells(I, 13).DisplayText.ToString()
+                this_row("Remark2") = ws1.Cells(I, 14).DisplayText.ToString()
+                this_row("Bill_no") = Val(ws1.Cells(I, 15).Value.ToString())
 
 
-                this_row("p1") = Val(ws1.Cells(I, 24).DisplayText.ToString())
-                this_row("p2") = Val(ws1.Cells(I, 25).DisplayText.ToString())
+                this_row("Cn1") = Val(ws1.Cells(I, 16).Value.ToString())
+                this_row("Cn2") = Val(ws1.Cells(I, 17).Value.ToString())
+                this_row("Cn3") = Val(ws1.Cells(I, 18).Value.ToString())
+                this_row("CN4") = Val(ws1.Cells(I, 19).Value.ToString())
+                this_row("Cn5") = Val(ws1.Cells(I, 20).Value.ToString())
+                this_row("Cn6") = Val(ws1.Cells(I, 21).Value.ToString())
+                this_row("Cn7") = Val(ws1.Cells(I, 22).Value.ToString())
+                this_row("Cn8") = Val(ws1.Cells(I, 23).Value.ToString())
+
+
+                this_row("p1") = Val(ws1.Cells(I, 24).Value.ToString())
+                this_row("p2") = Val(ws1.Cells(I, 25).Value.ToString())
                 ' Extra_23 to Extra_25 read the same cells as Cn8, p1 and p2, so each pair holds
                 ' equal values.
-                this_row("Extra_23") = Val(ws1.Cells(I, 23).DisplayText.ToString())
-                this_row("Extra_24") = Val(ws1.Cells(I, 24).DisplayText.ToString())
-                this_row("Extra_25") = Val(ws1.Cells(I, 25).DisplayText.ToString())
-                this_row("p3") = Val(ws1.Cells(I, 26).DisplayText.ToString())
-                this_row("p4") = Val(ws1.Cells(I, 27).DisplayText.ToString())
+                this_row("Extra_23") = Val(ws1.Cells(I, 23).Value.ToString())
+                this_row("Extra_24") = Val(ws1.Cells(I, 24).Value.ToString())
+                this_row("Extra_25") = Val(ws1.Cells(I, 25).Value.ToString())
+                this_row("p3") = Val(ws1.Cells(I, 26).Value.ToString())
+                this_row("p4") = Val(ws1.Cells(I, 27).Value.ToString())
 
-                this_row("v1") = Val(ws1.Cells(I, 28).DisplayText.ToString())
-                this_row("v2") = Val(ws1.Cells(I, 29).DisplayText.ToString())
-                this_row("v3") = Val(ws1.Cells(I, 30).DisplayText.ToString())
-                this_row("v4") = Val(ws1.Cells(I, 31).DisplayText.ToString())
+                this_row("v1") = Val(ws1.Cells(I, 28).Value.ToString())
+                this_row("v2") = Val(ws1.Cells(I, 29).Value.ToString())
+                this_row("v3") = Val(ws1.Cells(I, 30).Value.ToString())
+                this_row("v4") = Val(ws1.Cells(I, 31).Value.ToString())
 
-                this_row("s1") = Val(ws1.Cells(I, 32).DisplayText.ToString())
-                this_row("s2") = Val(ws1.Cells(I, 33).DisplayText.ToString())
-                this_row("s3") = Val(ws1.Cells(I, 34).DisplayText.ToString())
-                this_row("s4") = Val(ws1.Cells(I, 35).DisplayText.ToString())
+                this_row("s1") = Val(ws1.Cells(I, 32).Value.ToString())
+                this_row("s2") = Val(ws1.Cells(I, 33).Value.ToString())
+                this_row("s3") = Val(ws1.Cells(I, 34).Value.ToString())
+                this_row("s4") = Val(ws1.Cells(I, 35).Value.ToString())
 
-                this_row("B1") = Val(ws1.Cells(I, 36).DisplayText.ToString())
-                this_row("B2") = Val(ws1.Cells(I, 37).DisplayText.ToString())
-                this_row("B3") = Val(ws1.Cells(I, 38).DisplayText.ToString())
-                this_row("B4") = Val(ws1.Cells(I, 39).DisplayText.ToString())
-                this_row("SCB") = Val(ws1.Cells(I, 40).DisplayText.ToString())
-                this_row("C_D_IDBI") = Val(ws1.Cells(I, 41).DisplayText.ToString())
+                this_row("B1") = Val(ws1.Cells(I, 36).Value.ToString())
+                this_row("B2") = Val(ws1.Cells(I, 37).Value.ToString())
+                this_row("B3") = Val(ws1.Cells(I, 38).Value.ToString())
+                this_row("B4") = Val(ws1.Cells(I, 39).Value.ToString())
+                this_row("SCB") = Val(ws1.Cells(I, 40).Value.ToString())
+                this_row("C_D_IDBI") = Val(ws1.Cells(I, 41).Value.ToString())
 
-                this_row("jan") = Val(ws1.Cells(I, 42).DisplayText.ToString())
-                this_row("feb") = Val(ws1.Cells(I, 43).DisplayText.ToString())
-                this_row("mar") = Val(ws1.Cells(I, 44).DisplayText.ToString())
-                this_row("apr") = Val(ws1.Cells(I, 45).DisplayText.ToString())
+                this_row("jan") = Val(ws1.Cells(I, 42).Value.ToString())
+                this_row("feb") = Val(ws1.Cells(I, 43).Value.ToString())
+                this_row("mar") = Val(ws1.Cells(I, 44).Value.ToString())
+                this_row("apr") = Val(ws1.Cells(I, 45).Value.ToString())
 
-                this_row("Extra_46") = Val(ws1.Cells(I, 46).DisplayText.ToString())
-                this_row("Extra_47") = Val(ws1.Cells(I, 47).DisplayText.ToString())
-                this_row("Extra_48") = Val(ws1.Cells(I, 48).DisplayText.ToString())
-                this_row("Extra_49") = Val(ws1.Cells(I, 49).DisplayText.ToString())
-                this_row("Extra_50") = Val(ws1.Cells(I, 50).DisplayText.ToString())
-                this_row("Extra_51") = Val(ws1.Cells(I, 51).DisplayText.ToString())
-                this_row("Extra_52") = Val(ws1.Cells(I, 52).DisplayText.ToString())
-                this_row("Extra_53") = Val(ws1.Cells(I, 53).DisplayText.ToString())
-                this_row("Extra_54") = Val(ws1.Cells(I, 54).DisplayText.ToString())
-                this_row("Extra_55") = Val(ws1.Cells(I, 55).DisplayText.ToString())
-                this_row("Extra_56") = Val(ws1.Cells(I, 56).DisplayText.ToString())
-                this_row("Extra_57") = Val(ws1.Cells(I, 57).DisplayText.ToString())
-                this_row("Extra_58") = Val(ws1.Cells(I, 58).DisplayText.ToString())
-                this_row("Extra_59") = Val(ws1.Cells(I, 59).DisplayText.ToString())
-                this_row("Extra_60") = Val(ws1.Cells(I, 60).DisplayText.ToString())
-                this_row("Extra_61") = Val(ws1.Cells(I, 61).DisplayText.ToString())
-                this_row("Extra_62") = Val(ws1.Cells(I, 62).DisplayText.ToString())
-                this_row("Extra_63") = Val(ws1.Cells(I, 63).DisplayText.ToString())
-                this_row("Extra_64") = Val(ws1.Cells(I, 64).DisplayText.ToString())
-                this_row("Extra_65") = Val(ws1.Cells(I, 65).DisplayText.ToString())
-                this_row("Extra_66") = Val(ws1.Cells(I, 66).DisplayText.ToString())
-                this_row("Extra_67") = Val(ws1.Cells(I, 67).DisplayText.ToString())
+                this_row("Extra_46") = Val(ws1.Cells(I, 46).Value.ToString())
+                this_row("Extra_47") = Val(ws1.Cells(I, 47).Value.ToString())
+                this_row("Extra_48") = Val(ws1.Cells(I, 48).Value.ToString())
+                this_row("Extra_49") = Val(ws1.Cells(I, 49).Value.ToString())
+                this_row("Extra_50") = Val(ws1.Cells(I, 50).Value.ToString())
+                this_row("Extra_51") = Val(ws1.Cells(I, 51).Value.ToString())
+                this_row("Extra_52") = Val(ws1.Cells(I, 52).Value.ToString())
+                this_row("Extra_53") = Val(ws1.Cells(I, 53).Value.ToString())
+                this_row("Extra_54") = Val(ws1.Cells(I, 54).Value.ToString())
+                this_row("Extra_55") = Val(ws1.Cells(I, 55).Value.ToString())
+                this_row("Extra_56") = Val(ws1.Cells(I, 56).Value.ToString())
+                this_row("Extra_57") = Val(ws1.Cells(I, 57).Value.ToString())
+                this_row("Extra_58") = Val(ws1.Cells(I, 58).Value.ToString())
+                this_row("Extra_59") = Val(ws1.Cells(I, 59).Value.ToString())
+                this_row("Extra_60") = Val(ws1.Cells(I, 60).Value.ToString())
+                this_row("Extra_61") = Val(ws1.Cells(I, 61).Value.ToString())
+                this_row("Extra_62") = Val(ws1.Cells(I, 62).Value.ToString())
+                this_row("Extra_63") = Val(ws1.Cells(I, 63).Value.ToString())
+                this_row("Extra_64") = Val(ws1.Cells(I, 64).Value.ToString())
+                this_row("Extra_65") = Val(ws1.Cells(I, 65).Value.ToString())
+                this_row("Extra_66") = Val(ws1.Cells(I, 66).Value.ToString())
+                this_row("Extra_67") = Val(ws1.Cells(I, 67).Value.ToString())
 
                 Dt_TDS_Share.Rows.Add(this_row)
                 Count_Total += 1
             Next
 
-            ' Closes the BeginUpdate above. Both calls sit inside the Try.
+            Finally
+            ' Closes the BeginUpdate above, also when a row fails.
             Document.EndUpdate()
+            End Try
 
             If Count_Total > 0 Then
                 ' Marks the new rows Unchanged, so they no longer appear as added rows in

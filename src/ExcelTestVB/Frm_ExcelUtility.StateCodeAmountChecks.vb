@@ -141,7 +141,6 @@ Partial Public Class Frm_ExcelUtility
 
         CStrAmount = CleanNumberString(ExcelActiveSheetChallan.Cells(r, c).DisplayText)
         If Len(CStrAmount) > 0 Then
-            CStrAmount = Val(CStrAmount)
             If Not IsNumeric(CStrAmount) Then
                 ExcelActiveSheetChallan.Cells(r, c).FillColor = Color.Red
             Else
@@ -164,7 +163,6 @@ Partial Public Class Frm_ExcelUtility
         ' number short; "-250.5" gives -250.5, which is marked red.
         CStrAmount = CleanNumberString(ExcelActiveSheet.Cells(r, c).DisplayText)
         If Len(CStrAmount) > 0 Then
-            CStrAmount = Val(CStrAmount)
             If Not IsNumeric(CStrAmount) Then
                 ExcelActiveSheet.Cells(r, c).FillColor = Color.Red
             Else
@@ -183,7 +181,6 @@ Partial Public Class Frm_ExcelUtility
         CStrAmount = CleanNumberString(ExcelActiveSheetSalary.Cells(r, c).DisplayText)
 
         If Len(CStrAmount) > 0 Then
-            CStrAmount = Val(CStrAmount)
             If Not IsNumeric(CStrAmount) Then
                 ExcelActiveSheetSalary.Cells(r, c).FillColor = Color.Red
             Else
@@ -206,7 +203,6 @@ Partial Public Class Frm_ExcelUtility
         CStrAmount = CleanNumberString(ExcelActive194P.Cells(r, c).DisplayText)
 
         If Len(CStrAmount) > 0 Then
-            CStrAmount = Val(CStrAmount)
             If Not IsNumeric(CStrAmount) Then
                 ExcelActive194P.Cells(r, c).FillColor = Color.Red
             Else
@@ -243,7 +239,6 @@ Partial Public Class Frm_ExcelUtility
             End If
             ' An empty rate is not marked, unlike the amount checks.
             If Len(CStrAmount) > 0 Then
-                CStrAmount = Val(CStrAmount)
                 If Not IsNumeric(CStrAmount) Then
                     ExcelActiveSheet.Cells(r, c).FillColor = Color.Red
                 Else

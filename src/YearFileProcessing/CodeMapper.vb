@@ -403,7 +403,7 @@ Partial Module CodeMapper
                 ElseIf ProcessedYear = 2020 Then
                     IncludeYear2020 = True
                 End If
-
+                Return True
             ElseIf IsFormat11(filePath, BankName, DetectedYear) Then
 
                 ImportSession.WriteLog(StringTable.GetString(26019), StringTable.GetString(95575), StringTable.GetString(95530))
