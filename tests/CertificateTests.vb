@@ -250,8 +250,6 @@ Public Class CertificateTests
                                                                    f.btnProceed.PerformClick()
                                                                End Sub) _
               .Message("Invalid Captcha.", "Retry") _
-              .Message("Session expired. Please login again.", "OK") _
-              .Message("Worng Page Displayed!.", "OK") _
               .Upon(Of frm_DepartmentLogin)(Function(f) f.PictureBoxCaptcha.BackgroundImage IsNot firstCaptcha, Sub(f)
                                                                                                                       captchaAfterRetry = f.txtCaptcha.Text
                                                                                                                       f.btnCancel.PerformClick()

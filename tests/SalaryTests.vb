@@ -22,7 +22,6 @@ Public Class SalaryTests
                     salary.Cell("B4").Value = "abcde1234f"
                     salary.Cell("D4").Value = "Second Employee"
                     salary.Cell("P4").Value = 120000
-                    salary.Cell("A5").Value = "3"
                 Next
                 ' The 194P check runs only on a workbook of ten sheets or more.
                 Do While book.Worksheets.Count < 10

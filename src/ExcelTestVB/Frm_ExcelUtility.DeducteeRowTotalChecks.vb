@@ -312,7 +312,7 @@ Partial Public Class Frm_ExcelUtility
                                         ' example, 0.75 and 2 both fail. From the cutoff on, any
                                         ' rate of at least 1 passes.
                                         If section.Trim().ToUpper() = clsDeducteeForm.SheetName(50836) Then
-                                            If CDate(Trim(worksheettds.Cells(currentRowSummary, 7).DisplayText.ToString)) < CDate(clsDeducteeForm.SheetName(49837)) Then
+                                            If IsDate(Trim(worksheettds.Cells(currentRowSummary, 7).DisplayText.ToString)) AndAlso CDate(Trim(worksheettds.Cells(currentRowSummary, 7).DisplayText.ToString)) < CDate(clsDeducteeForm.SheetName(49837)) Then
                                                 If ConvertToDoubleValue(worksheettds.Cells(currentRowSummary, colum).DisplayText) > 1 Then
                                                     worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                                     Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(49858), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
@@ -342,7 +342,7 @@ Partial Public Class Frm_ExcelUtility
                                         If rate < 5 Then
                                             rate = 5
                                         End If
-                                        If CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(49925)) And typeofdeductee.ToUpper() = clsDeducteeForm.SheetName(53909) And Val(worksheettds.Cells(currentRowSummary, colum).DisplayText.Trim()) < rate Then
+                                        If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(49925)) And typeofdeductee.ToUpper() = clsDeducteeForm.SheetName(53909) And Val(worksheettds.Cells(currentRowSummary, colum).DisplayText.Trim()) < rate Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                             Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(49949), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
                                         End If
@@ -584,7 +584,7 @@ Partial Public Class Frm_ExcelUtility
                                 ' they must pass IsValidSectionRate. In both cases a failure
                                 ' matters only when column 20 is blank.
                                 If worksheettds.Cells(currentRowSummary, 15).DisplayText.ToString() <> "" Then
-                                    If CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(50873)) And CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) < CDate(clsDeducteeForm.SheetName(49837)) Then
+                                    If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(50873)) And CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) < CDate(clsDeducteeForm.SheetName(49837))) Then
                                         If Not IsTanNoCompany(worksheettds.Cells(currentRowSummary, 0).DisplayText.ToString, worksheettds.Cells(currentRowSummary, 9).DisplayText.ToString) And strConcernedPerson = "" Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                             Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(42480), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
@@ -645,12 +645,9 @@ Partial Public Class Frm_ExcelUtility
                                         End If
                                     End If
                                 ElseIf (colum = 31) Then
-                                    ' CDate throws on a blank or unparsable column 7 date. This
-                                    ' step runs for every row, so such a row at the latest ends
-                                    ' the whole pass here. The column 9 and column 20 date
-                                    ' comparisons can throw earlier. The Catch block then reports
-                                    ' the row and column, and rows after it are not checked.
-                                    If (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
+                                    ' A blank or unparsable column 7 date, which column 7's own
+                                    ' check reports, skips the date-bound checks of the row.
+                                    If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
                                         Dim secSource = UCase(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 20).DisplayText))
                                         If (secSource = clsDeducteeForm.SheetName(38287) Or secSource = clsDeducteeForm.SheetName(38489)) Then
                                             If (worksheettds.Cells(currentRowSummary, colum).DisplayText.Trim().ToUpper() <> clsDeducteeForm.SheetName(43636) And worksheettds.Cells(currentRowSummary, colum).DisplayText.Trim().ToUpper() <> clsDeducteeForm.SheetName(18211)) Then
@@ -670,7 +667,7 @@ Partial Public Class Frm_ExcelUtility
                                             Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(55651), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
                                         End If
                                     End If
-                                    If (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
+                                    If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
                                         If (worksheettds.Cells(currentRowSummary, 31).DisplayText.Trim().ToUpper() = clsDeducteeForm.SheetName(43636) And worksheettds.Cells(currentRowSummary, colum).DisplayText = "") Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red
                                             Call WriteErrorToErrorFile(clsDeducteeForm.SheetName(29661), currentRowSummary + 1, worksheettds.Cells(currentRowSummary, colum).DisplayText.ToString(), clsDeducteeForm.SheetName(55651), worksheettds.Cells(currentRowSummary, colum).GetReferenceA1().ToString(), clsDeducteeForm.SheetName(17711))
@@ -684,7 +681,7 @@ Partial Public Class Frm_ExcelUtility
                                         End If
                                     End If
                                 ElseIf (colum = 33) Then
-                                    If (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
+                                    If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso (CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) >= CDate(clsDeducteeForm.SheetName(55573))) Then
 
                                         ' From the cutoff date, one column 31 code requires this
                                         ' cell and the other forbids it. The blank test uses the
@@ -701,7 +698,7 @@ Partial Public Class Frm_ExcelUtility
                                 ElseIf (colum = 34) Then
                                     ' From calendar year 2023 of the column 7 date, this column is
                                     ' required.
-                                    If Year(CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText))) >= 2023 Then
+                                    If IsDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText)) AndAlso Year(CDate(ConvertToStringValue(worksheettds.Cells(currentRowSummary, 7).DisplayText))) >= 2023 Then
 
                                         If (worksheettds.Cells(currentRowSummary, colum).DisplayText = "") Then
                                             worksheettds.Cells(currentRowSummary, colum).FillColor = Color.Red

@@ -53,16 +53,16 @@ Partial Public Class Frm_ExcelUtility
             ExcelColumn.spreadsheet1 = SpreadsheetControl1.Document
             ExcelColumn.Worksheet1 = ExcelColumn.spreadsheet1.Worksheets.Item(GlobalizeString(29793))
             Dim intrecordRows As Integer
-            ' BottomRowIndex is zero-based, and the minus one keeps the last used row of the data
-            ' range out of the loop. Example: if used rows reach index 101, rows 2 to 100 are
-            ' checked.
+            ' BottomRowIndex is zero-based, so with data from index 2 intrecordRows is the number
+            ' of rows, and the loop runs to intrecordRows + 1. Example: if used rows reach index
+            ' 101, rows 2 to 101 are checked.
             intrecordRows = ExcelColumn.Worksheet1.GetDataRange.BottomRowIndex - 1
             ExcelColumn.MergeRange(GlobalizeString(48124), GlobalizeString(33649), GlobalizeString(48187))
             ExcelColumn.ErrorListing("")
             ' Indexes 0 and 1 are skipped, so data starts at index 2, the third sheet row. Every
             ' report passes i + 1, the one-based row number that matches the A1 reference, so
             ' index 2 is reported as row 3.
-            For i = 2 To intrecordRows
+            For i = 2 To intrecordRows + 1
                 ' The loop ends early at the first row where columns 0 and 3 are both blank after
                 ' Trim. Rows below such a gap are not checked even if they hold data.
                 If Trim(ExcelColumn.Worksheet1.Cells(i, 0).DisplayText.ToString()) = "" And Trim(ExcelColumn.Worksheet1.Cells(i, 3).DisplayText.ToString()) = "" Then

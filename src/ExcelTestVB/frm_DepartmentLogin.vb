@@ -42,9 +42,8 @@ Public Class frm_DepartmentLogin
             ' details form opens, this form closes, and the ledger is read again unless Cancel set
             ' IsCaptchaAutoBreaking.
             If ds.Tables(0).Rows.Count > 0 Then
-                ' The value is converted to Double, so a blank or non-numeric dailyratelimit
-                ' raises an InvalidCastException.
-                Dim dratelimt As Double = ds.Tables(0).Rows(0)("dailyratelimit").ToString()
+                ' Val reads a blank or non-numeric dailyratelimit as 0.
+                Dim dratelimt As Double = Val(ds.Tables(0).Rows(0)("dailyratelimit").ToString())
                 ' A DBNull column leaves the text box as it was.
                 If Not IsDBNull(ds.Tables(0).Rows(0)("KManUID")) Then
                     txtUID.Text = ds.Tables(0).Rows(0)("KManUID").ToString()
@@ -136,12 +135,12 @@ Public Class frm_DepartmentLogin
                     End If
                 End If
             Else
-                If myobj.Length > 0 Then
+                ' A certificate whose table comes back empty is skipped.
+                If myobj.Length > 0 AndAlso CType(myobj(3), DataTable).Rows.Count > 0 Then
                     objDAS = myobj(3)
                     Dim r As DataRow = Nothing
                     r = objDAS.NewRow()
-                    ' Only the first row of each returned table is kept. An empty table makes
-                    ' ElementAtOrDefault return Nothing, and reading ItemArray from it throws.
+                    ' Only the first row of each returned table is kept.
                     r.ItemArray = objDAS.AsEnumerable().ElementAtOrDefault(0).ItemArray.Clone()
                     ' The column layout is taken from the first successful result, and Rows.Clear
                     ' leaves only the schema.
@@ -183,7 +182,7 @@ Public Class frm_DepartmentLogin
                         End If
                     End If
                 Else
-                    If myobj.Length > 0 Then
+                    If myobj.Length > 0 AndAlso CType(myobj(3), DataTable).Rows.Count > 0 Then
                         objDAS = myobj(3)
                         Dim r As DataRow = Nothing
                         r = objDAS.NewRow()
@@ -277,6 +276,9 @@ Public Class frm_DepartmentLogin
                 MsgBox("No Certificate found for Financial Year " & Val(FinYear) & "-" & (Val(FinYear) + 1) & " Quarter Q" & Strings.Right(FinQuarter, 1) & " ", MsgBoxStyle.Information)
             End If
         Catch ex As Exception
+            CloseWaitForm()
+            LogData("Error :" + ex.Message.ToString(), Me.Name, "Certificate Compare")
+            MessageBox.Show(ex.Message, "Report Generate")
         End Try
     End Sub
     Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
@@ -394,12 +396,10 @@ Public Class frm_DepartmentLogin
                     'Load Refresh captcha
                     If res = Windows.Forms.DialogResult.Retry Then
                         BindCaptcha(True)
-                        LoadCertificate(True)
                         txtCaptcha.Text = String.Empty
                         IsCaptchaAutoBreaking = False
                     Else
                         IsCaptchaAutoBreaking = False
-                        LoadCertificate(True)
                         IsLoggingSilently = True
                         Me.Close()
                     End If
